@@ -29,6 +29,7 @@ Module AppVars
         _reloaded = False
         _najden = False
         Try
+            If _gobjGlobnNastDT.Columns.Count = 0 Then _MyFillDataTable(_gobjGlobnNastDT, "P", "select * from globnast ", 120)
             ' A miss reloads the whole table once and then searches again. A second miss ends the
             ' loop with _najden still False.
             Do
@@ -171,7 +172,7 @@ Module AppVars
     ''' <summary>
     ''' Nothing and DBNull become "". Single quotes are doubled, so it's becomes it''s.
     ''' </summary>
-    Private Function _SqlNiz(ByVal vVal As Object) As String
+    Public Function _SqlNiz(ByVal vVal As Object) As String
         If vVal Is Nothing OrElse IsDBNull(vVal) Then Return ""
         Return Replace(CStr(vVal), "'", "''")
     End Function

@@ -62,8 +62,9 @@ Partial Public Class Dokumenti
                         ' The search conditions are added with a leading " and", so _sWhereSeznam
                         ' must already hold a WHERE clause with at least one condition.
                         sWhereFind = _sWhereSeznam
+                        ' An empty year box adds no year filter for F, I and J either.
                         If _sDokOznaka = "F" Or _sDokOznaka = "I" Or _sDokOznaka = "J" Then
-                            sWhereFind &= " and A.leto =" & Val(_objLetoKnjTextBox.Text)
+                            If _objLetoKnjTextBox.Text <> "" Then sWhereFind &= " and A.leto =" & Val(_objLetoKnjTextBox.Text)
                         Else
                             ' L never gets a year filter. Other types get one only when the year
                             ' box has text.
@@ -157,6 +158,10 @@ Partial Public Class Dokumenti
                 MessageBox.Show(ex.Message, _gsUporabnik)
             End Try
 
+            ' The binding learns the new rows before the position is set: a position of the old rows
+            ' past the new ones throws in Mono's currency manager (and ends the program).
+            _objSeznamBindingSource.RaiseListChangedEvents = True
+            _objSeznamBindingSource.ResetBindings(False)
 
             If _objSeznamDGV.SortOrder = Windows.Forms.SortOrder.Ascending Then
                 _objSeznamBindingSource.Position = _objSeznamDT.Rows.Count - nIndexLast - 1
@@ -166,8 +171,6 @@ Partial Public Class Dokumenti
             Else
                 _objSeznamBindingSource.Position = nIndexLast
             End If
-            _objSeznamBindingSource.RaiseListChangedEvents = True
-            _objSeznamBindingSource.ResetBindings(False)
 
 
         End If

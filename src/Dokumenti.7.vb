@@ -43,7 +43,9 @@ Partial Public Class Dokumenti
 
          While bDodajms ' loop za dodajanje oz, popravljanje postavk dokumenta
 
-            If _objFormaVrstica._bDodajaNovoVr Or _objPostavkeDGV.CurrentRow.IsNewRow Then
+            ' A row past the table's rows is the line being added: Mono turns the new-row placeholder
+            ' into such an uncommitted row as soon as it becomes current, and IsNewRow is then False.
+            If _objFormaVrstica._bDodajaNovoVr Or _objPostavkeDGV.CurrentRow.IsNewRow Or _objPostavkeDGV.CurrentRow.Index >= _objPostavkeDT.Rows.Count Then
                _objFormaVrstica._objPosDR = _objPostavkeDT.NewRow
                _objFormaVrstica._bDodajaNovoVr = True
                bObstojeci = False
@@ -264,9 +266,11 @@ Partial Public Class Dokumenti
       Next
       objDR.EndEdit()
 
-      ' With no current position (-1) the prepared row is never added.
+      ' With no current position (-1) the prepared row is never added. The inserted row is
+      ' accepted at once, so a later RejectChanges keeps it.
       If Not nActualRow = -1 Then
          _objPostavkeDT.Rows.InsertAt(objDR, nActualRow)
+         _objPostavkeDT.AcceptChanges()
       End If
 
    End Sub
@@ -364,11 +368,16 @@ Partial Public Class Dokumenti
          nLast = nLast + 1
 
       Next
+      ' Pasted rows are accepted, so a later RejectChanges keeps them.
+      _objPostavkeDT.AcceptChanges()
    End Sub
 
    Private Sub _objBTNObnovi_Click(sender As Object, e As EventArgs) Handles _objBTNObnovi.Click
 
-
+      ' The lines return to what is saved: those of the saved document, none for a new one.
+      If mDic._MojMsg("ALI ŽELIŠ OBNOVITI SHRANJENE POSTAVKE DOKUMENTA?", "Opozorilo!", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, "", "") = Windows.Forms.DialogResult.Yes Then
+         _NaloziPostavke(_sStevilkaDok)
+      End If
    End Sub
 
 
@@ -382,10 +391,10 @@ Partial Public Class Dokumenti
 
    Private _sTop As String = " TOP 50"
 
-   Private _objPostavkeDT As New DataTable
+   Friend _objPostavkeDT As New DataTable
    Private _objAkontacDT As New DataTable
    Private _aDGVSeznam As New ArrayList
-   Private _sDeviza As String = ""
+   Public _sDeviza As String = ""
 
    Dim _objFormaVrstica As New DokumentVrstica
 
@@ -523,6 +532,9 @@ Partial Public Class Dokumenti
 
       _objSeznamBindingSource.DataSource = _objSeznamDT
       _objSeznamDGV.DataSource = _objSeznamBindingSource
+      ' The grid takes the new sort column and order, which the search reads: Mono does not take
+      ' them from the binding source's Sort.
+      _objSeznamDGV.Sort(_objSeznamDGV.Columns(e.ColumnIndex), IIf(objSort = SortOrder.Ascending, System.ComponentModel.ListSortDirection.Ascending, System.ComponentModel.ListSortDirection.Descending))
 
       Dim nNSiz As Integer = 0
       ' ToolStripTextBox1 is always counted, even when hidden, plus a 20 pixel margin. Example:

@@ -1,4 +1,4 @@
-Imports HDA2.SplosneFinP
+Imports CynoTia.SplosneFinP
 Partial Public Class Dokumenti
     Inherits System.Windows.Forms.Form
 

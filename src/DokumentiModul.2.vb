@@ -41,8 +41,9 @@ Partial Module DokumentiModul
             fbesedilo.Text = "Editiranje teksta"
 
             ' An uncommitted new row would shift positions. RejectChanges drops it and the grid is
-            ' rebound. Adding rows stays off until the Finally block turns it back on.
-            If _objFrmDok._objPostavkeDGV.CurrentRow.IsNewRow Then
+            ' rebound. Adding rows stays off until the Finally block turns it back on. A grid that has
+            ' no current row yet (an empty document under Mono) has nothing to drop.
+            If _objFrmDok._objPostavkeDGV.CurrentRow IsNot Nothing AndAlso _objFrmDok._objPostavkeDGV.CurrentRow.IsNewRow Then
 
                 _objFrmDok._objPostavkeDGV.AllowUserToAddRows = False
                 _objFrmDok._objPostavkeDT.RejectChanges()
@@ -51,6 +52,10 @@ Partial Module DokumentiModul
                 _objFrmDok._objPostavkeDGV.Refresh()
 
             End If
+            ' Under Mono the grid begins a new line also without a current row, and AcceptChanges below
+            ' would keep it as an empty line, so it is dropped and adding stays off here as well.
+            _objFrmDok._objPostavkeDGV.AllowUserToAddRows = False
+            _objFrmDok._objPostavkeBindingSource.CancelEdit()
 
             If _objFrmDok._objPostavkeDT.Rows.Count > 0 Then
                 pozicigrid = _objFrmDok._objPostavkeBindingSource.Position
@@ -112,7 +117,7 @@ Partial Module DokumentiModul
             End If
 
             Dim prvizap1 As Long = zadnjizap
-            If zadnjizap > 0 Then
+            If zadnjizap >= 0 Then
                 cBesedilo = ""
                 ' The rows of the block are joined with CR LF. The split below takes them apart
                 ' again on those same breaks.
@@ -162,14 +167,15 @@ Partial Module DokumentiModul
 
                 Dim vst As Integer = 0
 
-                If zadnjizap > 0 And najzapst > 0 Then
+                If zadnjizap >= 0 And najzapst >= 0 Then
                     If zadnjizap < _objFrmDok._objPostavkeDT.Rows.Count And najzapst < _objFrmDok._objPostavkeDT.Rows.Count Then
 
                         ' Delete only marks a row, and the row stays in Rows until AcceptChanges.
                         ' The indexes therefore do not shift inside this loop. After AcceptChanges
                         ' the following rows move up, so prvizap1 again points to where the block
-                        ' started.
-                        _objFrmDok._objPostavkeDT.Rows(zadnjizap).Delete()
+                        ' started. After a goods row the block is empty (start past end) and
+                        ' nothing is deleted.
+                        If zadnjizap <= najzapst Then _objFrmDok._objPostavkeDT.Rows(zadnjizap).Delete()
                         While (zadnjizap + 1) <= najzapst
                             zadnjizap += 1
                             _objFrmDok._objPostavkeDT.Rows(zadnjizap).Delete()
@@ -184,7 +190,8 @@ Partial Module DokumentiModul
                     tekzapst = prvizap
                 End If
 
-                Dim zacdodati As Integer = prvizap1 - 1
+                ' Without a block (no lines yet, POGODBA) the text goes in from the top.
+                Dim zacdodati As Integer = Math.Max(prvizap1, 0) - 1
 
                 ' Each pass takes one stored row. If a CR comes before the width, the row ends at
                 ' it. Otherwise the row is the first dolzina characters.
@@ -310,8 +317,10 @@ Partial Module DokumentiModul
                 Case 2
                     _sPoDatumu = "DATUM_PRIHODA"
             End Select
+            If _sPoDatumu Is Nothing Then Exit Sub
 
             Dim b As Object = InputBox("Za leto:", "Preštevilčenje (podatki so zaklenjeni do " & _VARGLOB("ZAKLDODATUMA", "S", Nothing, False, Nothing), "")
+            If b = "" Then Exit Sub
 
             If _VARGLOB("ZAKLDODATUMA", "S", Nothing, False, Nothing) <> "" Then
                 ' The period counts as locked when the lock date is on or after 31.12. of the
@@ -359,6 +368,15 @@ zacetna:        ob1 = 1
                     End If
                 End If
 
+                ' The new numbers are written into a copy of the year's orders; promet itself changes
+                ' only in the transaction below. SELECT INTO fails when the target table exists, so any
+                ' earlier copy is dropped first.
+                BrisiPrometTMP()
+                Using _HdbP As New HDABase("P", 120)
+                    _HdbP._sSQL = "SELECT * INTO promet_tmp FROM promet WHERE " & ja
+                    _HdbP._ExecuteStoredProcedure()
+                End Using
+
                 Using _HdbP1 As New HDABase("P", 120)
                     ' Every tempst is cleared first, so the later copy back touches only rows
                     ' marked in this run.
@@ -380,10 +398,10 @@ zacetna:        ob1 = 1
                     Dim stSql As String = Replace(st, "'", "''")
                     Dim stevSql As String = Replace(dt.Rows(j).Item("Stevilka").ToString, "'", "''")
                     Using _HdbP As New HDABase("P", 120)
-                        ' The new number only goes into cargo and tempst here. The old stevilka
-                        ' stays the key until every row has been mapped, so old and new numbers
-                        ' never collide midway.
-                        _HdbP._sSQL = "UPDATE promet SET cargo='" & stSql & "' WHERE stevilka='" & stevSql & "'"
+                        ' The new number only goes into the copy's cargo and tempst here. The old
+                        ' stevilka stays the key until every row has been mapped, so old and new
+                        ' numbers never collide midway.
+                        _HdbP._sSQL = "UPDATE promet_tmp SET cargo='" & stSql & "' WHERE stevilka='" & stevSql & "'"
                         _HdbP._ExecuteStoredProcedure()
                         _HdbP._sSQL = "update promet_Stroski set tempst='" & stSql & "' WHERE stevilka='" & stevSql & "'"
                         _HdbP._ExecuteStoredProcedure()
@@ -397,30 +415,23 @@ zacetna:        ob1 = 1
             End If
 
             If i = 1 Then
-                ' SELECT INTO fails when the target table exists, so any earlier copy is dropped
-                ' first.
-                BrisiPrometTMP()
+                ' One transaction swaps the year's rows for the renumbered copy, so a failure
+                ' leaves promet and the related rows as they were. In the copy's own UPDATE every
+                ' SET reads the old values, so cargo gets back the original row's cargo.
+                ' INSERT with SELECT * depends on the copy having the column order of promet,
+                ' which SELECT INTO keeps. Related rows take their new numbers in the same batch.
+                Dim aSql() As String = { _
+                    "update promet_tmp set stevilka=cargo, zapobre=SUBSTRING(cargo,8,6), cargo=(SELECT p.cargo FROM promet p WHERE p.stevilka=promet_tmp.stevilka) WHERE " & ja, _
+                    "DELETE FROM promet WHERE " & ja, _
+                    "INSERT INTO promet SELECT * FROM promet_tmp", _
+                    "update promet_stroski set stevilka=tempst WHERE not isnull(tempst,'')=''", _
+                    "update prehodi set stevilka=tempst WHERE not isnull(tempst,'')=''", _
+                    "update DELOVNI set stevilka=tempst WHERE not isnull(tempst,'')=''"}
                 Using _HdbP As New HDABase("P", 120)
-                    ' The new key is written in a copy, and the year's rows are then swapped back.
-                    ' INSERT with SELECT * depends on the copy having the column order of promet,
-                    ' which SELECT INTO keeps.
-                    _HdbP._sSQL = "SELECT * INTO promet_tmp FROM promet WHERE " & ja
-                    _HdbP._ExecuteStoredProcedure()
-                    _HdbP._sSQL = "update promet_tmp set stevilka=cargo, zapobre=SUBSTRING(cargo,8,6) WHERE " & ja
-                    _HdbP._ExecuteStoredProcedure()
-
-                    _HdbP._sSQL = "DELETE FROM promet WHERE " & ja
-                    _HdbP._ExecuteStoredProcedure()
-                    _HdbP._sSQL = "INSERT INTO promet SELECT * FROM promet_tmp"
-                    _HdbP._ExecuteStoredProcedure()
-
-                    ' Related rows take their new numbers only after promet holds them.
-                    _HdbP._sSQL = "update promet_stroski set stevilka=tempst WHERE not isnull(tempst,'')=''"
-                    _HdbP._ExecuteStoredProcedure()
-                    _HdbP._sSQL = "update prehodi set stevilka=tempst WHERE not isnull(tempst,'')=''"
-                    _HdbP._ExecuteStoredProcedure()
-                    _HdbP._sSQL = "update DELOVNI set stevilka=tempst WHERE not isnull(tempst,'')=''"
-                    _HdbP._ExecuteStoredProcedure()
+                    If Not _HdbP._ExecuteSqlTransaction(aSql) Then
+                        _MojMsg("Preštevilčenje ni uspelo, nalogi so ostali nespremenjeni!", "", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", "")
+                        Exit Sub
+                    End If
                 End Using
                 _MojMsg("Preštevilčenje je končano!", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
             End If

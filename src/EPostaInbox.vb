@@ -8,8 +8,13 @@ Public Class EPostaInbox
     Public _sLeto As String = ""
     Public _sEnota As String = ""
     Private Sub EPostaInbox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-
-
+        ' One row per mail of the documents' mail folder: the hidden Body column holds the text
+        ' _Prikazi_Body shows, ID the EntryID by which Delete finds the mail.
+        Dim _objMapa As Outlook.MAPIFolder = ePosta._MapaDokumentov()
+        If _objMapa Is Nothing Then Return
+        For Each _objPosta As Outlook.MailItem In _objMapa.Items
+            _objInBoxDGV.Rows.Add(Nothing, _objPosta.SenderName, _objPosta.Subject, _objPosta.ReceivedTime, _objPosta.To, _objPosta.Body, Nothing, _objPosta.EntryID)
+        Next
     End Sub
 
     Private Sub _objInBoxDGV_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles _objInBoxDGV.CellClick
@@ -117,7 +122,7 @@ Public Class EPostaInbox
 
                     If _sLastSql.Contains("WHERE") Then _sLastSql = SplosneFinP._Left(_sLastSql, InStrRev(_sLastSql, "WHERE") - 1)
                     If _sLastSql.Contains("ORDER") Then _sLastSql = SplosneFinP._Left(_sLastSql, InStr(_sLastSql, "ORDER", CompareMethod.Text) - 1)
-                    _sCriteria = " WHERE a.leto=" + _sLeto + " and obrenota='" + _sEnota + "'"
+                    _sCriteria = " WHERE " + IIf(_sLeto = "", "1=1", "a.leto=" + _sLeto) + " and obrenota='" + _sEnota + "'"
 
                     If _sCriteria = "" Then
                         _sCriteria = " WHERE 1=1 "
@@ -146,13 +151,13 @@ Public Class EPostaInbox
                         Case "String", "Memo"
                             _oValue = Replace(_sDuplicateRecords, "'", "''")
                             If _objDokumentDGV.SortOrder = SortOrder.Ascending Then
-                                If _sSort.ToUpper = _sImeSifre Or _sImeSifre = "" Then
+                                If _sSort.ToUpper = _sImeSifre.ToUpper Or _sImeSifre = "" Then
                                     _sCriteria &= " AND " + _sSort + " >= '" & _oValue & "' ORDER BY " & _sSort & " ASC"
                                 Else
                                     _sCriteria &= " AND " + _sSort + " >= '" & _oValue & "' ORDER BY " & _sSort & " ASC, " & _sImeSifre & " ASC"
                                 End If
                             Else
-                                If _sSort.ToUpper = _sImeSifre Or _sImeSifre = "" Then
+                                If _sSort.ToUpper = _sImeSifre.ToUpper Or _sImeSifre = "" Then
                                     _sCriteria &= IIf(_oValue <> "", " AND " + _sSort + " <= '" & _oValue & "'", "") & " ORDER BY " & _sSort & " DESC"
                                 Else
                                     _sCriteria &= IIf(_oValue <> "", " AND " + _sSort + " <= '" & _oValue & "'", "") & "  ORDER BY " & _sSort & " DESC, " & _sImeSifre & " DESC"
@@ -206,7 +211,7 @@ Public Class EPostaInbox
                     _spBaza._InitializeCommand()
                     _spBaza._AddParameter("sSQL", "VARCHAR", 4000, _sLastSql)
                     _spBaza._FillDataTableParm(_objDokumentDT)
-                    _objDokumentBS.Position = 0
+                    If _objDokumentBS.Count > 0 Then _objDokumentBS.Position = 0
                     _objDokumentBS.RaiseListChangedEvents = True
                     _objDokumentBS.ResetBindings(False)
                     _objDokumentDGV.ResumeLayout()

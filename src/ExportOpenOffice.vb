@@ -30,7 +30,7 @@ Module ExportOpenOffice
                 End If
 
                 h = _VrniSlikoFromLogotipi(_aLogoTipi(i)._sPotDoLogotipa, False)
-                h.Save(CurDir.ToString & "\" & _aLogoTipi(i)._sPotDoLogotipa)
+                h.Save(Path.Combine(CurDir, _aLogoTipi(i)._sPotDoLogotipa))
                 ' The bitmap is released once saved; from here on the document reads the logo only
                 ' from the file in the working folder.
                 h.Dispose()
@@ -156,7 +156,7 @@ Module ExportOpenOffice
         args(1) = _MakePropertyValue("Password", "secret")
         args(2) = _MakePropertyValue("Hidden", False)
 
-        _OdpriWriterDoc = StarDesktop.LoadComponentFromUrl(_ConvertToUrl(_sFullPathImeDatoteke), "_blank", 0, args)
+        _OdpriWriterDoc = StarDesktop.LoadComponentFromUrl(ConvertToURL(_sFullPathImeDatoteke), "_blank", 0, args)
     End Function
 
     Public Function TextCursor()

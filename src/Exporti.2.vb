@@ -212,7 +212,7 @@ Partial Module Exporti
                                         End If
                                     Else
                                         If (_bNumNew = True) Then
-                                            _sVstavek.Append("<TD  align='right'>" & _sLine.ToString & "'</TD>")
+                                            _sVstavek.Append("<TD  align='right'>" & _sLine.ToString & "</TD>")
                                         Else
                                             _sVstavek.Append("<TD align='char' NOWRAP>" & IIf(IsNumeric(_sLine.ToString) And Left(_sLine.ToString, 1) = "0" And InStr(_sLine.ToString(), ".") = 0 And InStr(_sLine.ToString(), ",") = 0, "'", "") & _sLine.ToString & "</TD>")
                                         End If
@@ -314,7 +314,7 @@ Partial Module Exporti
                 _sw.Close()
 
                 If _OpenOffice = True Then
-                    _OdpriOpenOffice(_sOutputFileName & ".xls")
+                    _OdpriOpenOffice(_sOutputFileName & IIf(_bxlsx, ".xlsx", ".xls"))
                 Else
                     'zapremo excel
                     Dim _ProcExcel() As Process

@@ -71,9 +71,8 @@ Partial Module Exporti
                 myFileInfo.Delete()
             End If
 
-            ' The header declares code page 1250, so text written in the system ANSI encoding only
-            ' matches it when that is also 1250.
-            Dim sw As StreamWriter = New StreamWriter(_sIme_RTF, True, System.Text.Encoding.Default)
+            ' The text is written in code page 1250, the one the header declares.
+            Dim sw As StreamWriter = New StreamWriter(_sIme_RTF, True, System.Text.Encoding.GetEncoding(1250))
 
 
             ' Create a file
@@ -153,7 +152,7 @@ Partial Module Exporti
                         ._sPotDoLogotipa = _bInfo(1)
                         ' Dividing by 20 turns twips into points, the unit Word uses for shape
                         ' positions.
-                        ._xCurrent = _RowDT("CXC1") / 20
+                        ._xCurrent = (_RowDT("CXC1") * 56.7) / 20
                         ._yCurrent = _StartY / 20
                         ._nWidth = (_RowDT("CurrentX2") * 56.7) / 20
                         ._nHeight = (_RowDT("MaxHeight") * 56.7) / 20
@@ -221,7 +220,7 @@ Partial Module Exporti
                         ElseIf _RowDT("PorC" & i).ToString = "L" Then
                             ' A left-aligned column ends where the next column starts, or at the
                             ' full width 11000 when it is the last.
-                            If (_RowDT("CXC" & i + 1).ToString <> "" And _RowDT("CXC" & i + 1).ToString <> "0") Then
+                            If i < _RowDT("MaxCol") AndAlso (_RowDT("CXC" & i + 1).ToString <> "" And _RowDT("CXC" & i + 1).ToString <> "0") Then
                                 If _RowDT("PorC" & i + 1).ToString = "L" Then
                                     _nOdmik = _RowDT("CXC" & i + 1) * _PxScale
                                 ElseIf _RowDT("PorC" & i + 1).ToString = "D" Then
@@ -237,8 +236,8 @@ Partial Module Exporti
                                     nX4 = (_RowDT("CXC" & i + 1) * _PxScale)
 
                                     ' The gap is split in the ratio of the two field-7 values:
-                                    ' nX1=1, nX2=3, nX3=1000, nX4=2000 gives 1250.
-                                    _nOdmik = nX3 + ((nX1 / (nX1 + nX2)) * (nX4 - nX3))
+                                    ' nX1=1, nX2=3, nX3=1000, nX4=2000 gives 1250; with no widths in half.
+                                    _nOdmik = nX3 + (IIf(nX1 + nX2 = 0, 0.5, nX1 / (nX1 + nX2)) * (nX4 - nX3))
                                 End If
                             Else
                                 _nOdmik = 11000

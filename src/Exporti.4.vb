@@ -234,7 +234,8 @@ Partial Module Exporti
 
             End If
 
-            _objRobiRTF = New StreamWriter(_sIme_RTF, True, System.Text.Encoding.Default)
+            ' Code page 1250, the one the header declares.
+            _objRobiRTF = New StreamWriter(_sIme_RTF, True, System.Text.Encoding.GetEncoding(1250))
 
             'izpis header RTF ########################################################################
 
@@ -335,7 +336,7 @@ Partial Module Exporti
                         ' Logo positions and sizes are stored in points (twips / 20), which is
                         ' what Word's AddPicture expects. They are placed later, by page number,
                         ' once the RTF is open in Word.
-                        ._xCurrent = _rVr("CXC1") / 20
+                        ._xCurrent = (_rVr("CXC1") * 56.7) / 20
                         ._yCurrent = _nY / 20
                         ._nWidth = (_rVr("CurrentX2") * 56.7) / 20
                         ._nHeight = (_rVr("MaxHeight") * 56.7) / 20
@@ -406,10 +407,10 @@ Partial Module Exporti
                         Dim _nBackColor As System.Drawing.Color = System.Drawing.Color.White
 
                         ' The font entry is "name;size;bold;italic;underline", optionally followed
-                        ' by back and fore colours as ARGB integers. Missing colours fall back to
-                        ' black text on white.
-                        If UBound(_sLine) > 4 Then _nBackColor = System.Drawing.Color.FromArgb(CInt(_sLine(5)))
-                        If UBound(_sLine) > 5 Then _nForeColor = System.Drawing.Color.FromArgb(CInt(_sLine(6)))
+                        ' by back and fore colours as Win32 colour integers. Missing colours fall
+                        ' back to black text on white.
+                        If UBound(_sLine) > 4 Then _nBackColor = System.Drawing.ColorTranslator.FromWin32(CInt(_sLine(5)))
+                        If UBound(_sLine) > 5 Then _nForeColor = System.Drawing.ColorTranslator.FromWin32(CInt(_sLine(6)))
 
                         ' Every column of a row is written at the same y. The Courier New 8 nudge
                         ' applies only to that call and is undone afterwards.
@@ -422,13 +423,16 @@ Partial Module Exporti
                             End If
                         End If
 
-                        _TekstRtf(_objRobiRTF, _
+                        ' The cell is a paragraph of its own, framed at its place on the page.
+                        _objRobiRTF.WriteLine("\pard\pvpg\phpg\posx" & CStr(mDic._myRound(_nCXC2, 0)) & "\posy" & CStr(mDic._myRound(_nY, 0)) & "\absw" & CStr(mDic._myRound(_iRazlika, 0)))
+                        _TekstRtf_Table(_objRobiRTF, _
                                         _sTekst, _
                                         _nCXC2, _nY, _
                                         _objFont, _
                                         CDbl(mDic.JeNul(_rVr("MaxHeight") * 56.7, 0)), _
                                         _iRazlika, _nBackColor, _nForeColor, _
                                         _rVr("PorC" & CStr(_iCol)).ToString, "")
+                        _objRobiRTF.WriteLine("\par")
 
 
                         _nY = _nTopMargin

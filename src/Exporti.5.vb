@@ -80,7 +80,7 @@ Partial Module Exporti
                     _bNeRis = False
                     _nSpace = 0
 
-                    If _sKolona <> "/LINE/" Then
+                    If _sKolona <> "/LINE/" And _sKolona <> "/DLINE/" Then
                         If UBound(arrFont) > 1 Then
                             _fstyle = Nothing
                             _fstyle = CType(CInt(System.Drawing.FontStyle.Regular), FontStyle)

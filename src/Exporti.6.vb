@@ -392,7 +392,7 @@ Partial Module Exporti
 
                 Dim e As New Diagnostics.Process
                 If CBool(_VARGLOB("OFFICE2007", "L", Nothing, False, Nothing)) Then
-                    e.StartInfo.FileName = _sOutputFileName & ".xlsx"
+                    e.StartInfo.FileName = _sOutputFileName
                 Else
                     e.StartInfo.FileName = _sOutputFileName
                 End If

@@ -59,6 +59,11 @@ Partial Module Exporti
                 End If
             End Using
 
+            ' A name given with its extension is taken apart here, so that the open checks, the
+            ' deletes, the writer and the open at the end all use the one file.
+            If SplosneFinP._Right(_sOutputFileName, 4).ToUpper = ".XLS" Then _sOutputFileName = Microsoft.VisualBasic.Left(_sOutputFileName, Len(_sOutputFileName) - 4) : _bVratiVred = False
+            If SplosneFinP._Right(_sOutputFileName, 5).ToUpper = ".XLSX" Then _sOutputFileName = Microsoft.VisualBasic.Left(_sOutputFileName, Len(_sOutputFileName) - 5) : _bVratiVred = True
+
 Start:
             ' Retry checks the file again. Abort or Ignore leave without exporting, and Finally
             ' still closes the wait form.
@@ -79,7 +84,7 @@ Start:
 Start1:
 
 
-            If _IsFileOpen(_sOutputFileName & "xlsx") = True Then
+            If _IsFileOpen(_sOutputFileName & ".xlsx") = True Then
                 _digRez = mDic._MojMsg(Prevodi._Prevedi("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!"), "Opozorilo", _
                                                 MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Question, _
                                                 MessageBoxDefaultButton.Button2, "", "")
@@ -91,7 +96,7 @@ Start1:
                 End If
             End If
 
-            Dim _fileK2 As New FileInfo(_sOutputFileName & "x")
+            Dim _fileK2 As New FileInfo(_sOutputFileName & ".xlsx")
             If _fileK2.Exists Then _fileK2.Delete()
 
 
@@ -246,7 +251,7 @@ Sprehod:
                                         _bIsDateV = True
                                     End If
 
-                                    _s_TableN = "<TD>"
+                                    _s_TableN = "<TD"
                                     Dim _sbgColo As String = ""
                                     Dim _scTMPstart As String = ""
                                     Dim _scTMPend As String = ""
@@ -257,8 +262,8 @@ Sprehod:
 
                                     End If
                                     If _cFontColor <> System.Drawing.Color.Black Then
-                                        _scTMPstart = "<font color='" & ColorTranslator.ToHtml(_cFontColor) & "' "
-                                        _scTMPend = "</font>"
+                                        _scTMPstart = "style='color:" & ColorTranslator.ToHtml(_cFontColor) & "'"
+                                        _scTMPend = ""
                                     End If
                                     _sbgc_cTMPAgri = _sbgColo & " " & _scTMPstart
                                     If Not _sFontN Is Nothing Then
@@ -283,7 +288,7 @@ Sprehod:
                                         End If
                                     Else
                                         If _bNumB Then
-                                            _s_TableN += _sbgc_cTMPAgri & " align='right'>" & _s_TableO.ToString & "'" & _scTMPend
+                                            _s_TableN += _sbgc_cTMPAgri & " align='right'>" & _s_TableO.ToString & _scTMPend
 
                                         Else
                                             _s_TableN += _sbgc_cTMPAgri & " align='char' NOWRAP>" & IIf(IsNumeric(_s_TableO.ToString) And Microsoft.VisualBasic.Left(_s_TableO.ToString, 1) = "0" And InStr(_s_TableO.ToString, ".") = 0 And InStr(_s_TableO.ToString, ",") = 0, "'", "") & _s_TableO.ToString & "" & _scTMPend
@@ -402,9 +407,9 @@ Sprehod:
                 End If
             End Using
 
-            ' A name that already ends in .xls or .xlsx is written as given. Otherwise the
-            ' extension comes from the OFFICE2007 setting. The writer appends (second argument
-            ' True) in UTF-16 with a byte order mark.
+            ' The name has no extension here (one given was taken apart above), so the extension
+            ' comes from the OFFICE2007 setting or from the one given. The writer appends (second
+            ' argument True) in UTF-16 with a byte order mark.
             If SplosneFinP._Right(_sOutputFileName, 4).ToUpper = ".XLS" Or _
               SplosneFinP._Right(_sOutputFileName, 5).ToUpper = ".XLSX" Then
                 If _bVratiVred = True Then
@@ -430,12 +435,11 @@ Sprehod:
 
             _oFilePodatki.Close()
 
-            ' OpenOffice always gets a path ending in .XLS unless the name already ends in .xls,
-            ' whatever the OFFICE2007 setting.
+            ' OpenOffice gets the file that was written, .xls or .xlsx.
             If _bOpenO Then
                 If SplosneFinP._Right(_sOutputFileName, 4).ToUpper = ".XLS" Then
                 Else
-                    _sOutputFileName &= ".XLS"
+                    _sOutputFileName &= IIf(_bVratiVred, ".xlsx", ".xls")
                 End If
 
                 _OdpriOpenOffice(_sOutputFileName)

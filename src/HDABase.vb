@@ -207,7 +207,7 @@ Partial Public Class HDABase : Implements IDisposable
                 End If
             Next
         Else
-            myTrans = AppVars._objConnBazaSQL.BeginTransaction(IsolationLevel.ReadCommitted)
+            myTrans = _cobjComm.Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
             ' Assign transaction object for a pending local transaction
             _cobjComm.Transaction = myTrans

@@ -17,7 +17,7 @@ Module INSERTTabele
         Public Sub New(ByVal _Sifra As String, ByVal _Vrednost As String, Optional ByVal _bOvejci As TipOvejci = TipOvejci.Brez)
             _sSifra = _Sifra
             If _bOvejci = TipOvejci.Niz Then
-                _sVrednost = "'" & _VrniSQLNiz(_Vrednost) & "'"
+                _sVrednost = "'" & _SqlNiz(_Vrednost) & "'"
             ElseIf _bOvejci = TipOvejci.Stevilo Then
                 _sVrednost = Replace(_Vrednost, ",", ".")
             ElseIf _bOvejci = TipOvejci.Datum Then
@@ -148,6 +148,20 @@ Module INSERTTabele
             End Using
         End If
 
+    End Function
+
+    ''' <summary>
+    ''' The SQL value written for a column the caller did not give, by its .NET type name.
+    ''' </summary>
+    Public Function _INSERTVrniDefaultVrednost(ByVal _sImeTipa As String) As String
+        Select Case _sImeTipa
+            Case "String"
+                Return "''"
+            Case "Boolean", "Byte", "Int16", "Int32", "Int64", "Single", "Double", "Decimal"
+                Return "0"
+            Case Else
+                Return "NULL"
+        End Select
     End Function
 
 End Module

@@ -53,6 +53,7 @@ Public Class MojInputBox
             Case "OBRENOTA", "GRUPEB", "SKLAD", "STROSKI"
                 Dim objSifrant As New SifrantF3All
                 objSifrant._sSifrant = _sSifrant
+                objSifrant._sSifrantDIC = _sSifrant                 ' slovar šifranta je istoimenska tabela v "D"
                 objSifrant._sVrniPolje = _sVrniPolje
                 objSifrant._sVrniOpis = _sVrniPolje
                 objSifrant._sOrderBy = _sVrniPolje

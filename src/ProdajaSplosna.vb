@@ -165,7 +165,7 @@ Public Class ProdajaSplosna
                 Me.Height = IIf(_obCommand._objDataReader("Height") > _MDIParent.Height, _MDIParent.Height - 50, _obCommand._objDataReader("Height"))
                 If Me.Top = 0 Then
                     Me.Top = (_MDIParent.Height - Me.Height) / 2
-                ElseIf Me.Top + Me.Height + _MDIParent.Height Then
+                ElseIf Me.Top + Me.Height > _MDIParent.Height Then
                     Me.Top = IIf(Me.Top - Me.Height < 0, (Me.Height - Me.Height) / 2, Me.Top - Me.Height)
                 Else
                     Me.Top = Me.Top + StatusStrip1.Height
@@ -191,7 +191,7 @@ Public Class ProdajaSplosna
 
         Call _Nalozi_Check("P_CheckBox1", _sTabelaDic, Me, "P_CheckBoxGroupBox1", _objPanelZgornji)
         Call _Nalozi_Check("P_CheckBox2", _sTabelaDic, Me, "P_CheckBoxGroupBox2", _objPanelZgornji)
-        Call _Nalozi_Check("P_CheckBox2", _sTabelaDic, Me, "P_CheckBoxGroupBox3", _objPanelZgornji)
+        Call _Nalozi_Check("P_CheckBox3", _sTabelaDic, Me, "P_CheckBoxGroupBox3", _objPanelZgornji)
         'Nalozi gumbe
         Call _Nalozi_Command("P_Button", _sTabelaDic, Me, Nothing, _objPanelSpodnji)
 

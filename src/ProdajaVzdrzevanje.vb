@@ -121,7 +121,7 @@ Public Class ProdajaVzdrzevanje
                                 _VAR("cenik1", Me, jeNul(_objHDABaseBlago._objDataReader("CENIK1"), 0))
                                 ' Price with tax = CENIK1 × (1 + rate/100). For example, 100 at 22
                                 ' gives 122.
-                                _VAR("CENAZDDV", Me, jeNul(_objHDABaseBlago._objDataReader("CENIK1") * (1 + _objHDABaseBlago._objDataReader("ZPROCDAVKA") / 100), 0))
+                                _VAR("CENAZDDV", Me, jeNul(_objHDABaseBlago._objDataReader("CENIK1"), 0) * (1 + jeNul(_objHDABaseBlago._objDataReader("ZPROCDAVKA"), 0) / 100))
 
                             End If
 
@@ -157,7 +157,7 @@ Public Class ProdajaVzdrzevanje
                                 _objHDABaseBlago._objDataReader.Read()
                                 ' Same tax formula as for the item code, applied to the typed
                                 ' CENA.
-                                _VAR("CENAZDDV", Me, jeNul(_objHiText._Vsebina * (1 + _objHDABaseBlago._objDataReader("ZPROCDAVKA") / 100), 0))
+                                _VAR("CENAZDDV", Me, _objHiText._Vsebina * (1 + jeNul(_objHDABaseBlago._objDataReader("ZPROCDAVKA"), 0) / 100))
                             End If
 
                         End Using
@@ -187,7 +187,7 @@ Public Class ProdajaVzdrzevanje
                                     _objHDABaseBlago._objDataReader.Read()
                                     ' Reverse of the tax formula. For example, 122 / 1.22 gives
                                     ' 100.
-                                    _VAR("CENA", Me, jeNul(_objHiText._Vsebina / (1 + _objHDABaseBlago._objDataReader("ZPROCDAVKA") / 100), 0))
+                                    _VAR("CENA", Me, _objHiText._Vsebina / (1 + jeNul(_objHDABaseBlago._objDataReader("ZPROCDAVKA"), 0) / 100))
                                 End If
                                 ' Margin is recomputed from the CENA just derived. If the item
                                 ' query found no row, the earlier CENA is used.

@@ -489,7 +489,7 @@ Partial Public Class SplosnaRTF
             ' BOSTANEK is the opening balance plus all amounts minus all transfers. Example:
             ' ZSTANJE 100, GZNESEK 50, KZNESEK 20, transfers 30 + 20 gives 100 + 70 - 50 = 120.
             _VAR("BOSTANEK", Me, CDbl(_VAR("ZSTANJE", Me)) + _VAR("GZNESEK", Me) + _VAR("KZNESEK", Me) + _VAR("CZNESEK", Me) + _VAR("tZNESEK", Me) + _VAR("GZNESEK_P", Me) + _VAR("KZNESEK_P", Me) - _VAR("SUMNAKAZIL", Me))
-            If hi._sDataField.ToUpper = "GZNESEK" Or hi._sDataField.ToUpper = "KZNESEK" Or hi._sDataField.ToUpper = "CZNESEK" Or hi._sDataField.ToUpper = "tZNESEK" Or hi._sDataField.ToUpper = "GZNESEK_P" Or hi._sDataField.ToUpper = "KZNESEK_P" Then
+            If hi._sDataField.ToUpper = "GZNESEK" Or hi._sDataField.ToUpper = "KZNESEK" Or hi._sDataField.ToUpper = "CZNESEK" Or hi._sDataField.ToUpper = "TZNESEK" Or hi._sDataField.ToUpper = "GZNESEK_P" Or hi._sDataField.ToUpper = "KZNESEK_P" Then
                 ' BSTANJE is the balance before transfers. It is refreshed only when an amount
                 ' field was the one edited.
                 _VAR("BSTANJE", Me, CDbl(_VAR("ZSTANJE", Me)) + _VAR("GZNESEK", Me) + _VAR("KZNESEK", Me) + _VAR("CZNESEK", Me) + _VAR("TZNESEK", Me) + _VAR("GZNESEK_P", Me) + _VAR("KZNESEK_P", Me))
@@ -541,7 +541,7 @@ Partial Public Class SplosnaRTF
                 _VrniHitext("STRANKA", Me)._ulblOpisSifre.Text = ""
                 _VAR("DATUMdok", Me, "")
                 _VAR("VALUTA", Me, "")
-                _VAR("SUMZNESEK", Me, "")
+                _VAR("SUMZNESEK", Me, 0)
             End If
             _dtNP.Dispose()
             _dtNP = Nothing
@@ -626,7 +626,7 @@ Partial Public Class SplosnaRTF
                 _VrniHitext("STRANKA", Me)._ulblOpisSifre.Text = ""
                 _VAR("DATUMdok", Me, "")
                 _VAR("VALUTA", Me, "")
-                _VAR("SUMZNESEK", Me, "")
+                _VAR("SUMZNESEK", Me, 0)
             End If
             _dtNP.Dispose()
             _dtNP = Nothing
@@ -946,6 +946,8 @@ Partial Public Class SplosnaRTF
                     _db._FillDataTable(_dt)
                 End Using
                 If _dt.Rows.Count > 0 Then
+                    ' An article without a list price gets the 0s an unknown article gets.
+                    If IsDBNull(_dt.Rows(0)("CENIK1")) Then _dt.Rows(0)("CENIK1") = 0
                     _VAR("koda", Me, _dt.Rows(0)("koda"))
                     _VAR("dobavitelj", Me, _dt.Rows(0)("dobavitelj"))
                     _VAR("sifrablaga", Me, _dt.Rows(0)("sifrablaga"))

@@ -75,7 +75,7 @@ Partial Public Class SplosnaRTF
 
         _Nalozi_Check("P_CheckBox1", _sTabelaDic, Me, "P_CheckBoxGroupBox1", _objPanelZgornji)
         _Nalozi_Check("P_CheckBox2", _sTabelaDic, Me, "P_CheckBoxGroupBox2", _objPanelZgornji)
-        _Nalozi_Check("P_CheckBox2", _sTabelaDic, Me, "P_CheckBoxGroupBox3", _objPanelZgornji)
+        _Nalozi_Check("P_CheckBox3", _sTabelaDic, Me, "P_CheckBoxGroupBox3", _objPanelZgornji)
         _Nalozi_Command("P_Button", _sTabelaDic, Me, Nothing, _objPanelSpodnji)
 
         SuspendLayout()
@@ -472,10 +472,9 @@ Partial Public Class SplosnaRTF
 
         ' The dialog starts with the current selection colour. If it is cancelled, that same
         ' colour is applied again and the text does not change.
-        ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionColor
-        ColorDialog1.ShowDialog()
-
         If arrControls.Length > 0 Then
+            ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionColor
+            ColorDialog1.ShowDialog()
             If DirectCast(arrControls(0), RichTextBox).SelectedText.Length > 0 Then
                 DirectCast(arrControls(0), RichTextBox).SelectionColor = ColorDialog1.Color
             Else
@@ -490,10 +489,9 @@ Partial Public Class SplosnaRTF
 
         Dim arrControls() As Control = Me.Controls.Find("RichTextBox", True)
 
-        ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionBackColor
-        ColorDialog1.ShowDialog()
-
         If arrControls.Length > 0 Then
+            ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionBackColor
+            ColorDialog1.ShowDialog()
             If DirectCast(arrControls(0), RichTextBox).SelectedText.Length > 0 Then
                 DirectCast(arrControls(0), RichTextBox).SelectionBackColor = ColorDialog1.Color
             Else

@@ -6,7 +6,7 @@ Module SplosneFinP
 	''' </summary>
 	Public Function _MojDATE() As Date
         Dim _nZaključitevPoslovnegaDneva As Integer = 0
-        _nZaključitevPoslovnegaDneva = _VARGLOB("ZAKLJUCEKPOSLOVNEGADNE", "N", "7", False, Nothing)
+        _nZaključitevPoslovnegaDneva = _VARGLOB("ZAKLJUCEKPOSLOVNEGADNE", "N", "7", True, Nothing)
         If Now.Hour < _nZaključitevPoslovnegaDneva Then
             Return Now.AddDays(-1)
         End If

@@ -40,7 +40,7 @@ Public Class Zemljevid
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        _PrikaziVecStrank()
+        If _sUlica & _sPosta & _sKraj <> "" Then _PrikaziEnoStranko() Else _PrikaziVecStrank()
 
     End Sub
     ''' <summary>
@@ -99,7 +99,7 @@ Public Class Zemljevid
             'set window to normal size 
             Me.GMapControl1.Dock = DockStyle.Fill
             Me.Height = _MDIParent.Height
-            Me.Width = _MDIParent.Height
+            Me.Width = _MDIParent.Width
 
             ' config map
             With Me.GMapControl1
@@ -402,7 +402,7 @@ Public Class Zemljevid
     Dim myPosition As PointLatLng
     Private Sub GMapControl1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GMapControl1.MouseMove
         Try
-            Dim myPosition = GMapControl1.FromLocalToLatLng(e.X, e.Y)
+            myPosition = GMapControl1.FromLocalToLatLng(e.X, e.Y)
 
             Me.Label2.Text = myPosition.ToString
 

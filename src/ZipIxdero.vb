@@ -53,7 +53,7 @@ Module ZipIxdero
 
             objZipInputStream.close()
             objFileInputStream.close()
-
+            Return bIsSuccessful
 
         Catch ex As Exception
             ' Only the message is kept. The original exception type and stack trace are lost.
@@ -80,7 +80,7 @@ Module ZipIxdero
             Dim bIsSuccessful As Boolean = False
 
             Dim objFileOutputStream As New _
-              FileOutputStream(strZipFileName, True)
+              FileOutputStream(strZipFileName, False)
             Dim objZipOutputStream As New _
               ZipOutputStream(objFileOutputStream)
 
@@ -93,7 +93,7 @@ Module ZipIxdero
                 objFileInputStream = New FileInputStream(strFileName)
 
                 objZipEntry = New _
-                  ZipEntry(strFileName.Substring(strFileName.LastIndexOf("\") + 1))
+                  ZipEntry(strFileName.Substring(strFileName.LastIndexOfAny({"\"c, "/"c}) + 1))
 
                 objZipOutputStream.putNextEntry(objZipEntry)
 

@@ -224,7 +224,7 @@ Partial Module mDic
                             If _bNovoZap = True Then
                                 _objHD._sSQL = "update tecAj set srednji=" & _PretvoriV_SQLDbl(_VAR("srednji", _objSplosna, Nothing)) & ", enota=" & _PretvoriV_SQLDbl(_VAR("enota", _objSplosna, Nothing)) & " WHERE DATUM=" & _PretvoriV_SQLDatum(_VAR("DATUM", _objSplosna, Nothing)) & " and deviza='" & _VAR("DEVIZA", _objSplosna, Nothing) & "'"
                             Else
-                                _objHD._sSQL = "insert into tecaj (deviza, enota, datum, srednji) values('" & _VAR("DEVIZA", _objSplosna, Nothing) & "'," & _PretvoriV_SQLDbl(_VAR("enota", _objSplosna, Nothing)) & ",'" & _VAR("DATUM", _objSplosna, Nothing) & "'," & _PretvoriV_SQLDbl(_VAR("srednji", _objSplosna, Nothing)) & ") "
+                                _objHD._sSQL = "insert into tecaj (deviza, enota, datum, srednji) values('" & _VAR("DEVIZA", _objSplosna, Nothing) & "'," & _PretvoriV_SQLDbl(_VAR("enota", _objSplosna, Nothing)) & "," & _PretvoriV_SQLDatum(_VAR("DATUM", _objSplosna, Nothing)) & "," & _PretvoriV_SQLDbl(_VAR("srednji", _objSplosna, Nothing)) & ") "
                             End If
                         Else
                             If _bNovoZap = True Then

@@ -156,8 +156,9 @@ Partial Module mDic
                     dataVal = trNext(sField).ToString.ToUpper
                     searchVal = Isci.ToUpper
                 Case "Boolean"
-                    dataVal = JeNul(trNext(sField), False)
-                    searchVal = CType(Isci, Boolean)
+                    ' As numbers, False 0 and True 1, in the order the grid sorts them.
+                    dataVal = IIf(JeNul(trNext(sField), False), 1, 0)
+                    searchVal = IIf(CType(Isci, Boolean), 1, 0)
                 Case "DateTime"
                     dataVal = JeNul(trNext(sField), #1/3/1900#)
                     ' Text that is not a date is searched as the same fallback date used for null

@@ -1,0 +1,77 @@
+-- Catalog "P": printing and the travel order's settlement. The travel orders, their costs, the
+-- vehicles, the mileage rates (KILOMETRINE) and the countries with their per diems (DRZAVE) are in
+-- CYNOTIA.dokumenti.sql, the exchange rates (TECAJ) in CYNOTIA.dialogi.sql.
+-- The layouts of a document type (TABELE is its header table). Print and preview take the TIP DIREKT
+-- layouts in SVRSTA order (preview the first one); IZPISDIC is the table of the layout in "I"
+-- (CYNOTIAIZP.izpisi.sql), where its elements have OBLIKA = SIFRA.
+CREATE TABLE OBLIKEIZPISOV (
+    SIFRA VARCHAR(30) NOT NULL PRIMARY KEY,
+    NAZIV NVARCHAR(60),
+    TABELE VARCHAR(30) NOT NULL,
+    TIP VARCHAR(10) NOT NULL DEFAULT 'DIREKT',
+    SVRSTA INT NOT NULL DEFAULT 1,
+    IZPISDIC VARCHAR(30) NULL
+)
+GO
+INSERT INTO OBLIKEIZPISOV (SIFRA, NAZIV, TABELE, TIP, SVRSTA, IZPISDIC) VALUES ('PROMET1', 'Potni nalog', 'PROMET', 'DIREKT', 1, 'IZPISDOK')
+GO
+INSERT INTO OBLIKEIZPISOV (SIFRA, NAZIV, TABELE, TIP, SVRSTA, IZPISDIC) VALUES ('PROMET2', 'Potni nalog - povzetek', 'PROMET', 'DIREKT', 2, 'IZPISDOK')
+GO
+INSERT INTO OBLIKEIZPISOV (SIFRA, NAZIV, TABELE, TIP, SVRSTA, IZPISDIC) VALUES ('DOBAVNICA1', 'Dobavnica', 'DOBAVNICA', 'DIREKT', 1, 'IZPISDOK')
+GO
+-- Exchange rates for the travel orders of 2024 (the table TECAJ is in CYNOTIA.dialogi.sql): SREDNJI is
+-- the middle rate, units of DEVIZA for 1 EUR, valid from DATUM on.
+INSERT INTO TECAJ (DATUM, DEVIZA, ENOTA, SREDNJI) VALUES
+('2024-01-02', 'CHF', 1, 0.9305), ('2024-03-01', 'CHF', 1, 0.9525),
+('2024-01-02', 'USD', 1, 1.0956), ('2024-03-01', 'USD', 1, 1.0802), ('2024-03-01', 'GBP', 1, 0.8548)
+GO
+-- Advances paid to the traveller of a travel order (STEVILKA), entered with "Akont.".
+CREATE TABLE PLACILA (
+    ZAP INT NOT NULL PRIMARY KEY,
+    STEVILKA VARCHAR(13) NOT NULL,
+    POTNIK VARCHAR(7),
+    DATUM DATETIME,
+    ZNESEK DECIMAL(12,2),
+    VALUTA CHAR(3),
+    OPIS NVARCHAR(60)
+)
+GO
+INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (1, '2024X00000001', 'P01', '2024-03-04', 100, 'EUR', 'Akontacija za pot')
+GO
+-- The border crossings of a travel order: from DATUM on the traveller is in the country DRZAVA.
+-- TEMPST is the scratch column of the renumbering.
+CREATE TABLE PREHODI (
+    ZAP INT NOT NULL PRIMARY KEY,
+    STEVILKA VARCHAR(13) NOT NULL,
+    DATUM DATETIME NOT NULL,
+    DRZAVA VARCHAR(2) NOT NULL,
+    OPIS NVARCHAR(40),
+    TEMPST VARCHAR(13) NULL
+)
+GO
+INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA, OPIS) VALUES (1, '2024X00000001', '2024-03-05 08:10', 'AT', 'Karavanke')
+GO
+INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA, OPIS) VALUES (2, '2024X00000001', '2024-03-06 17:30', 'SI', 'Karavanke')
+GO
+-- The work orders done on a travel order.
+CREATE TABLE DELOVNI (
+    ZAP INT NOT NULL PRIMARY KEY,
+    STEVILKA VARCHAR(13) NOT NULL,
+    NALOG VARCHAR(20),
+    DATUM DATETIME,
+    OPIS NVARCHAR(80),
+    TEMPST VARCHAR(13) NULL
+)
+GO
+INSERT INTO DELOVNI (ZAP, STEVILKA, NALOG, DATUM, OPIS) VALUES (1, '2024X00000002', 'DN-2024-0415', '2024-04-11', 'Servis opreme pri kupcu')
+GO
+-- Files kept in the database: a document's attachment under its path POT (the document's
+-- Picture1Path), a goods picture under SIFRABLAGA.
+CREATE TABLE DATOTEKE_BINARY (
+    SIFRABLAGA VARCHAR(15) NULL,
+    POT VARCHAR(254) NULL,
+    [BINARY] VARBINARY(MAX) NULL
+)
+GO
+INSERT INTO DATOTEKE_BINARY (SIFRABLAGA, POT, [BINARY]) VALUES (NULL, 'D:\Priloge\2024X00000001_hotel.pdf', 0x255044462D312E340A312030206F626A3C3C2F547970652F436174616C6F673E3E656E646F626A0A747261696C65723C3C2F526F6F742031203020523E3E0A2525454F460A)
+GO

@@ -1,0 +1,2 @@
+-- Catalog "D" (AppVars._gsDic): the dictionary from which forms, fields, buttons, grids and SQL are
+-- built at run time, one table per form. Parts of it are in CYNOTIADIC.<part>.sql.

@@ -1,0 +1,1 @@
+-- Catalog "I" (AppVars._gsIzpisi): report layouts. Parts of it are in CYNOTIAIZP.<part>.sql.

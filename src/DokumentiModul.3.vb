@@ -1,0 +1,400 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Modul dokumentov: tiskanje in predogled po oblikah izpisov, menjalnica, prehodi in delovni nalogi
+''' potnega naloga, datoteka dokumenta iz baze.
+''' </summary>
+Partial Module DokumentiModul
+
+#Region "Izpisi"
+    ' Višina telesa strani v mm (A4 brez robov): vrstica, ki ne gre več nanjo, začne novo stran.
+    Private Const _nVisinaStrani As Double = 270
+    ' Vrstica izpisa brez višine v obliki dobi to višino (mm).
+    Private Const _nPrivzetaVisina As Double = 5
+
+    ''' <summary>
+    ''' Tiskanje ali predogled enega dokumenta: izbira tiskanja (DokumentIzbTisk), oblika izpisa iz
+    ''' OBLIKEIZPISOV in izpis.
+    ''' </summary>
+    Public Sub _IzbiraIzpisa(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, ByVal _sStevilka As String, _
+                             ByVal _sDokOznaka As String, ByVal _objFrmDok As Dokumenti)
+        _IzpisiDokumente(_sTabelaGlava, _sTabelaPostavke, New String() {_sStevilka}, _objFrmDok._sObrEnota)
+    End Sub
+
+    ''' <summary>
+    ''' Tiskanje ali predogled več dokumentov skupaj: uporabnik vpiše prvo in zadnjo številko, vsi
+    ''' dokumenti med njima gredo v en izpis, vsak od nove strani.
+    ''' </summary>
+    Public Sub _IzbiraIzpisaTiskajSkupaj(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, _
+                                         ByVal _sDokOznaka As String, ByVal _sObrEnota As String)
+        Dim _sOd As String = _MojInputBox("Od dokumenta številka:", "Tiskanje skupaj")
+        If _sOd = "" Then Exit Sub
+        Dim _sDo As String = _MojInputBox("Do dokumenta številka:", "Tiskanje skupaj", _sOd)
+        If _sDo = "" Then Exit Sub
+
+        Dim _aStevilke As New List(Of String)
+        Try
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._sSQL = "SELECT STEVILKA FROM " & Trim(_sTabelaGlava) & " WHERE STEVILKA BETWEEN @OD AND @DO ORDER BY STEVILKA"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@OD", "VARCHAR", 13, _sOd)
+                _objBaza._AddParameter("@DO", "VARCHAR", 13, _sDo)
+                _objBaza._FillDataReaderAdd()
+                Do While _objBaza._objDataReader.Read()
+                    _aStevilke.Add(_objBaza._objDataReader("STEVILKA").ToString)
+                Loop
+            End Using
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
+            Exit Sub
+        End Try
+
+        If _aStevilke.Count = 0 Then
+            _MojMsg("Med " & _sOd & " in " & _sDo & " ni dokumentov!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
+            Exit Sub
+        End If
+        _IzpisiDokumente(_sTabelaGlava, _sTabelaPostavke, _aStevilke.ToArray, _sObrEnota)
+    End Sub
+
+    ''' <summary>
+    ''' DokumentIzbTisk odloči: Tag 1 tiskanje, 2 predogled, 0 nič. Obliko da OBLIKEIZPISOV (TIP DIREKT) za
+    ''' tabelo glave; če jih je več, jo uporabnik izbere.
+    ''' </summary>
+    Private Sub _IzpisiDokumente(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, _
+                                 ByVal _aStevilke() As String, ByVal _sObrEnota As String)
+        Dim _objIzbira As New DokumentIzbTisk
+        Dim _objOblikeDT As New DataTable
+        Try
+            _objIzbira._sTabelaGlava = _sTabelaGlava
+            _objIzbira._sObrenota = _sObrEnota
+            _objIzbira.Tag = 0
+            _objIzbira.ShowDialog()
+            If CInt(_objIzbira.Tag) = 0 Then Exit Sub
+
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._sSQL = "SELECT * FROM OBLIKEIZPISOV WHERE TABELE=@TABELE AND TIP='DIREKT' ORDER BY SVRSTA"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@TABELE", "VARCHAR", 50, _sTabelaGlava)
+                _objBaza._InitializeDataAdapter()
+                _objBaza._objDataAdap.Fill(_objOblikeDT)
+            End Using
+            If _objOblikeDT.Rows.Count = 0 Then
+                _MojMsg("Za " & _sTabelaGlava & " ni oblike izpisa!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, _sTabelaGlava, "")
+                Exit Sub
+            End If
+
+            Dim _nOblika As Integer = 0
+            If _objOblikeDT.Rows.Count > 1 Then
+                Using _objIzberi As New Izbiranje
+                    _objIzberi.Text = "Oblika izpisa"
+                    For Each _objOblika As DataRow In _objOblikeDT.Rows
+                        _objIzberi.ListBox1.Items.Add(_objOblika("SIFRA").ToString & " - " & _objOblika("NAZIV").ToString)
+                    Next
+                    _objIzberi.ShowDialog()
+                    _nOblika = _objIzberi.ListBox1.SelectedIndex
+                End Using
+                If _nOblika < 0 Then Exit Sub
+            End If
+            ' IZPISDIC je tabela oblike v "I", kadar je prazen, je tabela kar SIFRA.
+            Dim _sPoljeIz As String = _objOblikeDT.Rows(_nOblika)("SIFRA").ToString
+            Dim _sOblika As String = _sPoljeIz
+            If _objOblikeDT.Rows(_nOblika)("IZPISDIC").ToString <> "" Then _sOblika = _objOblikeDT.Rows(_nOblika)("IZPISDIC").ToString
+
+            Dim _objIzpisDT As New DataTable
+            For i As Integer = 0 To _aStevilke.Length - 1
+                _IzpisiDOKUMENTOVRazno(_sTabelaGlava, _sTabelaPostavke, _sOblika, _sPoljeIz, _aStevilke(i), _objIzpisDT, i > 0)
+            Next
+
+            Dim _objPreview As New HiBrowsePreview
+            _objPreview._objMojDT = _objIzpisDT
+            _objPreview.Text = "Predogled " & _aStevilke(0) & IIf(_aStevilke.Length > 1, " - " & _aStevilke(_aStevilke.Length - 1), "")
+            If CInt(_objIzbira.Tag) = 2 Then
+                _objPreview.MdiParent = _MDIParent
+                If _MDIParent IsNot Nothing Then _objPreview.Width = _MDIParent.Width
+                _objPreview.Show()
+            Else
+                _objPreview._Tiskaj(_objIzbira._objPrintersCB.Text, CInt(_objIzbira.NumericUpDown1.Value))
+                _objPreview.Dispose()
+            End If
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
+        Finally
+            _objIzbira.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Doda v _objIzpisDT izpis dokumenta _sStevilka po obliki: vrstice oblike so v tabeli _sOblika
+    ''' baze "I" z OBLIKA = _sPoljeIz. Področja: GLAVA (na začetku), NASLOV (za glavo in na vrhu vsake
+    ''' nove strani), POSTAVKA (za vsako postavko), NOGA (na koncu). Elementi z istim VRSTA so ena vrstica
+    ''' izpisa. Z _bDodaj se izpis doda obstoječim vrsticam in začne na novi strani.
+    ''' </summary>
+    Public Sub _IzpisiDOKUMENTOVRazno(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, ByVal _sOblika As String, _
+                                      ByVal _sPoljeIz As String, ByVal _sStevilka As String, ByRef _objIzpisDT As DataTable, _
+                                      ByVal _bDodaj As Boolean)
+        Dim _objOblikaDT As New DataTable
+        Dim _objGlavaDT As New DataTable
+        Dim _objPostavkeDT As New DataTable
+        Try
+            Using _objBaza As New HDABase("I", 120)
+                _objBaza._sSQL = "SELECT * FROM " & Trim(_sOblika) & " WHERE OBLIKA=@OBLIKA ORDER BY VRSTA, ZAPST"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@OBLIKA", "VARCHAR", 30, _sPoljeIz)
+                _objBaza._InitializeDataAdapter()
+                _objBaza._objDataAdap.Fill(_objOblikaDT)
+            End Using
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._sSQL = "SELECT * FROM " & Trim(_sTabelaGlava) & " WHERE STEVILKA=@STEVILKA"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
+                _objBaza._InitializeDataAdapter()
+                _objBaza._objDataAdap.Fill(_objGlavaDT)
+            End Using
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._sSQL = "SELECT * FROM " & Trim(_sTabelaPostavke) & " WHERE STEVILKA=@STEVILKA ORDER BY ZAP_ST"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
+                _objBaza._InitializeDataAdapter()
+                _objBaza._objDataAdap.Fill(_objPostavkeDT)
+            End Using
+            If _objGlavaDT.Rows.Count = 0 Then Exit Sub
+
+            If Not _bDodaj Or _objIzpisDT Is Nothing Then _objIzpisDT = New DataTable
+            ' Toliko skupin Col/FontC/PorC/CXC, kolikor elementov ima najdaljša vrstica oblike.
+            Dim _nStolpcev As Integer = 1
+            For Each _objSkupina In _objOblikaDT.Rows.Cast(Of DataRow).GroupBy(Function(r) r("TIP").ToString.ToUpper & "/" & r("VRSTA").ToString)
+                _nStolpcev = Math.Max(_nStolpcev, _objSkupina.Count)
+            Next
+            _PripraviIzpisDT(_objIzpisDT, _nStolpcev)
+
+            Dim _nStran As Integer = 1
+            Dim _nY As Double = 0
+            If _objIzpisDT.Rows.Count > 0 Then _nStran = CInt(_objIzpisDT.Compute("MAX(Page)", "")) + 1
+
+            Dim _objGlavaDR As DataRow = _objGlavaDT.Rows(0)
+            _DodajPodrocje(_objIzpisDT, _objOblikaDT, "GLAVA", _objGlavaDR, _objGlavaDR, _objPostavkeDT, _nStran, _nY)
+            _DodajPodrocje(_objIzpisDT, _objOblikaDT, "NASLOV", _objGlavaDR, _objGlavaDR, _objPostavkeDT, _nStran, _nY)
+            For Each _objPostavkaDR As DataRow In _objPostavkeDT.Rows
+                _DodajPodrocje(_objIzpisDT, _objOblikaDT, "POSTAVKA", _objGlavaDR, _objPostavkaDR, _objPostavkeDT, _nStran, _nY)
+            Next
+            _DodajPodrocje(_objIzpisDT, _objOblikaDT, "NOGA", _objGlavaDR, _objGlavaDR, _objPostavkeDT, _nStran, _nY)
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Stolpci tabele izpisa: za vsako celico n skupaj Col n, FontC n, PorC n, CXC n (izvozi preskočijo
+    ''' prazno celico za štiri stolpce), nato MaxCol, Page, MaxHeight, MAXHEIGHTCRLF, CurrentX2, SLIKA.
+    ''' </summary>
+    Private Sub _PripraviIzpisDT(ByVal _objIzpisDT As DataTable, ByVal _nStolpcev As Integer)
+        For n As Integer = 1 To _nStolpcev
+            If Not _objIzpisDT.Columns.Contains("Col" & n) Then
+                _objIzpisDT.Columns.Add("Col" & n, GetType(String)).DefaultValue = ""
+                _objIzpisDT.Columns.Add("FontC" & n, GetType(String)).DefaultValue = ""
+                _objIzpisDT.Columns.Add("PorC" & n, GetType(String)).DefaultValue = ""
+                _objIzpisDT.Columns.Add("CXC" & n, GetType(Double)).DefaultValue = 0
+            End If
+        Next
+        If Not _objIzpisDT.Columns.Contains("MaxCol") Then
+            _objIzpisDT.Columns.Add("MaxCol", GetType(Integer)).DefaultValue = 0
+            _objIzpisDT.Columns.Add("Page", GetType(Integer)).DefaultValue = 1
+            _objIzpisDT.Columns.Add("MaxHeight", GetType(Double)).DefaultValue = 0
+            _objIzpisDT.Columns.Add("MAXHEIGHTCRLF", GetType(Double)).DefaultValue = 0
+            _objIzpisDT.Columns.Add("CurrentX2", GetType(Double)).DefaultValue = 0
+            _objIzpisDT.Columns.Add("SLIKA", GetType(Byte()))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Doda vrstice področja _sTip. Vrstica, ki ne gre več na stran, začne novo stran, ta pa dobi
+    ''' najprej vrstice področja NASLOV.
+    ''' </summary>
+    Private Sub _DodajPodrocje(ByVal _objIzpisDT As DataTable, ByVal _objOblikaDT As DataTable, ByVal _sTip As String, _
+                               ByVal _objGlavaDR As DataRow, ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable, _
+                               ByRef _nStran As Integer, ByRef _nY As Double)
+        Dim _aElementi() As DataRow = _objOblikaDT.Select("TIP='" & _sTip & "'", "VRSTA, ZAPST")
+        For Each _objVrsta In _aElementi.GroupBy(Function(r) CInt(JeNul(r("VRSTA"), 0)))
+            Dim _objVrsticaDR As DataRow = _SestaviVrstico(_objIzpisDT, _objVrsta.ToArray, _objPodatkiDR, _objPostavkeDT)
+            If _nY > 0 And _nY + _objVrsticaDR("MaxHeight") > _nVisinaStrani Then
+                _nStran += 1
+                _nY = 0
+                If _sTip <> "NASLOV" Then _DodajPodrocje(_objIzpisDT, _objOblikaDT, "NASLOV", _objGlavaDR, _objGlavaDR, _objPostavkeDT, _nStran, _nY)
+            End If
+            _objVrsticaDR("Page") = _nStran
+            _objIzpisDT.Rows.Add(_objVrsticaDR)
+            _nY += _objVrsticaDR("MaxHeight")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Ena vrstica izpisa iz elementov oblike. Element z OPIS /LINE/, /DLINE/ ali /SLIKA/;ime je sam
+    ''' vrstica (črta od X do X2, slika na X širine X2); drugi so celice: besedilo OPIS ali vrednost
+    ''' polja DATAFIELD (s funkcijo, npr. SUM(VREDNOST), čez postavke) v obliki NUMBERFORMAT.
+    ''' </summary>
+    Private Function _SestaviVrstico(ByVal _objIzpisDT As DataTable, ByVal _aElementi() As DataRow, _
+                                     ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable) As DataRow
+        Dim _objVrsticaDR As DataRow = _objIzpisDT.NewRow
+        Dim _nVisina As Double = 0
+        Dim _nVrstic As Integer = 1
+        For n As Integer = 1 To _aElementi.Length
+            Dim _objEl As DataRow = _aElementi(n - 1)
+            Dim _sOpis As String = _objEl("OPIS").ToString
+            _nVisina = Math.Max(_nVisina, CDbl(JeNul(_objEl("VISINA"), 0)))
+            If _sOpis = "/LINE/" Or _sOpis = "/DLINE/" Or Left(_sOpis, 7) = "/SLIKA/" Then
+                _objVrsticaDR("Col1") = _sOpis
+                _objVrsticaDR("CXC1") = JeNul(_objEl("X"), 0)
+                _objVrsticaDR("CurrentX2") = JeNul(_objEl("X2"), 0)
+                _objVrsticaDR("FontC1") = _FontCelice(_objEl)
+                _objVrsticaDR("PorC1") = "L"
+                _objVrsticaDR("MaxCol") = 1
+                Exit For
+            End If
+            Dim _sBesedilo As String = _VrednostElementa(_objEl, _objPodatkiDR, _objPostavkeDT)
+            _nVrstic = Math.Max(_nVrstic, Split(_sBesedilo, vbCrLf).Length)
+            _objVrsticaDR("Col" & n) = _sBesedilo
+            _objVrsticaDR("FontC" & n) = _FontCelice(_objEl)
+            _objVrsticaDR("PorC" & n) = IIf(_objEl("PORAVNAVA").ToString = "", "L", _objEl("PORAVNAVA").ToString.ToUpper)
+            _objVrsticaDR("CXC" & n) = JeNul(_objEl("X"), 0)
+            _objVrsticaDR("MaxCol") = n
+        Next
+        If _nVisina = 0 Then _nVisina = _nPrivzetaVisina
+        ' Celica v več vrsticah dvigne višino vrstice, MAXHEIGHTCRLF to pove izvozom.
+        _objVrsticaDR("MaxHeight") = _nVisina * _nVrstic
+        If _nVrstic > 1 Then _objVrsticaDR("MAXHEIGHTCRLF") = _nVisina * _nVrstic
+        Return _objVrsticaDR
+    End Function
+
+    ''' <summary>
+    ''' FontC celice: pisava;velikost;krepko;ležeče;podčrtano;ozadje;barva;širina(mm);okvir.
+    ''' </summary>
+    Private Function _FontCelice(ByVal _objEl As DataRow) As String
+        Dim _sPisava As String = _objEl("PISAVA").ToString
+        If _sPisava = "" Then _sPisava = "Arial"
+        Dim _nVelikost As Double = CDbl(JeNul(_objEl("VELIKOST"), 0))
+        If _nVelikost = 0 Then _nVelikost = 9
+        Return _sPisava & ";" & _nVelikost & ";" & CBool(JeNul(_objEl("KREPKO"), False)) & ";" & _
+               CBool(JeNul(_objEl("LEZECE"), False)) & ";" & CBool(JeNul(_objEl("PODCRTANO"), False)) & ";" & _
+               CInt(JeNul(_objEl("OZADJE"), 16777215)) & ";" & CInt(JeNul(_objEl("BARVA"), 0)) & ";" & _
+               CDbl(JeNul(_objEl("SIRINA"), 0)) & ";" & _objEl("OKVIR").ToString
+    End Function
+
+    Private Function _VrednostElementa(ByVal _objEl As DataRow, ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable) As String
+        Dim _sPolje As String = Trim(_objEl("DATAFIELD").ToString)
+        Dim _sOblika As String = _objEl("NUMBERFORMAT").ToString
+        Dim _objVrednost As Object
+        If _sPolje = "" Then Return _objEl("OPIS").ToString
+        If InStr(_sPolje, "(") > 0 Then
+            _objVrednost = JeNul(_objPostavkeDT.Compute(_sPolje, ""), 0)
+        ElseIf _objPodatkiDR.Table.Columns.Contains(_sPolje) Then
+            _objVrednost = _objPodatkiDR(_sPolje)
+        Else
+            Return ""
+        End If
+        If IsDBNull(_objVrednost) Then Return ""
+        If TypeOf _objVrednost Is Date And _sOblika = "" Then _sOblika = "dd.MM.yyyy"
+        If _sOblika <> "" And (TypeOf _objVrednost Is Date Or IsNumeric(_objVrednost)) And Not TypeOf _objVrednost Is String Then
+            Return Format(_objVrednost, _sOblika)
+        End If
+        Return RTrim(_objVrednost.ToString)
+    End Function
+#End Region
+
+#Region "Potni nalog"
+    ''' <summary>
+    ''' Faktor za preračun zneska iz valute _sIzValute v _sVValuto na dan _dDatum po tečajnici TECAJ
+    ''' (SREDNJI = enot valute za 1 EUR, velja zadnji tečaj do tega dne). Prazna valuta je EUR. Brez tečaja
+    ''' sporočilo in 0.
+    ''' </summary>
+    Public Function Menjalnica(ByVal _sIzValute As String, ByVal _sVValuto As String, ByVal _dDatum As Date) As Double
+        Dim _nIz As Double = _TecajValute(_sIzValute, _dDatum)
+        Dim _nV As Double = _TecajValute(_sVValuto, _dDatum)
+        If _nIz = 0 Or _nV = 0 Then Return 0
+        Return _nV / _nIz
+    End Function
+
+    Private Function _TecajValute(ByVal _sValuta As String, ByVal _dDatum As Date) As Double
+        Dim _nTecaj As Double = 0
+        _sValuta = Trim(_sValuta & "").ToUpper
+        If _sValuta = "" Or _sValuta = "EUR" Then Return 1
+        Using _objBaza As New HDABase("P", 120)
+            _objBaza._sSQL = "SELECT TOP 1 SREDNJI FROM TECAJ WHERE DEVIZA=@DEVIZA AND DATUM<=@DATUM ORDER BY DATUM DESC"
+            _objBaza._OpenConnection()
+            _objBaza._InitializeCommand()
+            _objBaza._AddParameter("@DEVIZA", "VARCHAR", 3, _sValuta)
+            _objBaza._AddParameter("@DATUM", "SMALLDATE", -1, _dDatum)
+            _objBaza._FillDataReaderAdd()
+            If _objBaza._objDataReader.Read() Then _nTecaj = JeNul(_objBaza._objDataReader("SREDNJI"), 0)
+        End Using
+        If _nTecaj = 0 Then
+            _MojMsg("Tečaj za " & _sValuta & " na dan " & Format(_dDatum, "dd.MM.yyyy") & " ni vpisan!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, _sValuta, "")
+        End If
+        Return _nTecaj
+    End Function
+
+    ''' <summary>
+    ''' Vnos prehodov meje potnega naloga (PREHODI), ki jih nato uporabi obračun dnevnic.
+    ''' </summary>
+    Public Sub _Prehodi(ByVal _objFrmDok As Dokumenti, ByVal _sStevilka As String)
+        If Len(_sStevilka) <> 13 Then
+            _MojMsg("Najprej shrani nalog, nalog mora imeti številko za vnos prehodov!", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+        _Sifget("PREHODI", "ZAP", Nothing, Nothing, False, False, _sStevilka, "")
+        Dim _objPrehodiDT As New DataTable
+        Using _objBaza As New HDABase("P", 120)
+            _objBaza._sSQL = "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM"
+            _objBaza._OpenConnection()
+            _objBaza._InitializeCommand()
+            _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
+            _objBaza._InitializeDataAdapter()
+            _objBaza._objDataAdap.Fill(_objPrehodiDT)
+        End Using
+        _objFrmDok._objPrehodiDT = _objPrehodiDT
+    End Sub
+
+    ''' <summary>
+    ''' Vnos delovnih nalogov, opravljenih na potnem nalogu (DELOVNI).
+    ''' </summary>
+    Public Sub _Delovni(ByVal _objFrmDok As Dokumenti, ByVal _sStevilka As String)
+        If Len(_sStevilka) <> 13 Then
+            _MojMsg("Najprej shrani nalog, nalog mora imeti številko za vnos delovnih nalogov!", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+        _Sifget("DELOVNI", "ZAP", Nothing, Nothing, False, False, _sStevilka, "")
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Zapiše datoteko, shranjeno v bazi pod potjo _sShranjenaPot (DATOTEKE_BINARY), v _sLokalnaPot in
+    ''' jo z _bOdpri odpre s programom, ki je za to vrsto datotek.
+    ''' </summary>
+    Public Sub _PreberiFileIzSQLServer(ByVal _sLokalnaPot As String, ByVal _sShranjenaPot As String, ByVal _bOdpri As Boolean, ByVal _sImeDatoteke As String)
+        Dim _aPodatki() As Byte = Nothing
+        Try
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._sSQL = "SELECT [BINARY] AS PODATKI FROM DATOTEKE_BINARY WHERE POT=@POT"
+                _objBaza._OpenConnection()
+                _objBaza._InitializeCommand()
+                _objBaza._AddParameter("@POT", "VARCHAR", 254, _sShranjenaPot)
+                _objBaza._FillDataReaderAdd()
+                If _objBaza._objDataReader.Read() Then _aPodatki = JeNul(_objBaza._objDataReader("PODATKI"), Nothing)
+            End Using
+            If _aPodatki Is Nothing Then
+                _MojMsg("Datoteke " & _sImeDatoteke & " ni v bazi!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, _sImeDatoteke, "")
+                Exit Sub
+            End If
+            IO.File.WriteAllBytes(_sLokalnaPot, _aPodatki)
+            If _bOdpri Then Process.Start(_sLokalnaPot)
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
+        End Try
+    End Sub
+
+End Module

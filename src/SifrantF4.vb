@@ -1,0 +1,269 @@
+''' <summary>
+''' Vzdrževanje šifranta. Tabela _sTabeladic iz "P" je v mreži (stolpci iz vrstic F3_Stolpec slovarja), nad
+''' njo so polja (F4_Polje), pod njo gumbi (F4_Button) istoimenske tabele slovarja; vrstica F4_Forma da napis,
+''' velikost in v DATAFIELD stolpec nadrejene šifre. Klik na vrstico jo naloži v polja; "Shrani" jo doda ali
+''' popravi, "Briši" jo zbriše, "Nov" počisti polja, vse po ključnem stolpcu _sVrniKey, ki mora biti med polji.
+''' Klicatelj nastavi javna polja, pokliče _Azuriraj in formo prikaže; gumb postavi Tag na svoj napis.
+''' </summary>
+Public Class SifrantF4
+    Public _sTabeladic As String = ""           ' tabela šifranta v "P" in istoimenska tabela slovarja v "D"
+    Public _sVrniKey As String = ""             ' ključni stolpec tabele šifranta
+    Public _sNadrejenaSifra As String = ""      ' nadrejena šifra: omeji vrstice in se zapiše v stolpec nadrejene šifre
+    Public _bVrni As Boolean = False            ' True: dvoklik ali Enter na vrstici jo izbere
+    Public _bUporTab As Boolean = False         ' polja so na zavihkih (vrstice F4_TabControl)
+    Public _objKljuc As Object = Nothing        ' pred prikazom ključ vrstice, na katero se postavi; po izbiri (Tag "Izberi") izbrani ključ
+
+    Private _sNadrejenoPolje As String = ""     ' stolpec nadrejene šifre (DATAFIELD vrstice F4_Forma)
+    Private _objF4DT As New DataTable           ' vrstice šifranta v mreži
+    Private _objShemaDT As New DataTable        ' stolpci tabele šifranta, za tipe parametrov
+
+    ''' <summary>
+    ''' Zgradi formo iz slovarja _sTabeladic in naloži vrstice šifranta.
+    ''' </summary>
+    Public Sub _Azuriraj()
+        Try
+            Using objHda As New HDABase("D", 120)
+                objHda._sSQL = "SELECT * FROM " & _sTabeladic & " WHERE tip='F4_Forma'"
+                objHda._FillDataReader()
+                If objHda._objDataReader.Read() Then
+                    Me.Size = New Size(objHda._objDataReader("Width"), objHda._objDataReader("Height"))
+                    Me.Text = objHda._objDataReader("opis").ToString
+                    _sNadrejenoPolje = objHda._objDataReader("datafield").ToString
+                End If
+            End Using
+
+            _Nalozi_HiText("F4_Polje", _sTabeladic, Me, _bUporTab, Nothing, _objPanelZgornji, Nothing)
+            _Pocisti_Hitext(Me)
+            ' zgornji panel je visok kot polja v njem (z zavihki še glava zavihkov)
+            Dim nVisina As Integer = 0
+            For Each objPolje As Control In _objPanelZgornji.Controls.Find("HiText", True)
+                nVisina = Math.Max(nVisina, objPolje.Bottom)
+            Next
+            _objPanelZgornji.Height = nVisina + IIf(_bUporTab, 45, 10)
+
+            _Nalozi_Command("F4_Button", _sTabeladic, Me, Nothing, _objPanelSpodnji)
+            For Each objGumb As Control In _objPanelSpodnji.Controls.Find("Button", True)
+                AddHandler objGumb.Click, AddressOf _MojButton_Click
+            Next
+
+            Using objHda As New HDABase("P", 120)
+                objHda._sSQL = "SELECT * FROM " & _sTabeladic & " WHERE 1=2"
+                objHda._FillDataTable(_objShemaDT)
+            End Using
+            NaloziSeznam()
+            _NaloziDataGridView("F3_Stolpec", _sTabeladic, _objDGV1, _objF4DT, _objBindingSource, Nothing, "")
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.ToString, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Vrstice šifranta v mrežo, po ključu; z nadrejeno šifro samo njene.
+    ''' </summary>
+    Private Sub NaloziSeznam()
+        Dim sSel As String = _VrniSqlSelectFormatDataGrid("F3_Stolpec", _sTabeladic, Nothing)
+        Dim bNadrejena As Boolean = _sNadrejenaSifra <> "" And _sNadrejenoPolje <> ""
+        If sSel = "" Then sSel = "*"
+        _objF4DT.Clear()
+        Using objHda As New HDABase("P", 120)
+            objHda._sSQL = "SELECT " & sSel & " FROM " & _sTabeladic & IIf(bNadrejena, " WHERE " & _sNadrejenoPolje & "=@NADSIFRA", "") & " ORDER BY " & _sVrniKey
+            objHda._OpenConnection()
+            objHda._InitializeCommand()
+            If bNadrejena Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
+            objHda._InitializeDataAdapter()
+            objHda._objDataAdap.Fill(_objF4DT)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Doda parameter v tipu stolpca tabele šifranta; prazna številka ali datum je NULL, prazna logična False.
+    ''' </summary>
+    Private Sub DodajParameter(ByVal objHda As HDABase, ByVal sIme As String, ByVal sStolpec As String, ByVal objVrednost As Object)
+        Dim sVrednost As String = JeNul(objVrednost, "").ToString
+        Select Case _objShemaDT.Columns(sStolpec).DataType.Name
+            Case "Byte", "Int16", "Int32", "Int64"
+                If sVrednost = "" Then objHda._AddParameter(sIme, "BIGINT", -1, DBNull.Value) Else objHda._AddParameter(sIme, "BIGINT", -1, CLng(objVrednost))
+            Case "Single", "Double", "Decimal"
+                If sVrednost = "" Then objHda._AddParameter(sIme, "DOUBLE", -1, DBNull.Value) Else objHda._AddParameter(sIme, "DOUBLE", -1, CDbl(objVrednost))
+            Case "DateTime"
+                If sVrednost = "" Then objHda._AddParameter(sIme, "SMALLDATE", -1, DBNull.Value) Else objHda._AddParameter(sIme, "SMALLDATE", -1, CDate(objVrednost))
+            Case "Boolean"
+                objHda._AddParameter(sIme, "LOGICAL", -1, sVrednost <> "" AndAlso CBool(objVrednost))
+            Case Else
+                objHda._AddParameter(sIme, "VARCHAR", -1, sVrednost)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Polja forme, ki so stolpci tabele šifranta.
+    ''' </summary>
+    Private Function VrniPolja() As List(Of HiText)
+        Dim aPolja As New List(Of HiText)
+        For Each objPolje As HiText In Me.Controls.Find("HiText", True)
+            If objPolje._sDataField <> "" AndAlso _objShemaDT.Columns.Contains(objPolje._sDataField) Then aPolja.Add(objPolje)
+        Next
+        Return aPolja
+    End Function
+
+    ''' <summary>
+    ''' Postavi mrežo na vrstico s ključem in vrstico naloži v polja.
+    ''' </summary>
+    Private Sub Postavi(ByVal objKljuc As Object)
+        For i As Integer = 0 To _objBindingSource.Count - 1
+            If _objBindingSource(i)(_sVrniKey).ToString = objKljuc.ToString Then
+                _objBindingSource.Position = i
+                Exit For
+            End If
+        Next
+        Using objHda As New HDABase("P", 120)
+            objHda._sSQL = "SELECT * FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC"
+            objHda._OpenConnection()
+            objHda._InitializeCommand()
+            DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+            objHda._FillDataReaderAdd()
+            If objHda._objDataReader.Read() Then
+                For Each objPolje As HiText In VrniPolja()
+                    _VAR(objPolje._sDataField, Me, JeNul(objHda._objDataReader(objPolje._sDataField), ""))
+                Next
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Doda vrstico, če njenega ključa v tabeli še ni, sicer jo popravi. Prazen ključ (številski tudi 0)
+    ''' dobi številko za ena večjo od največje.
+    ''' </summary>
+    Private Sub Shrani()
+        Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
+        Dim bNova As Boolean
+        Dim oVrednosti As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        Dim sStolpci As New List(Of String)
+        Try
+            Using objHda As New HDABase("P", 120)
+                If objKljuc.ToString.Trim = "" Or (_objShemaDT.Columns(_sVrniKey).DataType IsNot GetType(String) And Val(objKljuc.ToString) = 0) Then
+                    objHda._sSQL = "SELECT MAX(" & _sVrniKey & ") FROM " & _sTabeladic
+                    objKljuc = Val(JeNul(objHda._Izvedi_Sql(), 0).ToString) + 1
+                    _VAR(_sVrniKey, Me, objKljuc)
+                End If
+                objHda._sSQL = "SELECT COUNT(*) FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC"
+                objHda._OpenConnection()
+                objHda._InitializeCommand()
+                DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+                bNova = objHda._cobjComm.ExecuteScalar() = 0
+            End Using
+
+            For Each objPolje As HiText In VrniPolja()
+                oVrednosti(objPolje._sDataField) = objPolje._Vsebina
+            Next
+            If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" Then oVrednosti(_sNadrejenoPolje) = _sNadrejenaSifra
+
+            Using objHda As New HDABase("P", 120)
+                For Each sStolpec As String In oVrednosti.Keys
+                    sStolpci.Add(IIf(bNova, sStolpec, sStolpec & "=@P" & sStolpci.Count))
+                Next
+                If bNova Then
+                    objHda._sSQL = "INSERT INTO " & _sTabeladic & " (" & String.Join(", ", sStolpci) & ") VALUES (@P" & String.Join(", @P", Enumerable.Range(0, sStolpci.Count)) & ")"
+                Else
+                    objHda._sSQL = "UPDATE " & _sTabeladic & " SET " & String.Join(", ", sStolpci) & " WHERE " & _sVrniKey & "=@KLJUC"
+                End If
+                objHda._OpenConnection()
+                objHda._InitializeCommand()
+                For Each objVrednost As KeyValuePair(Of String, Object) In oVrednosti
+                    DodajParameter(objHda, "@P" & objHda._cobjComm.Parameters.Count, objVrednost.Key, objVrednost.Value)
+                Next
+                If Not bNova Then DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+                objHda._cobjComm.ExecuteNonQuery()
+            End Using
+
+            NaloziSeznam()
+            Postavi(objKljuc)
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.ToString, False)
+            _MojMsg(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Zbriše vrstico s ključem iz polj, ko uporabnik potrdi.
+    ''' </summary>
+    Private Sub Brisi()
+        Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
+        If objKljuc.ToString.Trim = "" Then Exit Sub
+        If _MojMsg("Brišem vrstico " & objKljuc.ToString & "?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, objKljuc.ToString, "") <> DialogResult.Yes Then Exit Sub
+        Try
+            Using objHda As New HDABase("P", 120)
+                objHda._sSQL = "DELETE FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC"
+                objHda._OpenConnection()
+                objHda._InitializeCommand()
+                DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+                objHda._cobjComm.ExecuteNonQuery()
+            End Using
+            NaloziSeznam()
+            _Pocisti_Hitext(Me)
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.ToString, False)
+            _MojMsg(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Izbere trenutno vrstico: njen ključ v _objKljuc, Tag "Izberi", forma se skrije.
+    ''' </summary>
+    Private Sub Izberi()
+        If _objBindingSource.Current Is Nothing Then Exit Sub
+        _objKljuc = _objBindingSource.Current(_sVrniKey)
+        Me.Tag = "Izberi"
+        Me.Hide()
+    End Sub
+
+    Public Sub _MojButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.Tag = Replace(sender.text, "&", "")
+        Select Case Replace(sender.text, "&", "").ToUpper
+            Case "NOV"
+                _Pocisti_Hitext(Me)
+            Case "SHRANI"
+                Shrani()
+            Case "BRIŠI"
+                Brisi()
+            Case "IZBERI"
+                Izberi()
+            Case Else
+                Me.Hide()
+        End Select
+    End Sub
+
+    Private Sub SifrantF4_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If JeNul(_objKljuc, "").ToString <> "" Then Postavi(_objKljuc)
+    End Sub
+
+    Private Sub SifrantF4_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' Z Hide končan dialog dobi še DialogResult: po golem Hide Mono pusti klicateljevo formo onemogočeno.
+        If Not Me.Visible And Me.Modal Then Me.DialogResult = DialogResult.OK
+    End Sub
+
+    Private Sub SifrantF4_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Tag = "Prekini"
+            Me.Hide()
+        End If
+    End Sub
+
+    Private Sub _objDGV1_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _objDGV1.CellClick
+        If _objBindingSource.Current IsNot Nothing Then Postavi(_objBindingSource.Current(_sVrniKey))
+    End Sub
+
+    Private Sub _objDGV1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles _objDGV1.KeyUp
+        If _objBindingSource.Current IsNot Nothing Then Postavi(_objBindingSource.Current(_sVrniKey))
+    End Sub
+
+    Private Sub _objDGV1_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _objDGV1.CellDoubleClick
+        If _bVrni Then Izberi()
+    End Sub
+
+    Private Sub _objDGV1_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles _objDGV1.KeyDown
+        If e.KeyCode = Keys.Enter And _bVrni Then
+            Izberi()
+            e.SuppressKeyPress = True
+        End If
+    End Sub
+End Class

@@ -1,0 +1,18 @@
+' Stand-in for ADOX (Microsoft ADO Ext. for DDL and Security), which is COM and absent here.
+' Catalog.Create makes the empty database file named by "Data Source=" in the connection string;
+' the Jet engine that would fill it does not run under Mono.
+Namespace ADOX
+    Public Class Catalog
+        Public Function Create(ByVal ConnectString As String) As Object
+            For Each sDel As String In ConnectString.Split(";"c)
+                Dim i As Integer = sDel.IndexOf("="c)
+                If i > 0 AndAlso sDel.Substring(0, i).Trim().Equals("Data Source", StringComparison.OrdinalIgnoreCase) Then
+                    Dim sPot As String = sDel.Substring(i + 1).Trim()
+                    If Not System.IO.File.Exists(sPot) Then System.IO.File.WriteAllBytes(sPot, New Byte() {})
+                    Return sPot
+                End If
+            Next
+            Return Nothing
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,374 @@
+Imports System.ComponentModel
+Imports System.Globalization
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' The document editor (Dokumenti) against the SQL Server stand-in, with the two sample document
+''' types of db/*.dokumenti.sql: the travel order (PROMET, letter X) and the delivery note (DOBAVNICA,
+''' letter D). The posting year is 2024, the year of the sample documents, so new documents are
+''' numbered in 2024 too.
+''' </summary>
+Public Class DokumentiTests
+    Implements IDisposable
+
+    Private ReadOnly _aSporocila As New List(Of String)
+
+    Public Sub New()
+        Baza.Povezi()
+        AppVars._gsLetoKnjizenja = "2024"
+        AppVars._gsZakleniObdDo = ""
+        If AppVars._MDIParent Is Nothing OrElse AppVars._MDIParent.IsDisposed Then
+            AppVars._MDIParent = New MDIParent
+            AppVars._MDIParent.Show()
+        End If
+        AppVars._gsUporabnik = "TEST"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each _objOkno As Form In AppVars._MDIParent.MdiChildren
+            _objOkno.Close()
+            _objOkno.Dispose()
+        Next
+    End Sub
+
+#Region "Pomoč"
+    Private Shared Function Odpri(ByVal _sGlava As String) As Dokumenti
+        If _sGlava = "PROMET" Then
+            DokumentiModul._Nalozi_Dokument(0, "dodaja", "X", "Potni nalog", "PROMET", "PROMET_STROSKI")
+        Else
+            DokumentiModul._Nalozi_Dokument(0, "dodaja", "D", "Dobavnica", "DOBAVNICA", "SKUPAJDOB")
+        End If
+        Application.DoEvents()
+        Return AppVars._MDIParent.MdiChildren.OfType(Of Dokumenti).Last()
+    End Function
+
+    ''' <summary>F3 in the number field: the list tab with the documents, in grid order.</summary>
+    Private Shared Function Seznam(ByVal _objDok As Dokumenti) As List(Of String)
+        _objDok._MojHiText_KeyDown(mDic._VrniHitext("STEVILKA1", _objDok), New KeyEventArgs(Keys.F3))
+        Application.DoEvents()
+        Return Stevilke(_objDok)
+    End Function
+
+    Private Shared Function Stevilke(ByVal _objDok As Dokumenti) As List(Of String)
+        Return _objDok._objSeznamDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DataBoundItem("STEVILKA").ToString).ToList()
+    End Function
+
+    Private Shared Function Trenutni(ByVal _objDok As Dokumenti) As String
+        Return CType(_objDok._objSeznamBindingSource.Current, DataRowView)("STEVILKA").ToString
+    End Function
+
+    ''' <summary>The list on the document _sStevilka, opened as with a double-click.</summary>
+    Private Sub OdpriIzSeznama(ByVal _objDok As Dokumenti, ByVal _sStevilka As String)
+        Seznam(_objDok)
+        _objDok._objSeznamBindingSource.Position = Stevilke(_objDok).IndexOf(_sStevilka)
+        Using Odgovarjaj()
+            _objDok._objSeznamDGV_DoubleClick(_objDok._objSeznamDGV, EventArgs.Empty)
+        End Using
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Line _nVrstica of the lines grid becomes the current one; -1 is the row for a new line.</summary>
+    Private Shared Sub Vrstica(ByVal _objDok As Dokumenti, ByVal _nVrstica As Integer)
+        Dim _objDGV As DataGridView = _objDok._objPostavkeDGV
+        If _nVrstica < 0 Then _nVrstica = _objDGV.Rows.Count - 1
+        _objDGV.CurrentCell = _objDGV.Rows(_nVrstica).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The year box changed to _sLeto and left.</summary>
+    Private Shared Sub LetoSeznama(ByVal _objDok As Dokumenti, ByVal _sLeto As String)
+        _objDok._objLetoKnjTextBox.Text = _sLeto
+        Zasebna(_objDok, "_objLetoKnjTextBox_Leave", _objDok._objLetoKnjTextBox, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A click on the list header of column _sStolpec.</summary>
+    Private Shared Sub KlikGlave(ByVal _objDok As Dokumenti, ByVal _sStolpec As String)
+        Dim _nStolpec As Integer = _objDok._objSeznamDGV.Columns(_sStolpec).Index
+        Zasebna(_objDok, "_objSeznamDGV_ColumnHeaderMouseClick", _objDok._objSeznamDGV,
+                New DataGridViewCellMouseEventArgs(_nStolpec, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+    End Sub
+
+    ''' <summary>An event handler of the form that only the form's controls reach.</summary>
+    Private Shared Sub Zasebna(ByVal _objDok As Dokumenti, ByVal _sIme As String, ByVal _objPosiljatelj As Object, ByVal _objArgumenti As EventArgs)
+        GetType(Dokumenti).GetMethod(_sIme, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_objDok, New Object() {_objPosiljatelj, _objArgumenti})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Gumb(ByVal _objForma As Form, ByVal _sNapis As String) As Button
+        Return _objForma.Controls.Find("Button", True).Cast(Of Button).First(Function(b) Replace(b.Text, "&", "") = _sNapis)
+    End Function
+
+    ''' <summary>
+    ''' Answers the dialogs of a job: the line form gets the next line of _aVrstice (field, value,
+    ''' field, value ...), each field left as the user leaves it, and Potrdi, or Opusti when no line is
+    ''' left; a message is noted and answered Yes or OK; the print choice Prekini.
+    ''' </summary>
+    Private Function Odgovarjaj(ByVal ParamArray _aVrstice As Object()()) As Timer
+        Dim _aCakajo As New Queue(Of Object())(_aVrstice)
+        Return Dialogi.Odgovori(Function(f)
+                                    If TypeOf f Is DokumentVrstica Then
+                                        If _aCakajo.Count = 0 Then
+                                            Gumb(f, "Opusti").PerformClick()
+                                        Else
+                                            Dim _aPolja() As Object = _aCakajo.Dequeue()
+                                            For i As Integer = 0 To _aPolja.Length - 1 Step 2
+                                                mDic._VAR(_aPolja(i), f, _aPolja(i + 1))
+                                                CType(f, DokumentVrstica)._MojHiText_Validating(mDic._VrniHitext(_aPolja(i), f), New CancelEventArgs)
+                                            Next
+                                            Gumb(f, "Potrdi").PerformClick()
+                                        End If
+                                    ElseIf TypeOf f Is MojMsgBox Then
+                                        Dim _objMsg As MojMsgBox = f
+                                        _aSporocila.Add(_objMsg.RichTextBox1.Text)
+                                        If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
+                                    ElseIf TypeOf f Is DokumentIzbTisk Then
+                                        CType(f, DokumentIzbTisk)._objPrekini.PerformClick()
+                                    End If
+                                    Return False
+                                End Function)
+    End Function
+
+    Private Shared Function Vrednost(ByVal _sSQL As String) As Object
+        Dim _objDT As DataTable = Baza.Vrstice(_sSQL)
+        If _objDT.Rows.Count = 0 Then Return Nothing
+        Return _objDT.Rows(0)(0)
+    End Function
+
+    Private Shared Sub Izvedi(ByVal _sSQL As String)
+        Using _objBaza As New HDABase("P", 120)
+            _objBaza._sSQL = _sSQL
+            _objBaza._ExecuteStoredProcedure()
+        End Using
+    End Sub
+
+    ''' <summary>Numbers as "0.##" text, so 7.40 and 7.4 compare equal.</summary>
+    Private Shared Function Besedilo(ByVal _objVrstica As DataRow) As String
+        Return String.Join("|", _objVrstica.ItemArray.Select(Function(v) If(IsNumeric(v) And Not TypeOf v Is String, CDec(v).ToString("0.##", CultureInfo.InvariantCulture), v.ToString)))
+    End Function
+#End Region
+
+#Region "Posli"
+    <Fact>
+    Public Sub Promet_OdpreTipInPokazeNalogeLetaZVrsticamiIzbranega()
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        Assert.Equal("Potni nalog", _objDok.Text)
+        Assert.Equal("NOV", mDic._VAR("STARNOV", _objDok))
+        Assert.Equal("00-Uprava", mDic._VAR("OBRENOTAOP", _objDok))
+        Assert.Equal("2024", _objDok._objLetoKnjTextBox.Text)
+
+        Dim _aSeznam As List(Of String) = Seznam(_objDok)
+        Assert.Equal(1, _objDok._TabControl.SelectedIndex)
+        Assert.Contains("2024X00000001", _aSeznam)
+        Assert.Contains("2024X10000001", _aSeznam)
+        Assert.DoesNotContain("2024D00000001", _aSeznam)
+        ' A travel order list is newest first, on the newest.
+        Assert.Equal(_aSeznam.OrderByDescending(Function(s) s).ToList(), _aSeznam)
+        Assert.Equal(_aSeznam(0), Trenutni(_objDok))
+        Assert.Equal("Številka", _objDok._objSeznamDGV.Columns("STEVILKA").HeaderText)
+
+        ' A click on a listed order shows its costs and the mark of its attachment.
+        _objDok._objSeznamBindingSource.Position = _aSeznam.IndexOf("2024X00000001")
+        Zasebna(_objDok, "_objSeznamDGV_CellClick", _objDok._objSeznamDGV, New DataGridViewCellEventArgs(0, _objDok._objSeznamBindingSource.Position))
+        Assert.Equal(2, _objDok.ListView1.Items.Count)
+        Assert.Equal("Opis", _objDok.ListView1.Columns(3).Text)
+        Assert.Equal("Cestnina Karavanke", _objDok.ListView1.Items(0).SubItems(3).Text)
+        Assert.Equal(Format(89, "#,##0.00"), _objDok.ListView1.Items(1).SubItems(7).Text)
+        Assert.True(_objDok.PictureBox2.Visible)
+        Assert.Equal("2024X00000001_hotel.pdf", _objDok.Label11.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Seznam_IsceInRazvrscaNaStrezniku_LetoOmejiSeznam()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2023X00000001', 2023, 1, '', '2023-11-20', 'P01', 'Lanski nalog', 'R01')")
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        Seznam(_objDok)
+
+        ' Typing searches on the sorted column (the number, newest first): the list starts there.
+        _objDok.ToolStripTextBox1.Text = "2024X00000002"
+        Application.DoEvents()
+        Assert.Equal("2024X00000002", Trenutni(_objDok))
+        Assert.Contains(" and leto =2024 and (STEVILKA like '2024X00000002' or STEVILKA <= '2024X00000002') ORDER BY STEVILKA DESC, ZAPOBRE DESC", _objDok._sSqlSeznam)
+        Assert.DoesNotContain("2024X10000001", Stevilke(_objDok))
+
+        ' A header click sorts by that column in the database; a date then searches from that day.
+        KlikGlave(_objDok, "DATUM")
+        Assert.EndsWith(" and leto=2024 ORDER BY  DATUM ASC", _objDok._sSqlSeznam)
+        Assert.Equal("Datum", _objDok.ToolStripLabel2.Text)
+        Dim _aDatumi As List(Of Date) = _objDok._objSeznamDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDate(r.DataBoundItem("DATUM"))).ToList()
+        Assert.Equal(_aDatumi.OrderBy(Function(d) d).ToList(), _aDatumi)
+        _objDok.ToolStripTextBox1.Text = "2024-05-01"
+        Application.DoEvents()
+        Assert.Equal("2024X10000001", Trenutni(_objDok))
+        Assert.Contains(" and DATUM >= '2024-05-01' ORDER BY DATUM ASC, ZAPOBRE ASC", _objDok._sSqlSeznam)
+
+        ' The year box: empty lists every year, a year only that one.
+        LetoSeznama(_objDok, "")
+        Assert.Contains("2023X00000001", Stevilke(_objDok))
+        Assert.Contains("2024X00000001", Stevilke(_objDok))
+        Assert.DoesNotContain("leto", _objDok._sSqlSeznam)
+        LetoSeznama(_objDok, "2023")
+        Assert.Equal({"2023X00000001"}, Stevilke(_objDok).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Promet_NovNalogZDvemaVrsticamaSeShraniZNaslednjoStevilkoInJeVSeznamu()
+        Dim _nZadnji As Integer = CInt(Vrednost("SELECT MAX(ZAPOBRE) FROM PROMET WHERE LETO=2024 AND SUBSTRING(STEVILKA,5,3)='X00'"))
+        Dim _sStevilka As String = "2024X00" & Format(_nZadnji + 1, "000000")
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        mDic._VAR("POTNIK", _objDok, "P03")
+        mDic._VAR("NALOGA", _objDok, "Obisk sejma")
+        mDic._VAR("KRAJ", _objDok, "R04")
+        mDic._VAR("DATUM", _objDok, #6/3/2024#)
+
+        Using Odgovarjaj({"DATUM", #6/4/2024#, "STROSEK", "      2", "OPIS", "Cestnina", "KOLICINA", 2, "CENA", 3.5},
+                         {"DATUM", #6/4/2024#, "STROSEK", "      4", "OPIS", "Hotel Gradec", "KOLICINA", 1, "CENA", 95})
+            Vrstica(_objDok, -1)
+            _objDok._objBTNUredi.PerformClick()
+        End Using
+        Assert.Equal(2, _objDok._objPostavkeDT.Rows.Count)
+        Assert.Equal(Format(102, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
+
+        Using Odgovarjaj()
+            Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+        End Using
+
+        Dim _objGlava As DataTable = Baza.Vrstice("SELECT LETO, ZAPOBRE, UPORABNIK, POTNIK, NALOGA, KRAJ, DATUM FROM PROMET WHERE STEVILKA='" & _sStevilka & "'")
+        Assert.Equal(1, _objGlava.Rows.Count)
+        Assert.Equal("2024|" & (_nZadnji + 1) & "||P03|Obisk sejma|R04", String.Join("|", _objGlava.Rows(0).ItemArray.Take(6)))
+        Assert.Equal(#6/3/2024#, CDate(_objGlava.Rows(0)("DATUM")))
+        Assert.Equal({"1|      2|Cestnina|2|3.5|7", "2|      4|Hotel Gradec|1|95|95"},
+                     Baza.Vrstice("SELECT ZAP_ST, STROSEK, OPIS, KOLICINA, CENA, VREDNOST FROM PROMET_STROSKI WHERE STEVILKA='" & _sStevilka & "' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+
+        ' The form is ready for the next order, and the saved one is in the list.
+        Assert.Equal("NOV", mDic._VAR("STARNOV", _objDok))
+        Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+        Assert.Contains(_sStevilka, Seznam(_objDok))
+    End Sub
+
+    <Fact>
+    Public Sub Promet_OdprtNalogSSpremenjenoVrsticoSeShraniInSprosti()
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        OdpriIzSeznama(_objDok, "2024X00000002")
+        Assert.Equal(0, _objDok._TabControl.SelectedIndex)
+        Assert.Equal("STAR", mDic._VAR("STARNOV", _objDok))
+        Assert.Equal("2024X00000002", mDic._VAR("STEVILKA1", _objDok))
+        Assert.Equal("P02", mDic._VAR("POTNIK", _objDok))
+        Assert.Equal("Maja Kovač", mDic._VrniHitext("POTNIK", _objDok)._OpisSifre)
+        Assert.Equal(1, _objDok._objPostavkeDT.Rows.Count)
+        Assert.Equal("TEST", Vrednost("SELECT UPORABNIK FROM PROMET WHERE STEVILKA='2024X00000002'"))
+
+        mDic._VAR("NALOGA", _objDok, "Servis in meritve")
+        Using Odgovarjaj({"KOLICINA", 3})
+            Vrstica(_objDok, 0)
+            _objDok._objBTNUredi.PerformClick()
+        End Using
+        Assert.Equal(9D, CDec(_objDok._objPostavkeDT.Rows(0)("VREDNOST")))
+        Using Odgovarjaj()
+            Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+        End Using
+
+        Assert.Equal("Servis in meritve||2", Besedilo(Baza.Vrstice("SELECT NALOGA, UPORABNIK, ZAPOBRE FROM PROMET WHERE STEVILKA='2024X00000002'").Rows(0)))
+        Assert.Equal("1|3|9", Besedilo(Baza.Vrstice("SELECT COUNT(*), MAX(KOLICINA), MAX(VREDNOST) FROM PROMET_STROSKI WHERE STEVILKA='2024X00000002'").Rows(0)))
+    End Sub
+
+    <Fact>
+    Public Sub Dobavnica_IzbrisanaVrsticaSeShrani_BrisiVseInObnovi()
+        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+        OdpriIzSeznama(_objDok, "2024D00000001")
+        Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
+        Assert.Equal(Format(34, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
+
+        ' Delete all, then restore: the lines come back as saved.
+        Using Odgovarjaj()
+            _objDok._objBTBrisiVse.PerformClick()
+            Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+            _objDok._objBTNObnovi.PerformClick()
+        End Using
+        Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
+
+        Using Odgovarjaj()
+            Vrstica(_objDok, 1)
+            _objDok._objBTNBrisi.PerformClick()
+        End Using
+        Assert.Equal(2, _objDok._objPostavkeDT.Rows.Count)
+        Assert.Equal(Format(24, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
+        Using Odgovarjaj()
+            Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+        End Using
+
+        Assert.Equal({"1|VIJAK-M8", "2|"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D00000001' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Zaklep_OdprtDokumentJeZaklenjenDoPrekinitve_TujegaNeOdpre()
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        OdpriIzSeznama(_objDok, "2024X10000001")
+        Assert.Equal("TEST", Vrednost("SELECT UPORABNIK FROM PROMET WHERE STEVILKA='2024X10000001'"))
+        Gumb(_objDok, "Prekini").PerformClick()
+        Assert.True(_objDok.IsDisposed)
+        Assert.Equal("", Vrednost("SELECT UPORABNIK FROM PROMET WHERE STEVILKA='2024X10000001'"))
+
+        Izvedi("UPDATE DOBAVNICA SET UPORABNIK='DRUGI' WHERE STEVILKA='2024D00000002'")
+        Dim _objDob As Dokumenti = Odpri("DOBAVNICA")
+        OdpriIzSeznama(_objDob, "2024D00000002")
+        Assert.Contains("Dokument 2024D00000002 ima odprt uporabnik DRUGI!", _aSporocila)
+        Assert.Equal("NOV", mDic._VAR("STARNOV", _objDob))
+        _objDob.Close()
+        Assert.Equal("DRUGI", Vrednost("SELECT UPORABNIK FROM DOBAVNICA WHERE STEVILKA='2024D00000002'"))
+    End Sub
+#End Region
+
+#Region "Pravila"
+    <Theory>
+    <InlineData("PROMET", "2024", "X", "60", "2024X60000001")>
+    <InlineData("PROMET", "2024", "X", "10", "2024X10000002")>
+    <InlineData("DOBAVNICA", "2023", "D", "00", "2023D00000001")>
+    Public Sub Stevilka_NovegaJeNaslednjaVLetuOznakiInEnoti(ByVal _sGlava As String, ByVal _sLeto As String, ByVal _sOznaka As String, ByVal _sEnota As String, ByVal _sPricakovana As String)
+        Dim _nZapobre As Integer
+        Assert.Equal(_sPricakovana, DokumentiModul._VrniNovoStevilko(_sGlava, _sLeto, _sOznaka, _sEnota, _nZapobre))
+        Assert.Equal(CInt(Right(_sPricakovana, 6)), _nZapobre)
+    End Sub
+
+    <Fact>
+    Public Sub KontrolaPolj_ObveznoPoljeInNapacenDatumUstavitaShranjevanje()
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        Dim _nNalogov As Integer = CInt(Vrednost("SELECT COUNT(*) FROM PROMET"))
+        Using Odgovarjaj()
+            Assert.Equal(mDic._VrniHitext("POTNIK", _objDok)._Index, DokumentiModul._KontrolaPoljNaFdok(_objDok))
+            Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+        End Using
+        Assert.Equal({"Polje Potnik mora biti izpolnjeno!", "Polje Potnik mora biti izpolnjeno!"}, _aSporocila.ToArray())
+        Assert.Equal(_nNalogov, CInt(Vrednost("SELECT COUNT(*) FROM PROMET")))
+
+        mDic._VAR("POTNIK", _objDok, "P01")
+        mDic._VAR("NALOGA", _objDok, "Sestanek")
+        mDic._VAR("KRAJ", _objDok, "Koper")
+        mDic._VAR("ODPOTUJE", _objDok, "32.13.2024")
+        Using Odgovarjaj()
+            Assert.Equal(mDic._VrniHitext("ODPOTUJE", _objDok)._Index, DokumentiModul._KontrolaPoljNaFdok(_objDok))
+        End Using
+        Assert.Equal("V polju Odpotuje dne ni pravilnega datuma!", _aSporocila.Last())
+        mDic._VAR("ODPOTUJE", _objDok, "")
+        Assert.Equal(0, DokumentiModul._KontrolaPoljNaFdok(_objDok))
+    End Sub
+
+    <Fact>
+    Public Sub Vrstica_ArtikelPrineseNazivInCeno_SPakiranjemKolicino()
+        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+        Using Odgovarjaj()
+            ' Alt+P turns packaging on for the lines.
+            GetType(Dokumenti).GetMethod("Dokumenti_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_objDok, New Object() {_objDok, New KeyEventArgs(Keys.Alt Or Keys.P)})
+        End Using
+        Assert.Equal("Uporaba pakiranja je aktivirana!", _aSporocila.Last())
+        Using Odgovarjaj({"SIFRABLAGA", "LEPILO-D3"}, {"SIFRABLAGA", "VIJAK-M8", "CENA", 0.1})
+            Vrstica(_objDok, -1)
+            _objDok._objBTNUredi.PerformClick()
+        End Using
+        Assert.Equal({"LEPILO-D3|Lepilo za les D3, 1 kg|KOS|12|7.5|90", "VIJAK-M8|Vijak M8x40|KOS|100|0.1|10"},
+                     _objDok._objPostavkeDT.Rows.Cast(Of DataRow).Select(Function(r) Besedilo(r) _
+                         ).Select(Function(s) String.Join("|", s.Split("|"c).Skip(2).Take(6))).ToArray())
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,413 @@
+Imports System.IO
+Imports System.Text
+Imports System.Drawing
+Imports System.Globalization
+Imports System.Linq
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' The exports of a report table in the preview's format (Col, FontC, PorC, CXC per cell) to Excel,
+''' Word/RTF, PDF, OpenOffice and a matrix printer, each started from the preview as the user starts
+''' it, and the rules they rest on. The files go to a folder of their own (_gsPotDoIzpisov); the RTF
+''' exports write T_HRTF&lt;user&gt;.rtf in the current folder. The user works in Slovenian (sl-SI).
+''' </summary>
+Public Class ExportiTests
+    Implements IDisposable
+
+    Private Shared ReadOnly _sMapa As String = Path.Combine(Path.GetTempPath(), "CynoTiaIzvozi")
+    Private Shared ReadOnly _sRtf As String = Path.Combine(CurDir(), "T_HRTFTEST.rtf")
+    Private Shared ReadOnly _objCp1250 As Encoding = Encoding.GetEncoding(1250)
+    Private Const Pisava As String = "Arial;9;False;False;False;16777215;0;0;"
+    Private ReadOnly _sStaraMapa As String = AppVars._gsPotDoIzpisov
+    Private ReadOnly _objKultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub New()
+        Baza.Povezi()
+        ' The exports read the user's settings (OFFICE2007, OPENOFFICE, the margins) from NASTAVITVE.
+        Try
+            Baza.Vrstice("SELECT VREDNOST FROM NASTAVITVE WHERE 1=0")
+        Catch ex As SqlClient.SqlException
+            Izvedi("CREATE TABLE NASTAVITVE (UPORABNIK VARCHAR(20), SPREMENLJIVKA VARCHAR(50), VREDNOST VARCHAR(50))")
+        End Try
+        Izvedi("DELETE FROM NASTAVITVE WHERE UPORABNIK='TEST'")
+        If Directory.Exists(_sMapa) Then Directory.Delete(_sMapa, True)
+        Directory.CreateDirectory(_sMapa)
+        If File.Exists(_sRtf) Then File.Delete(_sRtf)
+        AppVars._gsPotDoIzpisov = _sMapa
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("sl-SI")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppVars._gsPotDoIzpisov = _sStaraMapa
+        Threading.Thread.CurrentThread.CurrentCulture = _objKultura
+    End Sub
+
+    Private Shared Sub Izvedi(ByVal _sSQL As String)
+        Using _objBaza As New HDABase("P", 120)
+            _objBaza._sSQL = _sSQL
+            _objBaza._ExecuteStoredProcedure()
+        End Using
+    End Sub
+
+    ''' <summary>A row of page _nStran, _nVisina mm high, with the cells {text, FontC, PorC, CXC}.</summary>
+    Private Shared Sub Dodaj(ByVal _objDT As DataTable, ByVal _nStran As Integer, ByVal _nVisina As Double, ByVal ParamArray _aCelice()() As Object)
+        Dim _objVrstica As DataRow = _objDT.NewRow
+        For n As Integer = 1 To _aCelice.Length
+            _objVrstica("Col" & n) = _aCelice(n - 1)(0)
+            _objVrstica("FontC" & n) = _aCelice(n - 1)(1)
+            _objVrstica("PorC" & n) = _aCelice(n - 1)(2)
+            _objVrstica("CXC" & n) = _aCelice(n - 1)(3)
+        Next
+        _objVrstica("MaxCol") = _aCelice.Length
+        _objVrstica("Page") = _nStran
+        _objVrstica("MaxHeight") = _nVisina
+        _objDT.Rows.Add(_objVrstica)
+    End Sub
+
+    ''' <summary>
+    ''' Two pages: a bold title and a name, a line, an item with its amount and "Plačano" in blue on
+    ''' yellow (30 mm wide, framed); on the second a double line and an item with its amount.
+    ''' </summary>
+    Private Shared Function Izpis() As DataTable
+        Dim _objDT As New DataTable
+        For n As Integer = 1 To 3
+            _objDT.Columns.Add("Col" & n, GetType(String)).DefaultValue = ""
+            _objDT.Columns.Add("FontC" & n, GetType(String)).DefaultValue = ""
+            _objDT.Columns.Add("PorC" & n, GetType(String)).DefaultValue = ""
+            _objDT.Columns.Add("CXC" & n, GetType(Double)).DefaultValue = 0
+        Next
+        _objDT.Columns.Add("MaxCol", GetType(Integer))
+        _objDT.Columns.Add("Page", GetType(Integer))
+        _objDT.Columns.Add("MaxHeight", GetType(Double))
+        _objDT.Columns.Add("MAXHEIGHTCRLF", GetType(Double)).DefaultValue = 0
+        _objDT.Columns.Add("CurrentX2", GetType(Double)).DefaultValue = 190
+        _objDT.Columns.Add("SLIKA", GetType(Byte()))
+        Dodaj(_objDT, 1, 10, {"Račun št. 7", "Arial;14;True;False;False;16777215;0;0;", "L", 0}, {"Žiga Šuštar", Pisava, "D", 190})
+        Dodaj(_objDT, 1, 2, {"/LINE/", Pisava, "L", 0})
+        Dodaj(_objDT, 1, 6, {"Čevlji", Pisava, "L", 0}, {"1.234,50", Pisava, "D", 120}, {"Plačano", "Arial;9;False;False;False;65535;16711680;30;1234", "L", 150})
+        Dodaj(_objDT, 2, 2, {"/DLINE/", Pisava, "L", 0})
+        Dodaj(_objDT, 2, 6, {"Šal", Pisava, "L", 0}, {"42,00", Pisava, "D", 120})
+        Return _objDT
+    End Function
+
+    ''' <summary>
+    ''' The preview of the table, its Izvoz menu item _sIzvoz clicked. Its questions get Yes, its
+    ''' messages OK; the texts of both are returned.
+    ''' </summary>
+    Private Shared Function Izvozi(ByVal _sIzvoz As String, Optional ByVal _objDT As DataTable = Nothing) As List(Of String)
+        Dim _aSporocila As New List(Of String)
+        Using Odgovarjaj(_aSporocila)
+            Using _objPredogled As New HiBrowsePreview
+                _objPredogled._objMojDT = If(_objDT, Izpis())
+                _objPredogled.Show()
+                _objPredogled._objIzvozTSDDB.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = _sIzvoz).PerformClick()
+            End Using
+        End Using
+        Return _aSporocila
+    End Function
+
+    ''' <summary>Answers the questions with Yes and the messages with OK; their texts go to _aSporocila.</summary>
+    Private Shared Function Odgovarjaj(ByVal _aSporocila As List(Of String)) As Timer
+        Return Dialogi.Odgovori(Function(f)
+                                    Dim _objMsg = TryCast(f, MojMsgBox)
+                                    If _objMsg Is Nothing Then Return False
+                                    _aSporocila.Add(_objMsg.RichTextBox1.Text)
+                                    If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
+                                    Return True
+                                End Function)
+    End Function
+
+    Private Shared Function Datoteka(ByVal _sIme As String) As String
+        Return Path.Combine(_sMapa, _sIme)
+    End Function
+
+    ''' <summary>The text of a PDF: through pdftotext where it is installed, else the strings its pages show.</summary>
+    Private Shared Function PdfBesedilo(ByVal _sPdf As String) As String
+        Try
+            Dim _objInfo As New ProcessStartInfo("pdftotext", "-layout """ & _sPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Encoding.UTF8}
+            Using _objProces As Process = Process.Start(_objInfo)
+                Dim _sBesedilo As String = _objProces.StandardOutput.ReadToEnd
+                _objProces.WaitForExit()
+                Return _sBesedilo
+            End Using
+        Catch ex As ComponentModel.Win32Exception
+            Return String.Join(" ", Regex.Matches(_objCp1250.GetString(File.ReadAllBytes(_sPdf)), "\((.*?)\) Tj").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        End Try
+    End Function
+
+#Region "Izvozi iz predogleda"
+    <Fact>
+    Public Sub ExcelHtml_VrsticeSoTabeleSKrepkimNaslovomInDesnoPoravnanimZneskom()
+        Izvozi("Excel (HTML)")
+        Dim _sHtml As String = File.ReadAllText(Datoteka("IzpisTEST.xls"))
+        Assert.Equal(Encoding.Unicode.GetPreamble, File.ReadAllBytes(Datoteka("IzpisTEST.xls")).Take(2))
+        Dim _aTabele = Regex.Matches(_sHtml, "<TABLE[^>]*>(.*?)</TABLE>").Cast(Of Match).Select(Function(m) m.Value).ToList
+        Assert.Equal(5, _aTabele.Count)
+        Assert.Equal("<TABLE Border=0><TR height=0><TD align='left' NOWRAP><B>Račun št. 7</B></TD><TD align='left' NOWRAP>Žiga Šuštar</TD><TD></TD></TR></TABLE>", _aTabele(0))
+        ' A line is a bordered row of empty cells, one for each column of the table.
+        Assert.Equal("<TABLE  Border=1><TR height=1  style='height:1pt'>" & String.Concat(Enumerable.Repeat("<TD></TD>", 18)) & "</TR></TABLE>", _aTabele(1))
+        Assert.Equal("<TABLE Border=0><TR height=0><TD align='left' NOWRAP>Čevlji</TD><TD  align='right'>1.234,50</TD><TD align='left' NOWRAP>Plačano</TD></TR></TABLE>", _aTabele(2))
+        Assert.StartsWith("<TABLE  Border=1>", _aTabele(3))
+        Assert.Contains(">Šal</TD><TD  align='right'>42,00</TD>", _aTabele(4))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelHtmlZBarvami_CelicaDobiOzadjeInBarvoPisave()
+        Izvozi("Excel (HTML z barvami)")
+        Dim _sHtml As String = File.ReadAllText(Datoteka("IzpisTEST.xls"))
+        Assert.Contains("<TD bgcolor='Yellow' style='color:Blue' align='left' NOWRAP>Plačano</TD>", _sHtml)
+        ' Black on white is written without colours.
+        Assert.Contains("<TD  align='left' NOWRAP><B>Račun št. 7</B></TD><TD  align='left' NOWRAP>Žiga Šuštar</TD>", _sHtml)
+        Assert.Contains("<TD   align='right'>1.234,50</TD>", _sHtml)
+        Assert.Contains(">Šal</TD><TD   align='right'>42,00</TD>", _sHtml)
+        Assert.Equal(1, Regex.Matches(_sHtml, "bgcolor|style='color").Count \ 2)
+    End Sub
+
+    <Fact>
+    Public Sub Excel_DelovniZvezekZOblikovanjemStevilkamiCrtamiInPrelomomStrani()
+        Assert.Equal({"Želiš oblikovati izvoz v excel?"}, Izvozi("Excel"))
+        Dim _objXml As New Xml.XmlDocument
+        _objXml.Load(Datoteka("IzpisTEST.xls"))
+        Dim _objNs As New Xml.XmlNamespaceManager(_objXml.NameTable)
+        _objNs.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
+        _objNs.AddNamespace("x", "urn:schemas-microsoft-com:office:excel")
+        Dim _aVrstice = _objXml.SelectNodes("//ss:Row", _objNs).Cast(Of Xml.XmlElement).ToList
+        Dim Celice = Function(_objVrstica As Xml.XmlElement) String.Join("|", _objVrstica.SelectNodes("ss:Cell/ss:Data", _objNs).Cast(Of Xml.XmlElement).Select(Function(d) d.GetAttribute("Type", "urn:schemas-microsoft-com:office:spreadsheet") & ":" & d.InnerText))
+        Dim Slog = Function(_sID As String) _objXml.SelectSingleNode("//ss:Style[@ss:ID='" & _sID & "']", _objNs).InnerXml
+        Assert.Equal({"String:Račun št. 7|String:Žiga Šuštar", "", "String:Čevlji|Number:1234.5|String:Plačano", "", "String:Šal|Number:42"}, _aVrstice.Select(Celice))
+        ' Heights in points from the mm of MaxHeight; a line is a 0.25 pt row with a bottom border.
+        Assert.Equal({"28.35", "0.25", "17.01", "0.25", "17.01"}, _aVrstice.Select(Function(v) v.GetAttribute("Height", "urn:schemas-microsoft-com:office:spreadsheet")))
+        Assert.Contains("ss:LineStyle=""Continuous""", Slog(_aVrstice(1).GetAttribute("StyleID", "urn:schemas-microsoft-com:office:spreadsheet")))
+        Assert.Contains("ss:LineStyle=""Double""", Slog(_aVrstice(3).GetAttribute("StyleID", "urn:schemas-microsoft-com:office:spreadsheet")))
+        ' The answer Yes formats: the title bold at 14 points, the amounts with two decimals.
+        Dim _objNaslov = CType(_aVrstice(0).SelectSingleNode("ss:Cell", _objNs), Xml.XmlElement)
+        Assert.Contains("ss:Size=""14"" ss:Bold=""1""", Slog(_objNaslov.GetAttribute("StyleID", "urn:schemas-microsoft-com:office:spreadsheet")))
+        Dim _objZnesek = CType(_aVrstice(2).SelectNodes("ss:Cell", _objNs)(1), Xml.XmlElement)
+        Assert.Contains("ss:Format=""###,###,##0.00""", Slog(_objZnesek.GetAttribute("StyleID", "urn:schemas-microsoft-com:office:spreadsheet")))
+        ' Page 2 starts at the fourth row.
+        Assert.Equal("3", _objXml.SelectSingleNode("//x:RowBreak/x:Row", _objNs).InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelStari_DelovniZvezekTabelaInCasIzvoza()
+        Dim _aSporocila As List(Of String) = Izvozi("Excel (stari izvoz)")
+        Assert.Equal("Želiš oblikovati izvoz v excel?", _aSporocila(0))
+        Assert.Matches("^[\d:.]+- [\d:.]+ = [\d:.]+$", _aSporocila(1))
+        Dim _sXml As String = File.ReadAllText(Datoteka("IzpisTEST.xls"))
+        Assert.Contains("ss:Name=""TABELA""", _sXml)
+        Assert.Equal({"Račun št. 7", "Žiga Šuštar", "Čevlji", "1234.5", "Plačano", "Šal", "42"}, Regex.Matches(_sXml, "<ss:Data [^>]*>([^<]*)<").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        Assert.Contains("<x:Row>3</x:Row>", _sXml)
+    End Sub
+
+    <Fact>
+    Public Sub Rtf_VsakaCelicaJeOdstavekNaSvojemMestuStraniVKodniStrani1250()
+        Izvozi("RTF")
+        Dim _aBajti As Byte() = File.ReadAllBytes(_sRtf)
+        Dim _sRtfBesedilo As String = _objCp1250.GetString(_aBajti)
+        Assert.StartsWith("{\rtf1\ansi\ansicpg1250", _sRtfBesedilo)
+        Assert.True(_aBajti.Skip(1).Select(Function(b, i) _aBajti.Skip(i + 1).Take(6).SequenceEqual(_objCp1250.GetBytes("Čevlji"))).Any(Function(b) b))
+        ' A cell is framed at x (CXC in twips; right-aligned it ends there), y from the top of the page
+        ' (9 mm margin, then the heights of the rows above), as wide as its text; \par ends it.
+        Dim _aCelice = Regex.Matches(_sRtfBesedilo, "\\pard\\pvpg\\phpg\\posx(-?\d+)\\posy(\d+)\\absw(\d+)\r?\n\\plain[^ ]* (\\cf\d+\\cbpat\d+)[^ ]* ([^\r\n]*)\r?\n\\par").Cast(Of Match).ToList
+        Assert.Equal({"Račun št. 7", "Žiga Šuštar", "Čevlji", "1.234,50", "Plačano", "Šal", "42,00"}, _aCelice.Select(Function(m) m.Groups(5).Value))
+        Assert.Equal({"510", "510", "1247", "1247", "1247", "624", "624"}, _aCelice.Select(Function(m) m.Groups(2).Value))
+        Assert.Equal({"0", "0", "8505", "0"}, {0, 2, 4, 5}.Select(Function(i) _aCelice(i).Groups(1).Value))
+        Assert.Equal(10773, CInt(_aCelice(1).Groups(1).Value) + CInt(_aCelice(1).Groups(3).Value), 1)
+        Assert.Equal(6804, CInt(_aCelice(3).Groups(1).Value) + CInt(_aCelice(3).Groups(3).Value), 1)
+        ' Blue (2) on yellow (7) of the header's colour table; the others black on white.
+        Assert.Equal({"\cf1\cbpat8", "\cf1\cbpat8", "\cf1\cbpat8", "\cf1\cbpat8", "\cf2\cbpat7", "\cf1\cbpat8", "\cf1\cbpat8"}, _aCelice.Select(Function(m) m.Groups(4).Value))
+        ' The lines are shapes across the page, the second page starts after \page.
+        Assert.Equal(3, Regex.Matches(_sRtfBesedilo, "\\shpleft0\\shptop\d+\\shpright10773").Count)
+        Assert.True(_sRtfBesedilo.IndexOf("\page") > _sRtfBesedilo.IndexOf("Plačano") And _sRtfBesedilo.IndexOf("\page") < _sRtfBesedilo.IndexOf("Šal"))
+        Assert.Matches("\\par\r?\n}}$", _sRtfBesedilo)
+    End Sub
+
+    <Fact>
+    Public Sub RtfTabela_VrsticeSoVrsticeTabele()
+        Izvozi("RTF (tabela)")
+        Dim _sRtfBesedilo As String = File.ReadAllText(_sRtf, _objCp1250)
+        Assert.StartsWith("{\rtf1\ansi\ansicpg1250", _sRtfBesedilo)
+        Dim _aVrstice = Regex.Matches(_sRtfBesedilo, "\\trowd(.*?)\\row ", RegexOptions.Singleline).Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToList
+        Assert.Equal(5, _aVrstice.Count)
+        Dim Besedila = Function(_sVrstica As String) String.Join("|", Regex.Matches(_sVrstica, "\\q[lrc] ([^\r\n]*)").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        Assert.Equal({"Račun št. 7|Žiga Šuštar", "", "Čevlji|1.234,50|Plačano", "", "Šal|42,00"}, _aVrstice.Select(Besedila))
+        ' A left cell followed by a right one ends halfway between them when neither has a width, the
+        ' last one at the full width.
+        Assert.Equal({"3240", "6480", "11000"}, Regex.Matches(_aVrstice(2), "\\cellx(\d+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        Assert.Contains("\clbrdrb\brdrs", _aVrstice(1))
+        Assert.Contains("\clbrdrt\brdrdb", _aVrstice(3))
+        Assert.True(_sRtfBesedilo.IndexOf("\page") > _sRtfBesedilo.IndexOf("Plačano") And _sRtfBesedilo.IndexOf("\page") < _sRtfBesedilo.IndexOf("Šal"))
+    End Sub
+
+    <Fact>
+    Public Sub Word_VrstaZaVrstoSPresledkiDoStolpcev()
+        Izvozi("Word")
+        Dim _aVrstice As String() = File.ReadAllLines(Datoteka("IzpisTEST.doc"))
+        Assert.Equal(5, _aVrstice.Length)
+        Assert.Matches("^Račun št\. 7 +Žiga Šuštar$", _aVrstice(0))
+        Assert.Matches("^_{20,}$", _aVrstice(1))
+        Assert.Matches("^Čevlji +1\.234,50Plačano$", _aVrstice(2))
+        Assert.Matches("^_{20,}$", _aVrstice(3))
+        Assert.Matches("^Šal +42,00$", _aVrstice(4))
+    End Sub
+
+    <Fact>
+    Public Sub Pdf_DveStraniBesediloInBarveCelice()
+        Izvozi("PDF")
+        Dim _sPdf As String = _objCp1250.GetString(File.ReadAllBytes(Datoteka("IzpisTEST.pdf")))
+        Assert.StartsWith("%PDF-1.4", _sPdf)
+        Assert.Contains("/Type /Pages /Count 2", _sPdf)
+        Dim _sBesedilo As String = PdfBesedilo(Datoteka("IzpisTEST.pdf"))
+        For Each _sCelica As String In {"Račun št. 7", "Žiga Šuštar", "Čevlji", "1.234,50", "Plačano", "Šal", "42,00"}
+            Assert.Contains(_sCelica, _sBesedilo)
+        Next
+        If _sBesedilo.Contains(vbFormFeed) Then Assert.Contains("Šal", Split(_sBesedilo, vbFormFeed)(1))
+        ' The cell Plačano is filled yellow and written in blue; the frame of its four sides is drawn.
+        Assert.Matches("1 1 0 rg [\d.]+ [\d.]+ 85\.039 [\d.]+ re f", _sPdf)
+        Assert.Contains("0 0 1 rg", _sPdf)
+        Assert.Equal(4 + 3, Regex.Matches(_sPdf, " l S").Count)
+    End Sub
+
+    <Fact>
+    Public Sub OpenOffice_RtfSeOdpreVOpenOfficuZLogotipom()
+        Try
+            Baza.Vrstice("SELECT ImeSlike FROM LOGOTIPI WHERE 1=0")
+        Catch ex As SqlClient.SqlException
+            Izvedi("CREATE TABLE LOGOTIPI (ImeSlike VARCHAR(100), Podatki VARBINARY(MAX))")
+        End Try
+        Izvedi("DELETE FROM LOGOTIPI WHERE ImeSlike='TestLogo.png'")
+        Using _objSlika As New Bitmap(40, 20), _objTok As New MemoryStream
+            _objSlika.Save(_objTok, Imaging.ImageFormat.Png)
+            Using _objPovezava As New SqlClient.SqlConnection(AppVars._gsBaza), _objUkaz As New SqlClient.SqlCommand("INSERT INTO LOGOTIPI (ImeSlike, Podatki) VALUES ('TestLogo.png', @PODATKI)", _objPovezava)
+                _objPovezava.Open()
+                _objUkaz.Parameters.Add("@PODATKI", SqlDbType.VarBinary, -1).Value = _objTok.ToArray
+                _objUkaz.ExecuteNonQuery()
+            End Using
+        End Using
+        Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'OPENOFFICE', '1')")
+        Dim _objDT As DataTable = Izpis()
+        Dodaj(_objDT, 1, 20, {"/SLIKA/;TestLogo.png", Pisava, "L", 0})
+        _objDT.Rows(_objDT.Rows.Count - 1)("CurrentX2") = 40
+
+        Izvozi("RTF", _objDT)
+        ' The document open in OpenOffice is the RTF, with the logo saved beside it, 40 x 20 mm
+        ' (its size in points times 37, in 1/100 mm).
+        Dim _objDokument As Object = ExportOpenOffice.ThisComponent()
+        Assert.Equal(1, _objDokument.getGraphicObjects().getCount())
+        Dim _objLogo As Object = _objDokument.getGraphicObjects().getByIndex(0)
+        Assert.Equal(ExportOpenOffice.ConvertToURL(Path.Combine(CurDir(), "TestLogo.png")), _objLogo.GraphicURL)
+        Assert.True(File.Exists(Path.Combine(CurDir(), "TestLogo.png")))
+        Assert.Equal(New Integer() {4196, 2098}, {_objLogo.getSize().Width, _objLogo.getSize().Height})
+        Dim _sKopija As String = Datoteka("kopija.rtf")
+        _objDokument.storeToURL(ExportOpenOffice.ConvertToURL(_sKopija), Nothing)
+        Assert.StartsWith(File.ReadAllText(_sRtf, _objCp1250), File.ReadAllText(_sKopija, _objCp1250))
+        Assert.Contains("Čevlji", File.ReadAllText(_sKopija, _objCp1250))
+    End Sub
+
+    <Fact>
+    Public Sub TiskajNeposredno_BesediloPoStolpcihInPomikPapirjaZaStranjo()
+        Dim _sPrn As String = Path.Combine(Path.GetTempPath(), "Matricni-Epson.prn")
+        If File.Exists(_sPrn) Then File.Delete(_sPrn)
+        Using Dialogi.Odgovori(Function(f)
+                                   If TypeOf f IsNot DokumentIzbTisk Then Return False
+                                   CType(f, DokumentIzbTisk)._objPrintersCB.Text = "Matricni-Epson"
+                                   CType(f, DokumentIzbTisk).NumericUpDown1.Value = 1
+                                   CType(f, DokumentIzbTisk)._objTiskaj.PerformClick()
+                                   Return True
+                               End Function)
+            Using _objPredogled As New HiBrowsePreview
+                _objPredogled._objMojDT = Izpis()
+                _objPredogled.Show()
+                _objPredogled._objNeposrednoTSB.PerformClick()
+            End Using
+        End Using
+        ' No lp here: the printer's file. Epson's start (reset, table, draft, pica, no condensed),
+        ' then a row for each line, 10 characters to the inch from the left margin.
+        Dim _sPricakovano As String = Chr(27) & "@" & Chr(27) & "t" & Chr(1) & Chr(27) & "x" & Chr(0) & Chr(27) & "P" & Chr(18) &
+            vbCrLf & "Račun št. 7".PadRight(64) & "Žiga Šuštar" &
+            vbCrLf & New String("-"c, 75) &
+            vbCrLf & "Čevlji".PadRight(39) & "1.234,50".PadRight(20) & "Plačano" & Chr(12) &
+            vbCrLf & New String("="c, 75) &
+            vbCrLf & "Šal".PadRight(42) & "42,00" & Chr(12)
+        Assert.Equal(_sPricakovano, File.ReadAllText(_sPrn, _objCp1250))
+    End Sub
+#End Region
+
+#Region "Pravila"
+    <Theory>
+    <InlineData(-1, 0, 0, "F", 1)>
+    <InlineData(-1, 0, 0, "B", 8)>
+    <InlineData(0, 0, 0, "B", 1)>
+    <InlineData(250, 240, 10, "F", 7)>
+    <InlineData(0, 0, 140, "F", 9)>
+    <InlineData(100, 100, 100, "B", 15)>
+    <InlineData(200, 200, 200, "B", 16)>
+    <InlineData(120, 10, 5, "F", 13)>
+    Public Sub VrniBarvoRTF_NajblizjaBarvaTabeleBrezBarveCrnoNaBelem(ByVal _nR As Integer, ByVal _nG As Integer, ByVal _nB As Integer, ByVal _sVrsta As String, ByVal _nIndeks As Integer)
+        Dim _objBarva As Color = If(_nR < 0, Color.Empty, Color.FromArgb(_nR, _nG, _nB))
+        Assert.Equal(_nIndeks, Exporti._VrniBarvoRTF(_objBarva, _sVrsta))
+    End Sub
+
+    <Theory>
+    <InlineData("Izvoz", "", "Izvoz.xls")>
+    <InlineData("Izvoz", "1", "Izvoz.xlsx")>
+    <InlineData("Izvoz.xls", "1", "Izvoz.xls")>
+    <InlineData("Izvoz.xlsx", "0", "Izvoz.xlsx")>
+    Public Sub CreateExcelFile1_KoncnicaIzImenaSicerPoNastavitviOFFICE2007(ByVal _sIme As String, ByVal _sOffice2007 As String, ByVal _sDatoteka As String)
+        If _sOffice2007 <> "" Then Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'OFFICE2007', '" & _sOffice2007 & "')")
+        ' The file of an earlier export is replaced, not added to.
+        File.WriteAllText(Datoteka(_sDatoteka), "staro")
+        Exporti._CreateExcelFile1(Datoteka(_sIme), Izpis())
+        Assert.Equal({_sDatoteka}, Directory.GetFiles(_sMapa).Select(Function(f) Path.GetFileName(f)))
+        Assert.StartsWith("<html", File.ReadAllText(Datoteka(_sDatoteka)))
+    End Sub
+
+    <Fact>
+    Public Sub IzvozExcelHtml_OdprtaDatotekaOstaneDoklerJeUporabnikNeZapre()
+        Dim _sDatoteka As String = Datoteka("Odprta.xls")
+        File.WriteAllText(_sDatoteka, "staro")
+        Dim _objOdprta As New FileStream(_sDatoteka, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        Assert.True(Exporti._IsFileOpen(_sDatoteka))
+        Assert.False(Exporti._IsFileOpen(Datoteka("Ni.xls")))
+
+        ' Abort leaves it as it is; Retry after it is closed writes the export.
+        Dim _aOdgovori As New Queue(Of String)({"_AbortButton", "_RetryButton"})
+        Using Dialogi.Odgovori(Function(f)
+                                   If TypeOf f IsNot MojMsgBox Then Return False
+                                   Assert.Equal("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!", CType(f, MojMsgBox).RichTextBox1.Text)
+                                   If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
+                                   CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
+                                   Return True
+                               End Function)
+            Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
+            _objOdprta.Close()
+            File.SetLastWriteTime(_sDatoteka, #1/1/2020#)
+            Assert.Equal("staro", File.ReadAllText(_sDatoteka))
+            _objOdprta = New FileStream(_sDatoteka, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
+        End Using
+        Assert.Empty(_aOdgovori)
+        Assert.Contains("Čevlji", File.ReadAllText(_sDatoteka))
+    End Sub
+
+    <Fact>
+    Public Sub SifrantF3All_ExcelGreVMapoIzpisov()
+        Dim _aSporocila As New List(Of String)
+        Using Odgovarjaj(_aSporocila)
+            Using _objSifrant As New SifrantF3All
+                _objSifrant._sSifrant = "VALUTE"
+                _objSifrant._objF3DT.Columns.Add("SIFRA")
+                _objSifrant._objF3DT.Columns.Add("NAZIV")
+                _objSifrant._objF3DT.Rows.Add("CHF", "Švicarski frank")
+                _objSifrant._objF3DT.Rows.Add("EUR", "Evro")
+                _objSifrant._objButtonExcel.PerformClick()
+            End Using
+        End Using
+        Assert.Empty(_aSporocila)
+        Dim _sHtml As String = File.ReadAllText(Datoteka("VALUTETEST.xls"))
+        Assert.Contains("<TD><B>SIFRA</B></TD><TD><B>NAZIV</B></TD>", _sHtml)
+        Assert.Contains("<TR><TD align='left' NOWRAP>CHF</TD><TD align='left' NOWRAP>Švicarski frank</TD></TR>", _sHtml)
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,68 @@
+''' <summary>
+''' The data jobs every screen rests on, against the SQL Server stand-in: global settings,
+''' translations, the generic INSERT and a batch in one transaction.
+''' </summary>
+Public Class PodatkiTests
+    Public Sub New()
+        Baza.Povezi()
+    End Sub
+
+    <Fact>
+    Public Sub VARGLOB_PrviKlicBereNastavitevIzBaze()
+        AppVars._gobjGlobnNastDT = New DataTable
+        Assert.Equal("2", AppVars._VARGLOB("STKOPI", "N"))
+        Assert.Equal("0", AppVars._VARGLOB("zakljucekposlovnegadne", "N"))
+    End Sub
+
+    <Fact>
+    Public Sub VARGLOB_ZapiseVrednostInUstvariManjkajocoNastavitev()
+        AppVars._VARGLOB("KRAJ_SEDEZA", "S", "Maribor")
+        Assert.Equal("Maribor", Baza.Vrstice("select vrednost from globnast where spremenljivka='KRAJ_SEDEZA'").Rows(0)(0))
+
+        Assert.Equal("False", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
+        Dim _objDT As DataTable = Baza.Vrstice("select tip, vrednost, labela from globnast where spremenljivka='TESTNA_LOGICNA'")
+        Assert.Equal(1, _objDT.Rows.Count)
+        Assert.Equal("L|0|C", String.Join("|", _objDT.Rows(0).ItemArray))
+        AppVars._gobjGlobnNastDT = New DataTable
+        Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L", "1"))
+        Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
+    End Sub
+
+    <Fact>
+    Public Sub Prevedi_VrnePrevodAliZapiseNeznanoBesedo()
+        AppVars._gsTipPrevoda = "EN"
+        Try
+            Assert.Equal("Warning", Prevodi._Prevedi("&Opozorilo"))
+            Assert.Equal("Opozorilo", Prevodi._Prevedi_VSlo("Warning"))
+            Assert.Equal("Neznana beseda", Prevodi._Prevedi("Neznana beseda"))
+            Assert.Equal(1, Baza.Vrstice("select * from slovar where slobeseda='Neznana beseda' and tip='EN' and prebeseda=''").Rows.Count)
+        Finally
+            AppVars._gsTipPrevoda = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MojINSERT_ZapiseVrsticoInManjkajociStolpecDobiPrivzeto()
+        Dim _aPolja As New ArrayList From {
+            New INSERTTabele._MojInsObj("slobeseda", "Vnos d'Or", INSERTTabele.TipOvejci.Niz),
+            New INSERTTabele._MojInsObj("tip", "FR", INSERTTabele.TipOvejci.Niz)}
+        INSERTTabele._MojINSERT("slovar", _aPolja)
+        Dim _objDT As DataTable = Baza.Vrstice("select prebeseda from slovar where slobeseda='Vnos d''Or' and tip='FR'")
+        Assert.Equal(1, _objDT.Rows.Count)
+        Assert.Equal("", _objDT.Rows(0)(0))
+        Assert.Equal("insert into slovar values('Vnos d''Or', 'FR', '')", INSERTTabele._MojINSERTVrniNiz("slovar", _aPolja))
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteSqlTransaction_ShraniVseAliNic()
+        Using _objBaza As New HDABase("P", 120)
+            Assert.True(_objBaza._ExecuteSqlTransaction({"insert into slovar values('Paket A','DE','x')", "", "insert into slovar values('Paket B','DE','y')"}))
+            Assert.False(_objBaza._ExecuteSqlTransaction({"insert into slovar values('Paket C','DE','z')", "insert into ni_tabele values(1)"}))
+        End Using
+        Assert.Equal("Paket A,Paket B", String.Join(",", Baza.Vrstice("select slobeseda from slovar where tip='DE' order by slobeseda").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
+        Using _objDic As New HDABase("D", 120)
+            Assert.True(_objDic._ExecuteSqlTransaction(Nothing, "create table preizkus (a int); insert into preizkus values (1)"))
+        End Using
+        Assert.Equal(1, Baza.Vrstice("select a from preizkus", "D").Rows.Count)
+    End Sub
+End Class
