@@ -218,9 +218,9 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Izvozi prikazano tabelo z izbranim izvozom v datoteko Izpis&lt;uporabnik&gt; v mapi _gsPotDoIzpisov (končnico
-    ''' doda izvoz). RTF izvoza pišeta v svojo T_HRTF&lt;uporabnik&gt;.rtf in jo odpreta v Wordu ali, z nastavitvijo
-    ''' OPENOFFICE, v OpenOfficu.
+    ''' Izvozi prikazano tabelo z izbranim izvozom v datoteko Izpis&lt;uporabnik&gt; s končnico izvoza v mapi
+    ''' _gsPotDoIzpisov. RTF izvoza pišeta v svojo T_HRTF&lt;uporabnik&gt;.rtf v tekoči mapi in jo odpreta v Wordu
+    ''' ali, z nastavitvijo OPENOFFICE, v OpenOfficu.
     ''' </summary>
     Private Sub _objIzvozTSDDB_DropDownItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles _objIzvozTSDDB.DropDownItemClicked
         Dim _sIme As String = IO.Path.Combine(_gsPotDoIzpisov, "Izpis" & _gsUporabnik)

@@ -22,3 +22,44 @@ Module Dialogi
         Return _objTimer
     End Function
 End Module
+
+''' <summary>
+''' A main window of the test's own in AppVars._MDIParent, shown as the program shows it or only made
+''' (the dialogs size themselves by it). The document forms open in it as MDI children, whose buttons
+''' click only while it is shown and enabled; one another test left behind may be neither. Shown, its
+''' Load sets the user and the application as the start does. Dispose closes it with its children and
+''' puts back the main window that was there before, and, after a shown one, the user and the
+''' application.
+''' </summary>
+Public NotInheritable Class GlavnoOkno
+    Implements IDisposable
+
+    Private ReadOnly _objPrejsnje As MDIParent = AppVars._MDIParent
+    Private ReadOnly _sUporabnik As String = AppVars._gsUporabnik
+    Private ReadOnly _sAplik As String = AppVars._gsAplik
+    Private ReadOnly _objOkno As New MDIParent
+    Private ReadOnly _bPokazano As Boolean
+
+    Public Sub New(ByVal _bPokazi As Boolean)
+        AppVars._MDIParent = _objOkno
+        _bPokazano = _bPokazi
+        If _bPokazi Then
+            _objOkno.Show()
+            Application.DoEvents()
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            ' The children close first, while the user who holds their documents is still the same.
+            _objOkno.Close()
+            _objOkno.Dispose()
+        Finally
+            AppVars._MDIParent = _objPrejsnje
+            If _bPokazano Then
+                AppVars._gsUporabnik = _sUporabnik
+                AppVars._gsAplik = _sAplik
+            End If
+        End Try
+    End Sub
+End Class

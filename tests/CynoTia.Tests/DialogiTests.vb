@@ -9,9 +9,18 @@ Imports System.Reflection
 ''' fills it: it gets the focus, the text is typed, and it loses the focus and is validated.
 ''' </summary>
 Public Class DialogiTests
+    Implements IDisposable
+
+    Private ReadOnly _objGlavno As GlavnoOkno
+
     Public Sub New()
         Baza.Povezi()
-        If AppVars._MDIParent Is Nothing Then AppVars._MDIParent = New MDIParent
+        ' The dialogs size and place themselves by the main window: one of the test's own, not shown.
+        _objGlavno = New GlavnoOkno(False)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _objGlavno.Dispose()
     End Sub
 
 #Region "Pomočniki"

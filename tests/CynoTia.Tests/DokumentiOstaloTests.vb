@@ -551,6 +551,9 @@ Public Class DokumentiOstaloTests
             Assert.Equal(1, _objDok._objPostavkeDT.Rows.Count)
             Assert.Equal("", Baza.Vrstice("SELECT UPORABNIK FROM PROMET WHERE STEVILKA='2024X10000001'").Rows(0)(0))
 
+            ' The copy is numbered after the last order of unit 10 of 2024, whichever other tests saved.
+            Dim _sNova As String = "2024X10" & Format(CInt(Baza.Vrstice("SELECT MAX(ZAPOBRE) FROM PROMET WHERE LETO=2024 AND SUBSTRING(STEVILKA,5,3)='X10'").Rows(0)(0)) + 1, "000000")
+            Dim _sPrej As String = String.Join(",", Stolpec(Baza.Vrstice("SELECT STEVILKA FROM PROMET WHERE NALOGA='Sejem pohištva'"), "STEVILKA").Select(Function(n) "'" & n & "'"))
             Using Dialogi.Odgovori(Function(f)
                                        If TypeOf f IsNot DokumentIzbTisk Then Return False
                                        CType(f, DokumentIzbTisk)._objPrekini.PerformClick()
@@ -558,10 +561,10 @@ Public Class DokumentiOstaloTests
                                    End Function)
                 Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
             End Using
-            Dim _objNovi As DataTable = Baza.Vrstice("SELECT STEVILKA, POTNIK, KRAJ, DATUM FROM PROMET WHERE NALOGA='Sejem pohištva' AND STEVILKA<>'2024X10000001'")
+            Dim _objNovi As DataTable = Baza.Vrstice("SELECT STEVILKA, POTNIK, KRAJ, DATUM FROM PROMET WHERE NALOGA='Sejem pohištva' AND STEVILKA NOT IN (" & _sPrej & ")")
             Assert.Equal(1, _objNovi.Rows.Count)
-            Assert.Equal("2024X10000002|P03|R03|" & #5/13/2024#.ToString, String.Join("|", _objNovi.Rows(0).ItemArray))
-            Assert.Equal({"Vozovnica Ljubljana - Zagreb"}, Stolpec(Baza.Vrstice("SELECT OPIS FROM PROMET_STROSKI WHERE STEVILKA='2024X10000002'"), "OPIS"))
+            Assert.Equal(_sNova & "|P03|R03|" & #5/13/2024#.ToString, String.Join("|", _objNovi.Rows(0).ItemArray))
+            Assert.Equal({"Vozovnica Ljubljana - Zagreb"}, Stolpec(Baza.Vrstice("SELECT OPIS FROM PROMET_STROSKI WHERE STEVILKA='" & _sNova & "'"), "OPIS"))
             Assert.Equal(1, Baza.Vrstice("SELECT * FROM PROMET_STROSKI WHERE STEVILKA='2024X10000001'").Rows.Count)
         Finally
             _objDok.Close()

@@ -13,23 +13,33 @@ Public Class DokumentiTests
     Implements IDisposable
 
     Private ReadOnly _aSporocila As New List(Of String)
+    Private ReadOnly _sLeto As String = AppVars._gsLetoKnjizenja
+    Private ReadOnly _sZakleniDo As String = AppVars._gsZakleniObdDo
+    Private ReadOnly _objGlavno As GlavnoOkno
 
+    ''' <summary>
+    ''' Each test has a shown main window of its own: one another class left behind may be hidden or
+    ''' disabled, and then the buttons of the document forms would not click.
+    ''' </summary>
     Public Sub New()
         Baza.Povezi()
         AppVars._gsLetoKnjizenja = "2024"
         AppVars._gsZakleniObdDo = ""
-        If AppVars._MDIParent Is Nothing OrElse AppVars._MDIParent.IsDisposed Then
-            AppVars._MDIParent = New MDIParent
-            AppVars._MDIParent.Show()
-        End If
+        _objGlavno = New GlavnoOkno(True)
         AppVars._gsUporabnik = "TEST"
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each _objOkno As Form In AppVars._MDIParent.MdiChildren
-            _objOkno.Close()
-            _objOkno.Dispose()
-        Next
+        Try
+            For Each _objOkno As Form In AppVars._MDIParent.MdiChildren
+                _objOkno.Close()
+                _objOkno.Dispose()
+            Next
+        Finally
+            _objGlavno.Dispose()
+            AppVars._gsLetoKnjizenja = _sLeto
+            AppVars._gsZakleniObdDo = _sZakleniDo
+        End Try
     End Sub
 
 #Region "Pomoč"
@@ -180,35 +190,40 @@ Public Class DokumentiTests
 
     <Fact>
     Public Sub Seznam_IsceInRazvrscaNaStrezniku_LetoOmejiSeznam()
-        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2023X00000001', 2023, 1, '', '2023-11-20', 'P01', 'Lanski nalog', 'R01')")
-        Dim _objDok As Dokumenti = Odpri("PROMET")
-        Seznam(_objDok)
+        ' An order of a year of its own, which no other test writes.
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2019X00000001', 2019, 1, '', '2019-11-20', 'P01', 'Star nalog', 'R01')")
+        Try
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            Seznam(_objDok)
 
-        ' Typing searches on the sorted column (the number, newest first): the list starts there.
-        _objDok.ToolStripTextBox1.Text = "2024X00000002"
-        Application.DoEvents()
-        Assert.Equal("2024X00000002", Trenutni(_objDok))
-        Assert.Contains(" and leto =2024 and (STEVILKA like '2024X00000002' or STEVILKA <= '2024X00000002') ORDER BY STEVILKA DESC, ZAPOBRE DESC", _objDok._sSqlSeznam)
-        Assert.DoesNotContain("2024X10000001", Stevilke(_objDok))
+            ' Typing searches on the sorted column (the number, newest first): the list starts there.
+            _objDok.ToolStripTextBox1.Text = "2024X00000002"
+            Application.DoEvents()
+            Assert.Equal("2024X00000002", Trenutni(_objDok))
+            Assert.Contains(" and leto =2024 and (STEVILKA like '2024X00000002' or STEVILKA <= '2024X00000002') ORDER BY STEVILKA DESC, ZAPOBRE DESC", _objDok._sSqlSeznam)
+            Assert.DoesNotContain("2024X10000001", Stevilke(_objDok))
 
-        ' A header click sorts by that column in the database; a date then searches from that day.
-        KlikGlave(_objDok, "DATUM")
-        Assert.EndsWith(" and leto=2024 ORDER BY  DATUM ASC", _objDok._sSqlSeznam)
-        Assert.Equal("Datum", _objDok.ToolStripLabel2.Text)
-        Dim _aDatumi As List(Of Date) = _objDok._objSeznamDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDate(r.DataBoundItem("DATUM"))).ToList()
-        Assert.Equal(_aDatumi.OrderBy(Function(d) d).ToList(), _aDatumi)
-        _objDok.ToolStripTextBox1.Text = "2024-05-01"
-        Application.DoEvents()
-        Assert.Equal("2024X10000001", Trenutni(_objDok))
-        Assert.Contains(" and DATUM >= '2024-05-01' ORDER BY DATUM ASC, ZAPOBRE ASC", _objDok._sSqlSeznam)
+            ' A header click sorts by that column in the database; a date then searches from that day.
+            KlikGlave(_objDok, "DATUM")
+            Assert.EndsWith(" and leto=2024 ORDER BY  DATUM ASC", _objDok._sSqlSeznam)
+            Assert.Equal("Datum", _objDok.ToolStripLabel2.Text)
+            Dim _aDatumi As List(Of Date) = _objDok._objSeznamDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDate(r.DataBoundItem("DATUM"))).ToList()
+            Assert.Equal(_aDatumi.OrderBy(Function(d) d).ToList(), _aDatumi)
+            _objDok.ToolStripTextBox1.Text = "2024-05-01"
+            Application.DoEvents()
+            Assert.Equal("2024X10000001", Trenutni(_objDok))
+            Assert.Contains(" and DATUM >= '2024-05-01' ORDER BY DATUM ASC, ZAPOBRE ASC", _objDok._sSqlSeznam)
 
-        ' The year box: empty lists every year, a year only that one.
-        LetoSeznama(_objDok, "")
-        Assert.Contains("2023X00000001", Stevilke(_objDok))
-        Assert.Contains("2024X00000001", Stevilke(_objDok))
-        Assert.DoesNotContain("leto", _objDok._sSqlSeznam)
-        LetoSeznama(_objDok, "2023")
-        Assert.Equal({"2023X00000001"}, Stevilke(_objDok).ToArray())
+            ' The year box: empty lists every year, a year only that one.
+            LetoSeznama(_objDok, "")
+            Assert.Contains("2019X00000001", Stevilke(_objDok))
+            Assert.Contains("2024X00000001", Stevilke(_objDok))
+            Assert.DoesNotContain("leto", _objDok._sSqlSeznam)
+            LetoSeznama(_objDok, "2019")
+            Assert.Equal({"2019X00000001"}, Stevilke(_objDok).ToArray())
+        Finally
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2019X00000001'")
+        End Try
     End Sub
 
     <Fact>
@@ -274,30 +289,40 @@ Public Class DokumentiTests
 
     <Fact>
     Public Sub Dobavnica_IzbrisanaVrsticaSeShrani_BrisiVseInObnovi()
-        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
-        OdpriIzSeznama(_objDok, "2024D00000001")
-        Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
-        Assert.Equal(Format(34, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
+        ' A delivery note of its own, as the sample 2024D00000001 is: the layout tests print that one.
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA, NASLOV, OPOMBA, Picture1Path) VALUES ('2024D70000001', 2024, 1, '', '2024-05-06', 'Gradnje Kos d.o.o.', N'Celovška 10, Ljubljana', N'Dostava na gradbišče', '')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000001', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 200, 0.12, 24)")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000001', 2, 'MATICA-M8', 'Matica M8', 'KOS', 200, 0.05, 10)")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000001', 3, '', 'Dostava do 10. ure', '', 0, 0, 0)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000001")
+            Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
+            Assert.Equal(Format(34, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
 
-        ' Delete all, then restore: the lines come back as saved.
-        Using Odgovarjaj()
-            _objDok._objBTBrisiVse.PerformClick()
-            Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
-            _objDok._objBTNObnovi.PerformClick()
-        End Using
-        Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
+            ' Delete all, then restore: the lines come back as saved.
+            Using Odgovarjaj()
+                _objDok._objBTBrisiVse.PerformClick()
+                Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+                _objDok._objBTNObnovi.PerformClick()
+            End Using
+            Assert.Equal(3, _objDok._objPostavkeDT.Rows.Count)
 
-        Using Odgovarjaj()
-            Vrstica(_objDok, 1)
-            _objDok._objBTNBrisi.PerformClick()
-        End Using
-        Assert.Equal(2, _objDok._objPostavkeDT.Rows.Count)
-        Assert.Equal(Format(24, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
-        Using Odgovarjaj()
-            Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
-        End Using
+            Using Odgovarjaj()
+                Vrstica(_objDok, 1)
+                _objDok._objBTNBrisi.PerformClick()
+            End Using
+            Assert.Equal(2, _objDok._objPostavkeDT.Rows.Count)
+            Assert.Equal(Format(24, "#,##0.00"), _objDok._objSumeLV.Items(0).Text)
+            Using Odgovarjaj()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
 
-        Assert.Equal({"1|VIJAK-M8", "2|"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D00000001' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+            Assert.Equal({"1|VIJAK-M8", "2|"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D70000001' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000001'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000001'")
+        End Try
     End Sub
 
     <Fact>
@@ -309,25 +334,46 @@ Public Class DokumentiTests
         Assert.True(_objDok.IsDisposed)
         Assert.Equal("", Vrednost("SELECT UPORABNIK FROM PROMET WHERE STEVILKA='2024X10000001'"))
 
+        Dim _sUporabnik As String = Vrednost("SELECT UPORABNIK FROM DOBAVNICA WHERE STEVILKA='2024D00000002'").ToString
         Izvedi("UPDATE DOBAVNICA SET UPORABNIK='DRUGI' WHERE STEVILKA='2024D00000002'")
-        Dim _objDob As Dokumenti = Odpri("DOBAVNICA")
-        OdpriIzSeznama(_objDob, "2024D00000002")
-        Assert.Contains("Dokument 2024D00000002 ima odprt uporabnik DRUGI!", _aSporocila)
-        Assert.Equal("NOV", mDic._VAR("STARNOV", _objDob))
-        _objDob.Close()
-        Assert.Equal("DRUGI", Vrednost("SELECT UPORABNIK FROM DOBAVNICA WHERE STEVILKA='2024D00000002'"))
+        Try
+            Dim _objDob As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDob, "2024D00000002")
+            Assert.Contains("Dokument 2024D00000002 ima odprt uporabnik DRUGI!", _aSporocila)
+            Assert.Equal("NOV", mDic._VAR("STARNOV", _objDob))
+            _objDob.Close()
+            Assert.Equal("DRUGI", Vrednost("SELECT UPORABNIK FROM DOBAVNICA WHERE STEVILKA='2024D00000002'"))
+        Finally
+            ' The other user's lock goes, so the sample note opens again for the other tests.
+            Izvedi("UPDATE DOBAVNICA SET UPORABNIK='" & _sUporabnik & "' WHERE STEVILKA='2024D00000002'")
+        End Try
     End Sub
 #End Region
 
 #Region "Pravila"
+    ''' <summary>
+    ''' _sObstojece: documents the test writes first (number, comma, number ...), of a year no other
+    ''' test writes, so the case holds whatever the other tests saved: the last of unit 10, and a higher
+    ''' one of unit 00 in the same year, as the sample year 2024 has them.
+    ''' </summary>
     <Theory>
-    <InlineData("PROMET", "2024", "X", "60", "2024X60000001")>
-    <InlineData("PROMET", "2024", "X", "10", "2024X10000002")>
-    <InlineData("DOBAVNICA", "2023", "D", "00", "2023D00000001")>
-    Public Sub Stevilka_NovegaJeNaslednjaVLetuOznakiInEnoti(ByVal _sGlava As String, ByVal _sLeto As String, ByVal _sOznaka As String, ByVal _sEnota As String, ByVal _sPricakovana As String)
-        Dim _nZapobre As Integer
-        Assert.Equal(_sPricakovana, DokumentiModul._VrniNovoStevilko(_sGlava, _sLeto, _sOznaka, _sEnota, _nZapobre))
-        Assert.Equal(CInt(Right(_sPricakovana, 6)), _nZapobre)
+    <InlineData("PROMET", "2024", "X", "60", "", "2024X60000001")>
+    <InlineData("PROMET", "2020", "X", "10", "2020X10000001,2020X00000005", "2020X10000002")>
+    <InlineData("DOBAVNICA", "2023", "D", "00", "", "2023D00000001")>
+    Public Sub Stevilka_NovegaJeNaslednjaVLetuOznakiInEnoti(ByVal _sGlava As String, ByVal _sLeto As String, ByVal _sOznaka As String, ByVal _sEnota As String, ByVal _sObstojece As String, ByVal _sPricakovana As String)
+        Dim _aObstojece() As String = _sObstojece.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+        For Each _sStevilka As String In _aObstojece
+            Izvedi("INSERT INTO " & _sGlava & " (STEVILKA, LETO, ZAPOBRE, UPORABNIK) VALUES ('" & _sStevilka & "', " & _sLeto & ", " & CInt(Right(_sStevilka, 6)) & ", '')")
+        Next
+        Try
+            Dim _nZapobre As Integer
+            Assert.Equal(_sPricakovana, DokumentiModul._VrniNovoStevilko(_sGlava, _sLeto, _sOznaka, _sEnota, _nZapobre))
+            Assert.Equal(CInt(Right(_sPricakovana, 6)), _nZapobre)
+        Finally
+            For Each _sStevilka As String In _aObstojece
+                Izvedi("DELETE FROM " & _sGlava & " WHERE STEVILKA='" & _sStevilka & "'")
+            Next
+        End Try
     End Sub
 
     <Fact>

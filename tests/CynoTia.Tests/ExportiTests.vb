@@ -24,11 +24,6 @@ Public Class ExportiTests
     Public Sub New()
         Baza.Povezi()
         ' The exports read the user's settings (OFFICE2007, OPENOFFICE, the margins) from NASTAVITVE.
-        Try
-            Baza.Vrstice("SELECT VREDNOST FROM NASTAVITVE WHERE 1=0")
-        Catch ex As SqlClient.SqlException
-            Izvedi("CREATE TABLE NASTAVITVE (UPORABNIK VARCHAR(20), SPREMENLJIVKA VARCHAR(50), VREDNOST VARCHAR(50))")
-        End Try
         Izvedi("DELETE FROM NASTAVITVE WHERE UPORABNIK='TEST'")
         If Directory.Exists(_sMapa) Then Directory.Delete(_sMapa, True)
         Directory.CreateDirectory(_sMapa)
@@ -160,7 +155,8 @@ Public Class ExportiTests
         Assert.Contains("<TD  align='left' NOWRAP><B>Račun št. 7</B></TD><TD  align='left' NOWRAP>Žiga Šuštar</TD>", _sHtml)
         Assert.Contains("<TD   align='right'>1.234,50</TD>", _sHtml)
         Assert.Contains(">Šal</TD><TD   align='right'>42,00</TD>", _sHtml)
-        Assert.Equal(1, Regex.Matches(_sHtml, "bgcolor|style='color").Count \ 2)
+        Assert.Single(Regex.Matches(_sHtml, "bgcolor"))
+        Assert.Single(Regex.Matches(_sHtml, "style='color"))
     End Sub
 
     <Fact>
@@ -205,7 +201,7 @@ Public Class ExportiTests
         Dim _aBajti As Byte() = File.ReadAllBytes(_sRtf)
         Dim _sRtfBesedilo As String = _objCp1250.GetString(_aBajti)
         Assert.StartsWith("{\rtf1\ansi\ansicpg1250", _sRtfBesedilo)
-        Assert.True(_aBajti.Skip(1).Select(Function(b, i) _aBajti.Skip(i + 1).Take(6).SequenceEqual(_objCp1250.GetBytes("Čevlji"))).Any(Function(b) b))
+        Assert.DoesNotContain("Čevlji", Encoding.UTF8.GetString(_aBajti))
         ' A cell is framed at x (CXC in twips; right-aligned it ends there), y from the top of the page
         ' (9 mm margin, then the heights of the rows above), as wide as its text; \par ends it.
         Dim _aCelice = Regex.Matches(_sRtfBesedilo, "\\pard\\pvpg\\phpg\\posx(-?\d+)\\posy(\d+)\\absw(\d+)\r?\n\\plain[^ ]* (\\cf\d+\\cbpat\d+)[^ ]* ([^\r\n]*)\r?\n\\par").Cast(Of Match).ToList
@@ -270,11 +266,6 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub OpenOffice_RtfSeOdpreVOpenOfficuZLogotipom()
-        Try
-            Baza.Vrstice("SELECT ImeSlike FROM LOGOTIPI WHERE 1=0")
-        Catch ex As SqlClient.SqlException
-            Izvedi("CREATE TABLE LOGOTIPI (ImeSlike VARCHAR(100), Podatki VARBINARY(MAX))")
-        End Try
         Izvedi("DELETE FROM LOGOTIPI WHERE ImeSlike='TestLogo.png'")
         Using _objSlika As New Bitmap(40, 20), _objTok As New MemoryStream
             _objSlika.Save(_objTok, Imaging.ImageFormat.Png)
@@ -346,6 +337,21 @@ Public Class ExportiTests
     Public Sub VrniBarvoRTF_NajblizjaBarvaTabeleBrezBarveCrnoNaBelem(ByVal _nR As Integer, ByVal _nG As Integer, ByVal _nB As Integer, ByVal _sVrsta As String, ByVal _nIndeks As Integer)
         Dim _objBarva As Color = If(_nR < 0, Color.Empty, Color.FromArgb(_nR, _nG, _nB))
         Assert.Equal(_nIndeks, Exporti._VrniBarvoRTF(_objBarva, _sVrsta))
+    End Sub
+
+    <Theory>
+    <InlineData("Excel", "sl-SI", "1.234,50")>
+    <InlineData("Excel", "en-GB", "1,234.50")>
+    <InlineData("Excel (stari izvoz)", "sl-SI", "1.234,50")>
+    <InlineData("Excel (stari izvoz)", "en-GB", "1,234.50")>
+    Public Sub Excel_ZnesekVOblikiUporabnikoveKultureJeStevilo(ByVal _sIzvoz As String, ByVal _sKultura As String, ByVal _sZnesek As String)
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(_sKultura)
+        Dim _objDT As DataTable = Izpis()
+        _objDT.Rows(2)("Col2") = _sZnesek
+        Izvozi(_sIzvoz, _objDT)
+        Dim _sXml As String = File.ReadAllText(Datoteka("IzpisTEST.xls"))
+        Assert.Contains("<ss:Data ss:Type=""Number"">1234.5</ss:Data>", _sXml)
+        Assert.Contains("<NumberFormat ss:Format=""###,###,##0.00""/>", _sXml)
     End Sub
 
     <Theory>

@@ -15,19 +15,18 @@ Public Class GostiteljiTests
     Implements IClassFixture(Of SpletneStoritve), IDisposable
 
     Private ReadOnly _sPostaMapa As String = Environment.GetEnvironmentVariable("POSTA_MAPA")
+    Private ReadOnly _objGlavno As GlavnoOkno
 
     Public Sub New()
         Baza.Povezi()
-        ' The map sizes itself by the main window.
-        If AppVars._MDIParent Is Nothing OrElse AppVars._MDIParent.IsDisposed Then
-            AppVars._MDIParent = New MDIParent
-            AppVars._MDIParent.Show()
-        End If
+        ' The map sizes itself by the main window: a shown one of the test's own, closed after it.
+        _objGlavno = New GlavnoOkno(True)
         AppVars._gsUporabnik = "TEST"
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("POSTA_MAPA", _sPostaMapa)
+        _objGlavno.Dispose()
     End Sub
 
 #Region "Pomočniki"

@@ -3,8 +3,17 @@
 ''' translations, the generic INSERT and a batch in one transaction.
 ''' </summary>
 Public Class PodatkiTests
+    Implements IDisposable
+
+    ''' <summary>The program's cache of the global settings as it was, put back after each test.</summary>
+    Private ReadOnly _objNastavitve As DataTable = AppVars._gobjGlobnNastDT.Copy()
+
     Public Sub New()
         Baza.Povezi()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppVars._gobjGlobnNastDT = _objNastavitve
     End Sub
 
     <Fact>
@@ -16,16 +25,28 @@ Public Class PodatkiTests
 
     <Fact>
     Public Sub VARGLOB_ZapiseVrednostInUstvariManjkajocoNastavitev()
-        AppVars._VARGLOB("KRAJ_SEDEZA", "S", "Maribor")
-        Assert.Equal("Maribor", Baza.Vrstice("select vrednost from globnast where spremenljivka='KRAJ_SEDEZA'").Rows(0)(0))
+        ' The seat is a setting the document forms read: it gets its value back in the database.
+        Dim _sKraj As String = Baza.Vrstice("select vrednost from globnast where spremenljivka='KRAJ_SEDEZA'").Rows(0)(0).ToString
+        Try
+            AppVars._VARGLOB("KRAJ_SEDEZA", "S", "Maribor")
+            Assert.Equal("Maribor", Baza.Vrstice("select vrednost from globnast where spremenljivka='KRAJ_SEDEZA'").Rows(0)(0))
 
-        Assert.Equal("False", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
-        Dim _objDT As DataTable = Baza.Vrstice("select tip, vrednost, labela from globnast where spremenljivka='TESTNA_LOGICNA'")
-        Assert.Equal(1, _objDT.Rows.Count)
-        Assert.Equal("L|0|C", String.Join("|", _objDT.Rows(0).ItemArray))
-        AppVars._gobjGlobnNastDT = New DataTable
-        Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L", "1"))
-        Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
+            Assert.Equal("False", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
+            Dim _objDT As DataTable = Baza.Vrstice("select tip, vrednost, labela from globnast where spremenljivka='TESTNA_LOGICNA'")
+            Assert.Equal(1, _objDT.Rows.Count)
+            Assert.Equal("L|0|C", String.Join("|", _objDT.Rows(0).ItemArray))
+            AppVars._gobjGlobnNastDT = New DataTable
+            Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L", "1"))
+            Assert.Equal("True", AppVars._VARGLOB("TESTNA_LOGICNA", "L"))
+        Finally
+            For Each _sSQL As String In {"update globnast set vrednost='" & _sKraj.Replace("'", "''") & "' where spremenljivka='KRAJ_SEDEZA'",
+                                         "delete from globnast where spremenljivka='TESTNA_LOGICNA'"}
+                Using _objBaza As New HDABase("P", 120)
+                    _objBaza._sSQL = _sSQL
+                    _objBaza._ExecuteStoredProcedure()
+                End Using
+            Next
+        End Try
     End Sub
 
     <Fact>

@@ -27,13 +27,13 @@ Public Class ZagonProcesTests
     <Fact>
     Public Sub Zagon_ZUkaznoVrstico_PokazeSporociloInOdpreGlavnoOkno()
         Dim _sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CynoTia.exe")
-        Dim _sUkaz As String = "Firma|Server=127.0.0.1,1433;Database=CYNOTIA|Server=127.0.0.1,1433;Database=CYNOTIADIC|Server=127.0.0.1,1433;Database=CYNOTIAIZP"
+        Dim _sUkaz As String = "Firma|" & Baza._sStreznik & ";Database=CYNOTIA|" & Baza._sStreznik & ";Database=CYNOTIADIC|" & Baza._sStreznik & ";Database=CYNOTIAIZP"
         Using _objProgram As Process = Process.Start(New ProcessStartInfo("mono", """" & _sExe & """ """ & _sUkaz & """") With {.UseShellExecute = False})
             Try
                 Dim _sOK As String = CakajNaOkno("^OK$")
                 Assert.NotEqual("", _sOK)
                 Xdotool("mousemove --window " & _sOK & " 10 10 click 1")
-                Assert.NotEqual("", CakajNaOkno("^Firma;Server=127\.0\.0\.1,1433;Database=CYNOTIA$"))
+                Assert.NotEqual("", CakajNaOkno("^Firma;" & Baza._sStreznik.Replace(".", "\.") & ";Database=CYNOTIA$"))
             Finally
                 _objProgram.Kill()
             End Try
