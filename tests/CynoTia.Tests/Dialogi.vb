@@ -24,6 +24,35 @@ Module Dialogi
 End Module
 
 ''' <summary>
+''' Dialogi.Odgovori for a test. An answer that fails hides the form it answers and every form
+''' after it, and the failure is thrown when the answering ends; after _nSekund seconds every form still
+''' open is hidden. Either way a dialog the test did not expect ends the test instead of holding it.
+''' </summary>
+Public NotInheritable Class Odgovor
+    Implements IDisposable
+    Private ReadOnly _objCasovnik As Timer
+    Private _objNapaka As Exception
+
+    Public Sub New(ByVal _odgovor As Func(Of Form, Boolean), ByVal _nSekund As Integer)
+        Dim _dRok As Date = Now.AddSeconds(_nSekund)
+        _objCasovnik = Dialogi.Odgovori(Function(f)
+                                            Try
+                                                If _objNapaka Is Nothing And Now < _dRok Then Return _odgovor(f)
+                                            Catch ex As Exception
+                                                _objNapaka = ex
+                                            End Try
+                                            f.Hide()
+                                            Return False
+                                        End Function)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _objCasovnik.Dispose()
+        If _objNapaka IsNot Nothing Then Throw New InvalidOperationException("Answering a dialog failed.", _objNapaka)
+    End Sub
+End Class
+
+''' <summary>
 ''' A main window of the test's own in AppVars._MDIParent, shown as the program shows it or only made
 ''' (the dialogs size themselves by it). The document forms open in it as MDI children, whose buttons
 ''' click only while it is shown and enabled; one another test left behind may be neither. Shown, its

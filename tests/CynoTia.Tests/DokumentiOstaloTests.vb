@@ -55,6 +55,20 @@ Public Class DokumentiOstaloTests
             .OfType(Of Button).First(Function(b) Replace(b.Text, "&", "") = _sNapis)
     End Function
 
+    ''' <summary>The text of the message box _akcija shows, answered with OK.</summary>
+    Private Shared Function Sporocilo(ByVal _akcija As Action) As String
+        Dim _sSporocilo As String = ""
+        Using Dialogi.Odgovori(Function(f)
+                                   If TypeOf f IsNot MojMsgBox Then Return False
+                                   _sSporocilo = CType(f, MojMsgBox).RichTextBox1.Text
+                                   CType(f, MojMsgBox)._OKButton.PerformClick()
+                                   Return True
+                               End Function)
+            _akcija()
+        End Using
+        Return _sSporocilo
+    End Function
+
     ''' <summary>The document form of a type, as the menu opens it (on a new document).</summary>
     Private Shared Function OdpriFormo(ByVal _sOznaka As String, ByVal _sGlava As String, ByVal _sPostavke As String) As Dokumenti
         DokumentiModul._Izdelava_dok("dodaja", _sOznaka, "Test " & _sGlava, _sGlava, _sPostavke, False, "")
@@ -287,16 +301,7 @@ Public Class DokumentiOstaloTests
         Assert.Equal(1.0, DokumentiModul.Menjalnica("USD", "USD", #3/6/2024#), 6)
 
         ' Without a rate for that day the user is told, and the factor is 0.
-        Dim _sSporocilo As String = ""
-        Using Dialogi.Odgovori(Function(f)
-                                   If TypeOf f IsNot MojMsgBox Then Return False
-                                   _sSporocilo = CType(f, MojMsgBox).RichTextBox1.Text
-                                   CType(f, MojMsgBox)._OKButton.PerformClick()
-                                   Return True
-                               End Function)
-            Assert.Equal(0.0, DokumentiModul.Menjalnica("CHF", "EUR", #12/31/2023#))
-        End Using
-        Assert.Equal("Tečaj za CHF na dan 31.12.2023 ni vpisan!", _sSporocilo)
+        Assert.Equal("Tečaj za CHF na dan 31.12.2023 ni vpisan!", Sporocilo(Sub() Assert.Equal(0.0, DokumentiModul.Menjalnica("CHF", "EUR", #12/31/2023#))))
     End Sub
 
     <Fact>
@@ -387,16 +392,7 @@ Public Class DokumentiOstaloTests
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
             ' A new order has no number yet.
-            Dim _sSporocilo As String = ""
-            Using Dialogi.Odgovori(Function(f)
-                                       If TypeOf f IsNot MojMsgBox Then Return False
-                                       _sSporocilo = CType(f, MojMsgBox).RichTextBox1.Text
-                                       CType(f, MojMsgBox)._OKButton.PerformClick()
-                                       Return True
-                                   End Function)
-                Gumb(_objDok, "Akont.").PerformClick()
-            End Using
-            Assert.StartsWith("Najprej shrani nalog", _sSporocilo)
+            Assert.StartsWith("Najprej shrani nalog", Sporocilo(Sub() Gumb(_objDok, "Akont.").PerformClick()))
 
             Assert.True(_objDok._OdpriDokument("2024X00000002"))
             Assert.Same(_objDok._objAkontacBindingSource, _objDok._objAkontacDGV.DataSource)
@@ -527,16 +523,7 @@ Public Class DokumentiOstaloTests
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
             ' A new document has nothing to copy.
-            Dim _sSporocilo As String = ""
-            Using Dialogi.Odgovori(Function(f)
-                                       If TypeOf f IsNot MojMsgBox Then Return False
-                                       _sSporocilo = CType(f, MojMsgBox).RichTextBox1.Text
-                                       CType(f, MojMsgBox)._OKButton.PerformClick()
-                                       Return True
-                                   End Function)
-                Gumb(_objDok, "Kopiraj").PerformClick()
-            End Using
-            Assert.StartsWith("Najprej izberi shranjen dokument", _sSporocilo)
+            Assert.StartsWith("Najprej izberi shranjen dokument", Sporocilo(Sub() Gumb(_objDok, "Kopiraj").PerformClick()))
 
             ' The order of unit 10 is loaded from the list and copied; saved, it is a new order of that unit.
             _objDok._TabControl.SelectTab(1)
@@ -645,16 +632,7 @@ Public Class DokumentiOstaloTests
         Assert.StartsWith("%PDF-1.4", File.ReadAllText(_sPot))
         File.Delete(_sPot)
 
-        Dim _sSporocilo As String = ""
-        Using Dialogi.Odgovori(Function(f)
-                                   If TypeOf f IsNot MojMsgBox Then Return False
-                                   _sSporocilo = CType(f, MojMsgBox).RichTextBox1.Text
-                                   CType(f, MojMsgBox)._OKButton.PerformClick()
-                                   Return True
-                               End Function)
-            DokumentiModul._PreberiFileIzSQLServer(_sPot, "D:\Priloge\ni.pdf", False, "ni.pdf")
-        End Using
-        Assert.Equal("Datoteke ni.pdf ni v bazi!", _sSporocilo)
+        Assert.Equal("Datoteke ni.pdf ni v bazi!", Sporocilo(Sub() DokumentiModul._PreberiFileIzSQLServer(_sPot, "D:\Priloge\ni.pdf", False, "ni.pdf")))
         Assert.False(File.Exists(_sPot))
     End Sub
 

@@ -72,37 +72,8 @@ Public Class SifrantiTests
         Return _objForma
     End Function
 
-    ''' <summary>
-    ''' Dialogi.Odgovori for these tests. An answer that fails hides the form it answers, and the failure
-    ''' is thrown when the answering ends; after half a minute every form still open is hidden. Either
-    ''' way a dialog the test did not expect ends the test instead of holding it.
-    ''' </summary>
-    Private NotInheritable Class Odgovor
-        Implements IDisposable
-        Private ReadOnly _objCasovnik As Timer
-        Private _objNapaka As Exception
-
-        Public Sub New(ByVal _odgovor As Func(Of Form, Boolean))
-            Dim _dRok As Date = Now.AddSeconds(30)
-            _objCasovnik = Dialogi.Odgovori(Function(f)
-                                                Try
-                                                    If _objNapaka Is Nothing And Now < _dRok Then Return _odgovor(f)
-                                                Catch ex As Exception
-                                                    _objNapaka = ex
-                                                End Try
-                                                f.Hide()
-                                                Return False
-                                            End Function)
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _objCasovnik.Dispose()
-            If _objNapaka IsNot Nothing Then Throw New InvalidOperationException("Answering a dialog failed.", _objNapaka)
-        End Sub
-    End Class
-
     Private Shared Function Odgovori(ByVal _odgovor As Func(Of Form, Boolean)) As IDisposable
-        Return New Odgovor(_odgovor)
+        Return New Odgovor(_odgovor, 30)
     End Function
 
     ''' <summary>A message box no step expects ends the test with its text.</summary>
