@@ -564,7 +564,7 @@ Partial Public Class Dokumenti
                 e.SuppressKeyPress = True
             Case Keys.A To Keys.Z, Keys.D0 To Keys.D9
                 ' Typing in the list searches on the sorted column.
-                ToolStripTextBox1.Text &= ChrW(e.KeyValue)
+                ToolStripTextBox1.Text &= ChrW(e.KeyCode)
                 e.SuppressKeyPress = True
         End Select
     End Sub

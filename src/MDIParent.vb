@@ -80,8 +80,24 @@ Public Class MDIParent
         Dim _objZadnja As Form = Nothing
         For Each _objForma As Form In Application.OpenForms
             If _objForma.Visible AndAlso _objForma.Modal Then _objZadnja = _objForma
+            _SirinaPoljOrodnihVrstic(_objForma)
         Next
         If _objZadnja IsNot Nothing AndAlso Not _objZadnja.Enabled Then _objZadnja.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Mono lays out a text box on a tool strip (the search and year boxes) with no width, so it can't be
+    ''' seen or clicked: one with no width gets the 100 pixels .NET gives it by default as its least width.
+    ''' </summary>
+    Private Shared Sub _SirinaPoljOrodnihVrstic(ByVal _objKontrola As Control)
+        For Each _objPodrejena As Control In _objKontrola.Controls
+            If TypeOf _objPodrejena Is ToolStrip Then
+                For Each _objPolje As ToolStripTextBox In CType(_objPodrejena, ToolStrip).Items.OfType(Of ToolStripTextBox)()
+                    If _objPolje.Width = 0 Then _objPolje.TextBox.MinimumSize = New Size(100, 0)
+                Next
+            End If
+            _SirinaPoljOrodnihVrstic(_objPodrejena)
+        Next
     End Sub
 
     Private Sub MDIParent_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed

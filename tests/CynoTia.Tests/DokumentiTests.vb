@@ -196,9 +196,12 @@ Public Class DokumentiTests
             Dim _objDok As Dokumenti = Odpri("PROMET")
             Seznam(_objDok)
 
-            ' Typing searches on the sorted column (the number, newest first): the list starts there.
-            _objDok.ToolStripTextBox1.Text = "2024X00000002"
-            Application.DoEvents()
+            ' Typing in the list (a capital with Shift) searches on the sorted column (the number,
+            ' newest first): the list starts there.
+            For Each _cZnak As Char In "2024X00000002"
+                Zasebna(_objDok, "_objSeznamDGV_KeyDown", _objDok._objSeznamDGV, New KeyEventArgs(CType(AscW(_cZnak), Keys) Or If(Char.IsLetter(_cZnak), Keys.Shift, Keys.None)))
+            Next
+            Assert.Equal("2024X00000002", _objDok.ToolStripTextBox1.Text)
             Assert.Equal("2024X00000002", Trenutni(_objDok))
             Assert.Contains(" and leto =2024 and (STEVILKA like '2024X00000002' or STEVILKA <= '2024X00000002') ORDER BY STEVILKA DESC, ZAPOBRE DESC", _objDok._sSqlSeznam)
             Assert.DoesNotContain("2024X10000001", Stevilke(_objDok))
