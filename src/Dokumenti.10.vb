@@ -29,7 +29,7 @@ Partial Public Class Dokumenti
             End If
 
             ' Vrstico, ki jo je mreža začela, bi obračun shranil prazno: zavrže se, dodajanje vrstic v mreži pa
-            ' ostane izklopljeno do Finally.
+            ' ostane izklopljeno do kilometrine.
             _objPostavkeDGV.AllowUserToAddRows = False
             _objPostavkeBindingSource.CancelEdit()
             For i As Integer = _objPostavkeDT.Rows.Count - 1 To 0 Step -1
@@ -62,6 +62,8 @@ Partial Public Class Dokumenti
                 End If
             Next
 
+            ' DodajKM oštevilči svojo vrstico po vrsticah mreže, skupaj z vrstico za novo.
+            _objPostavkeDGV.AllowUserToAddRows = True
             DodajKM()
             _objPostavkeDT.AcceptChanges()
         Catch ex As Exception

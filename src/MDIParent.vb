@@ -73,16 +73,21 @@ Public Class MDIParent
 
     ''' <summary>
     ''' The dialogs end with Hide, as the dictionary forms do. Under Mono that ends ShowDialog but
-    ''' leaves the form that opened the dialog disabled, so the newest open modal form is enabled
-    ''' again once nothing is shown above it.
+    ''' leaves the forms that were open disabled, so the newest open modal form, and the forms opened
+    ''' after it (the main window's documents, modeless forms), are enabled again once nothing is shown
+    ''' above it.
     ''' </summary>
     Private Sub _OmogociZadnjoModalno(ByVal sender As Object, ByVal e As EventArgs)
-        Dim _objZadnja As Form = Nothing
-        For Each _objForma As Form In Application.OpenForms
-            If _objForma.Visible AndAlso _objForma.Modal Then _objZadnja = _objForma
-            _SirinaPoljOrodnihVrstic(_objForma)
+        Dim _aForme As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+        Dim _nZadnja As Integer = -1
+        For i As Integer = 0 To _aForme.Count - 1
+            If _aForme(i).Visible AndAlso _aForme(i).Modal Then _nZadnja = i
+            _SirinaPoljOrodnihVrstic(_aForme(i))
         Next
-        If _objZadnja IsNot Nothing AndAlso Not _objZadnja.Enabled Then _objZadnja.Enabled = True
+        If _nZadnja < 0 OrElse _aForme(_nZadnja).Enabled Then Exit Sub
+        For i As Integer = _nZadnja To _aForme.Count - 1
+            _aForme(i).Enabled = True
+        Next
     End Sub
 
     ''' <summary>

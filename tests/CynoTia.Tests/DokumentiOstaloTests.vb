@@ -327,6 +327,7 @@ Public Class DokumentiOstaloTests
             Gumb(_objDok, "Obračun").PerformClick()
             Dim _objDT As DataTable = _objDok._objPostavkeDT
             Assert.Equal({"Vinjeta CH", "DNEVNICA AT", "DNEVNICA CH", "DNEVNICA AT", "KILOMETRINA"}, Stolpec(_objDT, "OPIS"))
+            Assert.Equal({"1", "2", "3", "4", "5"}, Stolpec(_objDT, "ZAP_ST"))
             ' AT 10 hours: half of 45 EUR; CH 30 hours: one of 60 CHF, at 0.9525 CHF for a euro on the
             ' arrival day; AT 16 hours: one. Back home (SI) after the arrival day began: none.
             Dim _aDnevnice = _objDT.Select("STROSEK='      1'").Select(Function(r) String.Join(";", Besedilo(CDbl(r("KOLICINA"))), Besedilo(CDbl(r("CENA"))), r("SIF_VALUTE"), Besedilo(CDbl(r("VREDNOST"))))).ToArray
