@@ -267,6 +267,7 @@ Partial Class SifrantF3All
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.BindingNavigator1)
         Me.Location = New System.Drawing.Point(0, 40)
+        Me.KeyPreview = True
         Me.Name = "SifrantF3All"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "SifrantF3 - ALL"

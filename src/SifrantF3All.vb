@@ -116,6 +116,11 @@ Public Class SifrantF3All
             _bEscPress = True
             Me.Hide()
             e.SuppressKeyPress = True
+        ElseIf e.KeyCode = Keys.Enter And Me.ActiveControl Is _objDGV1 Then
+            ' KeyPreview brings Enter here before the grid: Mono's grid moves to the next row even after
+            ' its own KeyDown has handled the key, and the next row would be picked.
+            Me.Hide()
+            e.SuppressKeyPress = True
         End If
 
     End Sub
