@@ -91,14 +91,15 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' Mono lays out a text box on a tool strip (the search and year boxes) with no width, so it can't be
-    ''' seen or clicked: one with no width gets the 100 pixels .NET gives it by default as its least width.
+    ''' Mono leaves the text box of a tool strip (the search and year boxes) one pixel wide, so it can't
+    ''' be seen or clicked: it gets the width of its place on the strip as its least width, or, where
+    ''' Mono gave it no place, the 100 pixels .NET gives one by default.
     ''' </summary>
     Private Shared Sub _SirinaPoljOrodnihVrstic(ByVal _objKontrola As Control)
         For Each _objPodrejena As Control In _objKontrola.Controls
             If TypeOf _objPodrejena Is ToolStrip Then
                 For Each _objPolje As ToolStripTextBox In CType(_objPodrejena, ToolStrip).Items.OfType(Of ToolStripTextBox)()
-                    If _objPolje.Width = 0 Then _objPolje.TextBox.MinimumSize = New Size(100, 0)
+                    If _objPolje.TextBox.Width < 2 Then _objPolje.TextBox.MinimumSize = New Size(If(_objPolje.Width > 1, _objPolje.Width, 100), 0)
                 Next
             End If
             _SirinaPoljOrodnihVrstic(_objPodrejena)
