@@ -9,56 +9,13 @@ Imports System.Reflection
 ''' fills it: it gets the focus, the text is typed, and it loses the focus and is validated.
 ''' </summary>
 Public Class DialogiTests
-    Implements IDisposable
-
-    Private ReadOnly _objGlavno As GlavnoOkno
-
-    Public Sub New()
-        Baza.Povezi()
-        ' The dialogs size and place themselves by the main window: one of the test's own, not shown.
-        _objGlavno = New GlavnoOkno(False)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _objGlavno.Dispose()
-    End Sub
+    Inherits OknaTest
 
 #Region "Pomočniki"
-
-    Private Shared Sub Sprozi(ByVal _objKontrola As Control, ByVal _sDogodek As String, ByVal _objArg As EventArgs)
-        GetType(Control).GetMethod(_sDogodek, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_objKontrola, New Object() {_objArg})
-    End Sub
-
-    ''' <summary>A key pressed on the control (the form's KeyDown with KeyPreview, or the grid's).</summary>
-    Private Shared Sub Tipka(ByVal _objKontrola As Control, ByVal _objTipka As Keys)
-        Sprozi(_objKontrola, "OnKeyDown", New KeyEventArgs(_objTipka))
-    End Sub
-
-    ''' <summary>
-    ''' Enters field _sPolje of the form, types _objVrednost (as text in the current culture) and leaves
-    ''' it, with the focus events WinForms raises for a text box inside a user control; True when the
-    ''' field refuses to be left.
-    ''' </summary>
-    Private Shared Function Vnesi(ByVal _objForma As Form, ByVal _sPolje As String, ByVal _objVrednost As Object) As Boolean
-        Dim _objPolje As HiText = mDic._VrniHitext(_sPolje, _objForma)
-        Dim _objArg As New CancelEventArgs
-        Sprozi(_objPolje, "OnEnter", EventArgs.Empty)
-        Sprozi(_objPolje._uTextBox, "OnGotFocus", EventArgs.Empty)
-        _objPolje._uTextBox.Text = CStr(_objVrednost)
-        Sprozi(_objPolje._uTextBox, "OnLostFocus", EventArgs.Empty)
-        Sprozi(_objPolje, "OnLeave", EventArgs.Empty)
-        Sprozi(_objPolje._uTextBox, "OnValidating", _objArg)
-        If Not _objArg.Cancel Then Sprozi(_objPolje, "OnValidating", _objArg)
-        Return _objArg.Cancel
-    End Function
 
     Private Shared Function Vrednost(ByVal _objForma As Form, ByVal _sPolje As String) As Double
         Return CDbl(mDic._VAR(_sPolje, _objForma))
     End Function
-
-    Private Shared Sub Klikni(ByVal _objForma As Form, ByVal _sNapis As String)
-        _objForma.Controls.Find("Button", True).Cast(Of Button)().First(Function(b) b.Text.Replace("&", "") = _sNapis).PerformClick()
-    End Sub
 
     ''' <summary>Moves the list to its first row whose column _sStolpec is _objVrednost.</summary>
     Private Shared Sub Postavi(ByVal _objGrid As SplosnaGrid, ByVal _sStolpec As String, ByVal _objVrednost As Object)
@@ -71,10 +28,6 @@ Public Class DialogiTests
         Throw New InvalidOperationException(_sStolpec & "=" & _objVrednost.ToString & " is not in the list")
     End Sub
 
-    Private Shared Function Odgovori(ByVal _odgovor As Func(Of Form, Boolean)) As IDisposable
-        Return New Odgovor(_odgovor, 60)
-    End Function
-
     ''' <summary>Answers every message box with Yes, or OK, and keeps its text.</summary>
     Private Shared Function Sporocila(ByVal _aBesedila As List(Of String)) As IDisposable
         Return Odgovori(Function(f)
@@ -85,27 +38,6 @@ Public Class DialogiTests
                             Return True
                         End Function)
     End Function
-
-    ''' <summary>A dictionary form built on _sTabelaDic as the menu opens it.</summary>
-    Private Shared Function Forma(ByVal _objTip As Type, ByVal _sTabelaDic As String) As Form
-        Dim _objForma As Form = Activator.CreateInstance(_objTip)
-        CObj(_objForma)._sTabelaDic = _sTabelaDic
-        CObj(_objForma)._Azuriraj()
-        ' A window, so the form can post work to itself as a shown one does.
-        Dim _nRoc As IntPtr = _objForma.Handle
-        Return _objForma
-    End Function
-
-    Private Shared Function Forma(Of T As Form)(ByVal _sTabelaDic As String) As T
-        Return Forma(GetType(T), _sTabelaDic)
-    End Function
-
-    Private Shared Sub Izvedi(ByVal _sSQL As String)
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
 
 #End Region
 

@@ -43,13 +43,6 @@ Public Class DokumentiOstaloTests
         Return String.Join("|", Enumerable.Range(1, CInt(_objVrstica("MaxCol"))).Select(Function(n) _objVrstica("Col" & n).ToString))
     End Function
 
-    Private Shared Sub Izvedi(ByVal _sSQL As String)
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
-
     Private Shared Function Gumb(ByVal _objForma As Control, ByVal _sNapis As String) As Button
         Return _objForma.Controls.Find("Button", True).Cast(Of Control).Concat(_objForma.Controls.Cast(Of Control)) _
             .OfType(Of Button).First(Function(b) Replace(b.Text, "&", "") = _sNapis)

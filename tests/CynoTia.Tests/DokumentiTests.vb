@@ -145,13 +145,6 @@ Public Class DokumentiTests
         Return _objDT.Rows(0)(0)
     End Function
 
-    Private Shared Sub Izvedi(ByVal _sSQL As String)
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
-
     ''' <summary>Numbers as "0.##" text, so 7.40 and 7.4 compare equal.</summary>
     Private Shared Function Besedilo(ByVal _objVrstica As DataRow) As String
         Return String.Join("|", _objVrstica.ItemArray.Select(Function(v) If(IsNumeric(v) And Not TypeOf v Is String, CDec(v).ToString("0.##", CultureInfo.InvariantCulture), v.ToString)))

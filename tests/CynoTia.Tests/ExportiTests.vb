@@ -37,13 +37,6 @@ Public Class ExportiTests
         Threading.Thread.CurrentThread.CurrentCulture = _objKultura
     End Sub
 
-    Private Shared Sub Izvedi(ByVal _sSQL As String)
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
-
     ''' <summary>A row of page _nStran, _nVisina mm high, with the cells {text, FontC, PorC, CXC}.</summary>
     Private Shared Sub Dodaj(ByVal _objDT As DataTable, ByVal _nStran As Integer, ByVal _nVisina As Double, ByVal ParamArray _aCelice()() As Object)
         Dim _objVrstica As DataRow = _objDT.NewRow

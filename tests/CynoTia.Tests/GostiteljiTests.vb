@@ -66,13 +66,6 @@ Public Class GostiteljiTests
         Return _objStars.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Kontrole(c)))
     End Function
 
-    Private Shared Sub Izvedi(ByVal _sSQL As String)
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
-
     ''' <summary>The order numbers the inbox lists, in list order.</summary>
     Private Shared Function Dokumenti(ByVal _objInbox As EPostaInbox) As String
         Return String.Join(",", _objInbox._objDokumentDT.DefaultView.Cast(Of DataRowView)().Select(Function(r) r("STEVILKA").ToString))

@@ -9,71 +9,13 @@ Imports System.Reflection
 ''' the dictionary and a filter form, and the seek in a sorted list.
 ''' </summary>
 Public Class SifrantiTests
-    Implements IDisposable
-
-    Private ReadOnly _objGlavno As GlavnoOkno
-
-    Public Sub New()
-        Baza.Povezi()
-        ' The dialogs size and place themselves by the main window: one of the test's own, not shown.
-        _objGlavno = New GlavnoOkno(False)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _objGlavno.Dispose()
-    End Sub
+    Inherits OknaTest
 
 #Region "Pomočniki"
-
-    Private Shared Sub Sprozi(ByVal _objKontrola As Control, ByVal _sDogodek As String, ByVal _objArg As EventArgs)
-        _objKontrola.GetType().GetMethod(_sDogodek, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_objKontrola, New Object() {_objArg})
-    End Sub
-
-    Private Shared Sub Tipka(ByVal _objKontrola As Control, ByVal _objTipka As Keys)
-        Sprozi(_objKontrola, "OnKeyDown", New KeyEventArgs(_objTipka))
-    End Sub
-
-    ''' <summary>
-    ''' Enters field _sPolje, types _sBesedilo and leaves it, with the focus events WinForms raises; True
-    ''' when the field refuses to be left.
-    ''' </summary>
-    Private Shared Function Vnesi(ByVal _objForma As Form, ByVal _sPolje As String, ByVal _sBesedilo As String) As Boolean
-        Dim _objPolje As HiText = mDic._VrniHitext(_sPolje, _objForma)
-        Dim _objArg As New CancelEventArgs
-        Sprozi(_objPolje, "OnEnter", EventArgs.Empty)
-        _objPolje._uTextBox.Text = _sBesedilo
-        Sprozi(_objPolje, "OnLeave", EventArgs.Empty)
-        Sprozi(_objPolje, "OnValidating", _objArg)
-        Return _objArg.Cancel
-    End Function
-
-    Private Shared Sub Klikni(ByVal _objForma As Form, ByVal _sNapis As String)
-        _objForma.Controls.Find("Button", True).Cast(Of Button)().First(Function(b) b.Text.Replace("&", "") = _sNapis).PerformClick()
-    End Sub
 
     ''' <summary>The values of column _sStolpec in the order the list shows them.</summary>
     Private Shared Function Seznam(ByVal _objBS As BindingSource, ByVal _sStolpec As String) As String
         Return String.Join("|", Enumerable.Range(0, _objBS.Count).Select(Function(i) _objBS(i)(_sStolpec).ToString))
-    End Function
-
-    Private Shared Sub Izvedi(ByVal _sTip As String, ByVal _sSQL As String)
-        Using _objBaza As New HDABase(_sTip, 120)
-            _objBaza._sSQL = _sSQL
-            _objBaza._ExecuteStoredProcedure()
-        End Using
-    End Sub
-
-    ''' <summary>A dictionary form built on _sTabelaDic as the program opens it.</summary>
-    Private Shared Function Forma(Of T As Form)(ByVal _sTabelaDic As String) As T
-        Dim _objForma As T = Activator.CreateInstance(Of T)()
-        CObj(_objForma)._sTabelaDic = _sTabelaDic
-        CObj(_objForma)._Azuriraj()
-        Dim _nRoc As IntPtr = _objForma.Handle
-        Return _objForma
-    End Function
-
-    Private Shared Function Odgovori(ByVal _odgovor As Func(Of Form, Boolean)) As IDisposable
-        Return New Odgovor(_odgovor, 30)
     End Function
 
     ''' <summary>A message box no step expects ends the test with its text.</summary>
@@ -204,7 +146,7 @@ Public Class SifrantiTests
                 mDic._Sifget("OBRENOTA", "SIFRA", Nothing, Nothing, False, False, "", "")
             End Using
         Finally
-            Izvedi("P", "DELETE FROM OBRENOTA WHERE SIFRA='20'")
+            Izvedi("DELETE FROM OBRENOTA WHERE SIFRA='20'", "P")
         End Try
         Assert.Equal({"Obračunske enote - vzdrževanje|Šifra,Naziv",
                       "Uprava|Veleprodaja|Servis|Maloprodaja/20/Servis",
@@ -297,8 +239,8 @@ Public Class SifrantiTests
         Dim _objKultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Dim _sSifraIzpisa As String = mDic._sSifraIzpisa
         Dim _Vrstice = Function(_sSQL As String) String.Join(",", Baza.Vrstice(_sSQL).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
-        Izvedi("D", "INSERT INTO OBRENOTA (TIP, ZAPST, C_SELECT, C_WHERE, C_ORDERBY) VALUES ('TEST_Izpis', 0, 'SELECT SIFRA FROM OBRENOTA', 'SIFRA>=''<<vrednost>>''', 'ORDER BY NAZIV'), " &
-               "('TEST_Filter', 0, 'SELECT STEVILKA FROM NAROCILOK WHERE LETO=2024 <<Wpogoj>>', NULL, 'ORDER BY STEVILKA')")
+        Izvedi("INSERT INTO OBRENOTA (TIP, ZAPST, C_SELECT, C_WHERE, C_ORDERBY) VALUES ('TEST_Izpis', 0, 'SELECT SIFRA FROM OBRENOTA', 'SIFRA>=''<<vrednost>>''', 'ORDER BY NAZIV'), " &
+               "('TEST_Filter', 0, 'SELECT STEVILKA FROM NAROCILOK WHERE LETO=2024 <<Wpogoj>>', NULL, 'ORDER BY STEVILKA')", "D")
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("sl-SI")
         Try
             mDic._sSifraIzpisa = "10"
@@ -329,7 +271,7 @@ Public Class SifrantiTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = _objKultura
             mDic._sSifraIzpisa = _sSifraIzpisa
-            Izvedi("D", "DELETE FROM OBRENOTA WHERE TIP IN ('TEST_Izpis', 'TEST_Filter')")
+            Izvedi("DELETE FROM OBRENOTA WHERE TIP IN ('TEST_Izpis', 'TEST_Filter')", "D")
         End Try
     End Sub
 
