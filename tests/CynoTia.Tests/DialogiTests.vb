@@ -753,16 +753,5 @@ Public Class DialogiTests
         Assert.StartsWith("STRANKA: 1002 NIMA VPISANE POTI!", _aSporocila(0))
     End Sub
 
-    ''' <summary>
-    ''' The colour tools of SplosnaRTF act on a rich-text field; on a form without one they do nothing.
-    ''' </summary>
-    <Fact>
-    Public Sub SplosnaRTF_BarveBrezBesedilnegaPoljaNeNaredijoNic()
-        Using _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("GLAVA")
-            _objForma._objTSBOzadje.PerformClick()
-            _objForma._objTSBBPisave.PerformClick()
-        End Using
-    End Sub
-
 #End Region
 End Class

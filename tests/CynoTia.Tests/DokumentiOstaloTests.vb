@@ -203,9 +203,11 @@ Public Class DokumentiOstaloTests
         Assert.Equal(2, Directory.GetFiles(_sMapa, "Test_predogleda_*.png").Length)
         Using _objSlika As New Bitmap(Path.Combine(_sMapa, "Test_predogleda_1.png"))
             Assert.Equal(1240, _objSlika.Width)
-            ' Something is printed where the title is (10 mm from the left and the top) and nothing in the margin.
-            Assert.True(Enumerable.Range(60, 120).Any(Function(x) _objSlika.GetPixel(x, 80).GetBrightness < 0.5))
-            Assert.True(Enumerable.Range(0, 50).All(Function(x) _objSlika.GetPixel(x, 80).GetBrightness > 0.9))
+            ' Something is printed in the title's 10 mm line (from 10 mm below the top, 59 pixels at this
+            ' size, starting 10 mm from the left) and nothing in the margin beside it, whatever the font.
+            Dim _aVrstica = Enumerable.Range(59, 59)
+            Assert.True(_aVrstica.Any(Function(y) Enumerable.Range(60, 120).Any(Function(x) _objSlika.GetPixel(x, y).GetBrightness < 0.5)))
+            Assert.True(_aVrstica.All(Function(y) Enumerable.Range(0, 50).All(Function(x) _objSlika.GetPixel(x, y).GetBrightness > 0.9)))
         End Using
     End Sub
 

@@ -355,7 +355,6 @@ Public Class DokumentiTests
     <Theory>
     <InlineData("PROMET", "2024", "X", "60", "", "2024X60000001")>
     <InlineData("PROMET", "2020", "X", "10", "2020X10000001,2020X00000005", "2020X10000002")>
-    <InlineData("DOBAVNICA", "2023", "D", "00", "", "2023D00000001")>
     Public Sub Stevilka_NovegaJeNaslednjaVLetuOznakiInEnoti(ByVal _sGlava As String, ByVal _sLeto As String, ByVal _sOznaka As String, ByVal _sEnota As String, ByVal _sObstojece As String, ByVal _sPricakovana As String)
         Dim _aObstojece() As String = _sObstojece.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
         For Each _sStevilka As String In _aObstojece

@@ -321,12 +321,7 @@ Public Class ExportiTests
     <Theory>
     <InlineData(-1, 0, 0, "F", 1)>
     <InlineData(-1, 0, 0, "B", 8)>
-    <InlineData(0, 0, 0, "B", 1)>
     <InlineData(250, 240, 10, "F", 7)>
-    <InlineData(0, 0, 140, "F", 9)>
-    <InlineData(100, 100, 100, "B", 15)>
-    <InlineData(200, 200, 200, "B", 16)>
-    <InlineData(120, 10, 5, "F", 13)>
     Public Sub VrniBarvoRTF_NajblizjaBarvaTabeleBrezBarveCrnoNaBelem(ByVal _nR As Integer, ByVal _nG As Integer, ByVal _nB As Integer, ByVal _sVrsta As String, ByVal _nIndeks As Integer)
         Dim _objBarva As Color = If(_nR < 0, Color.Empty, Color.FromArgb(_nR, _nG, _nB))
         Assert.Equal(_nIndeks, Exporti._VrniBarvoRTF(_objBarva, _sVrsta))

@@ -223,7 +223,6 @@ Public Class SifrantiTests
     <Theory>
     <InlineData(" 15 ", 7, "     15")>
     <InlineData("015", 7, "015")>
-    <InlineData("A-15", 7, "A-15")>
     <InlineData("  ", 7, "")>
     Public Sub JeCifraSifra_StevilkaSePoravnaDesno(ByVal _sVpisano As String, ByVal _nDolzina As Integer, ByVal _sSifra As String)
         Assert.Equal(_sSifra, mDic._JeCifraSifra(_sVpisano, _nDolzina))

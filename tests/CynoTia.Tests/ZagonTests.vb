@@ -34,9 +34,15 @@ Public Class ZagonTests
 
     <Fact>
     Public Sub HisLog_ZapiseBesediloZDatumomInUro()
+        Dim _sDatotekaLoga As String = HLovilecNapak._sDatotekaLoga
         HLovilecNapak._sDatotekaLoga = Path.GetTempFileName()
-        HLovilecNapak._HisLog("Napaka pri branju tabele X", False)
-        Dim _sVrstica As String = File.ReadAllLines(HLovilecNapak._sDatotekaLoga).Last()
-        Assert.Matches("^\d\d\.\d\d\.\d{4} \d\d:\d\d:\d\d .*Napaka pri branju tabele X$", _sVrstica)
+        Try
+            HLovilecNapak._HisLog("Napaka pri branju tabele X", False)
+            Dim _sVrstica As String = File.ReadAllLines(HLovilecNapak._sDatotekaLoga).Last()
+            Assert.Matches("^\d\d\.\d\d\.\d{4} \d\d:\d\d:\d\d .*Napaka pri branju tabele X$", _sVrstica)
+        Finally
+            File.Delete(HLovilecNapak._sDatotekaLoga)
+            HLovilecNapak._sDatotekaLoga = _sDatotekaLoga
+        End Try
     End Sub
 End Class
