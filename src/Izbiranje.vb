@@ -1,6 +1,6 @@
 ''' <summary>
-''' Izbira ene od možnosti: klicatelj napolni ListBox1 in odpre okno z ShowDialog, potem prebere
-''' ListBox1.SelectedIndex; -1 pomeni, da uporabnik ni izbral ničesar (Prekini, Esc, zapiranje okna).
+''' A choice of one option: the caller fills ListBox1, opens the form with ShowDialog and then reads
+''' ListBox1.SelectedIndex; -1 means the user chose nothing (Prekini, Esc, closing the form).
 ''' </summary>
 Public Class Izbiranje
 

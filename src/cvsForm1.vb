@@ -1,7 +1,8 @@
 ''' <summary>
-''' Uvoz vrstic iz datoteke CSV v postavke dokumenta frmDok (številka _sStevilkaDok). Prva vrstica datoteke
-''' so imena stolpcev postavk (npr. DATUM;STROSEK;OPIS;KOLICINA;CENA;SIF_VALUTE;VREDNOST), ločilo je ";".
-''' Stolpci, ki jih postavke nimajo, se ne uvozijo. Okno se odpre z Show (privzeti primerek).
+''' Imports the rows of a CSV file into the lines of document frmDok (number _sStevilkaDok). The file's
+''' first row names the line columns (e.g. DATUM;STROSEK;OPIS;KOLICINA;CENA;SIF_VALUTE;VREDNOST), the
+''' separator is ";". Columns the lines don't have are not imported. The form opens with Show (the
+''' default instance).
 ''' </summary>
 Public Class cvsForm1
     Public frmDok As Dokumenti
@@ -29,7 +30,8 @@ Public Class cvsForm1
     End Sub
 
     ''' <summary>
-    ''' Prebere datoteko v _objUvozDT in jo pokaže v mreži. Brez oznake kodiranja je datoteka v cp1250.
+    ''' Reads the file into _objUvozDT and shows it in the grid. Without a byte order mark the file is
+    ''' read as cp1250.
     ''' </summary>
     Private Sub _NaloziDatoteko()
         Try
@@ -59,8 +61,8 @@ Public Class cvsForm1
     End Sub
 
     ''' <summary>
-    ''' Doda vrstice datoteke na konec postavk dokumenta. ZAP_ST teče naprej od največje, STEVILKA je
-    ''' številka dokumenta; prazna vrednost je pri številkah 0, pri datumih prazna.
+    ''' Adds the file's rows after the document's lines. ZAP_ST goes on from the highest, STEVILKA is the
+    ''' document's number; an empty value is 0 in number columns and empty in date columns.
     ''' </summary>
     Private Sub _objUvoziBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _objUvoziBtn.Click
         Dim _objPostavkeDT As DataTable = frmDok._objPostavkeDT
