@@ -108,34 +108,10 @@ Public Class Translator
                 l.Add(New Tok(TK.Comment, s.Substring(st, i - st)))
             ElseIf c = "'"c OrElse ((c = "N"c OrElse c = "n"c) AndAlso i + 1 < s.Length AndAlso s(i + 1) = "'"c) Then
                 If c <> "'"c Then i += 1 : st = i ' N'...' -> '...'
-                i += 1
-                While i < s.Length
-                    If s(i) = "'"c Then
-                        If i + 1 < s.Length AndAlso s(i + 1) = "'"c Then
-                            i += 2
-                        Else
-                            i += 1
-                            Exit While
-                        End If
-                    Else
-                        i += 1
-                    End If
-                End While
+                i = Quoted(s, i, "'"c)
                 l.Add(New Tok(TK.Str, s.Substring(st, i - st)))
             ElseIf c = "["c Then
-                i += 1
-                While i < s.Length
-                    If s(i) = "]"c Then
-                        If i + 1 < s.Length AndAlso s(i + 1) = "]"c Then
-                            i += 2
-                        Else
-                            i += 1
-                            Exit While
-                        End If
-                    Else
-                        i += 1
-                    End If
-                End While
+                i = Quoted(s, i, "]"c)
                 l.Add(New Tok(TK.QIdent, s.Substring(st, i - st)))
             ElseIf c = """"c Then
                 i += 1
@@ -187,6 +163,23 @@ Public Class Translator
             End If
         End While
         Return l
+    End Function
+
+    ''' <summary>
+    ''' The index after a quoted text that starts at i and ends with q; a doubled q stands for one.
+    ''' </summary>
+    Private Shared Function Quoted(s As String, i As Integer, q As Char) As Integer
+        i += 1
+        While i < s.Length
+            If s(i) <> q Then
+                i += 1
+            ElseIf i + 1 < s.Length AndAlso s(i + 1) = q Then
+                i += 2
+            Else
+                Return i + 1
+            End If
+        End While
+        Return i
     End Function
 
     ' ---- statements --------------------------------------------------------------------------------
