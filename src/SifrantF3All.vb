@@ -713,9 +713,204 @@ Public Class SifrantF3All
     End Sub
 
     Private Sub NaloziListView()
-        ' The lines of the current row, through the routine the document list uses as well.
-        _NaloziListView(ListView1, BindingSource1.Current, _sSifrant, IIf(_sSifrant = "DOBAVNICA", "SKUPAJDOB", ""), _sPolovalnica, IIf(_sSifrant = "DOBAVNICA", "", _sDetaljniUserStoredProcedure), _sDetaljniImeParametra, _sDetaljniTipParametra, _sDetaljniDolzinaParametra)
+        ' Runs only when a detail procedure is configured or the table is DOBAVNICA.
+        If _sDetaljniUserStoredProcedure = "" And Not _sSifrant = "DOBAVNICA" Then Exit Sub
+        Dim nNazivVrstica As Integer = 0            ' hrani stevilko stolpra v katerem je vsaj en naziv ki se prelamlja v dve vrstici
+        ' Pixels per character. A column titled NAZIV gets 5 × 13 = 65.
+        Dim nMnoznikDolzineStolpca As Integer = 13  ' koeficient za izcunati dolzino stoplca pri prikazu v LIST view
+
+        Dim aDGVC As New ArrayList
+        Dim j As Integer            ' stevec columnov
+        Dim i As Integer            ' stevec vrstic
+        Dim k As Integer            ' stevila k-to prelomljenje vrstic v polju te vrstice
+        Dim oTempItems As System.Windows.Forms.ListViewItem             ' Temp spremenljivka
+
+        Dim dataY As DataRowView
+
+        ' določi trenutno INFO iz šifranta
+        Dim sSel As String
+        Dim a As Array
+        Dim ss As String
+        Dim osend As DataTable = New DataTable
+        Try
+
+
+            ' With no current row nothing is queried. The list is then cleared and shown empty.
+            dataY = CType(BindingSource1.Current(), DataRowView)
+
+
+            If Not dataY Is Nothing Then
+                Using objHda As New HDABase("P", 120)
+                    ' klic stoergerprosedure
+                    If _sSifrant = "DOBAVNICA" Then
+                        ' aDGVC is read later by detail column index, so it needs an entry for
+                        ' each detail column.
+                        sSel = mDic._VrniSqlSelectFormatDataGrid("Dok_Stolpec", "DOBAVNICA", aDGVC)
+                        If sSel = "" Then
+                            sSel = "*"
+                        End If
+                        ' _sPolovalnica names the database that holds SKUPAJDOB.
+                        If _sPolovalnica <> "" Then
+                            ' posebenj izpeljan vhod v tabelo SKUPAJDOB iz druge baze
+                            objHda._sSQL = "SELECT " & sSel & " FROM " & _sPolovalnica & ".dbo.SKUPAJDOB WHERE STEVILKA='" & Replace(_objDGV1.CurrentRow.DataBoundItem("STEVILKA").ToString(), "'", "''") & "' order by zap_st"
+                        Else
+                            ' Detail rows are matched on the current row's STEVILKA, with quotes
+                            ' doubled, and returned in zap_st order.
+                            objHda._sSQL = "SELECT " & sSel & "  FROM SKUPAJDOB WHERE STEVILKA='" & Replace(_objDGV1.CurrentRow.DataBoundItem("STEVILKA").ToString(), "'", "''") & "' order by zap_st"
+                        End If
+                        objHda._FillDataTable(osend)
+                    Else
+                        objHda._sSQL = _sDetaljniUserStoredProcedure
+                        objHda._OpenConnection()
+                        objHda._InitializeCommand()
+                        ' The parameter name and the source column share one name.
+                        ' _sDetaljniDolzinaParametra must convert to an integer.
+                        objHda._AddParameter("@" & _sDetaljniImeParametra, _sDetaljniTipParametra, CInt(_sDetaljniDolzinaParametra), dataY(_sDetaljniImeParametra))
+                        objHda._FillDataTableParm(osend)
+
+                    End If
+
+                End Using
+
+            End If
+
+
+            With osend
+
+                ListView1.Visible = False
+                ListView1.Items.Clear()
+
+                If .Rows.Count > 0 Then
+                    If _sSifrant = "DOBAVNICA" Then
+                        ' extra za dobavbnico
+                        If ListView1.Columns.Count = 0 Then
+                            Using objHda As New HDABase("D", 120)
+                                objHda._sSQL = "select * from DOBAVNICA where tip='Dok_Stolpec' order by zapst "
+                                objHda._FillDataReader()
+                                If objHda._objDataReader.HasRows Then
+                                    Do While objHda._objDataReader.Read()
+                                        ListView1.Columns.Add(objHda._objDataReader("opis"), Int(objHda._objDataReader("width")), IIf(objHda._objDataReader("alignment") = 1, HorizontalAlignment.Right, HorizontalAlignment.Left))
+                                    Loop
+                                End If
+                            End Using
+                        End If
+
+                        For i = 0 To aDGVC.Count - 1            ' gre skoz stoelpce da morai ugotoviti indeks stolpca naziv
+                            If .Columns.Item(i).ColumnName.ToUpper = "NAZIV" Or .Columns.Item(i).ColumnName.ToUpper = "OPIS" Then
+                                nNazivVrstica = i
+                            End If
+                        Next
+                    Else
+                        ' bolj generičen primer
+                        If ListView1.Columns.Count = 0 Then
+                            For i = 0 To .Columns.Count - 1
+                                ListView1.Columns.Add(.Columns(i).ColumnName.ToUpper, 200, HorizontalAlignment.Left)
+                            Next
+                        End If
+                        ' naredi izračun koliko je  izpisanega besedila v vsakem stolpcu
+                        For i = 0 To .Columns.Count - 1
+                            ' Every refresh resets each width to its header length times the
+                            ' character factor.
+                            ListView1.Columns.Item(i).Width = ListView1.Columns.Item(i).Text.Length * nMnoznikDolzineStolpca
+                            If .Columns.Item(i).ColumnName.ToUpper = "NAZIV" Or .Columns.Item(i).ColumnName.ToUpper = "OPIS" Then
+                                nNazivVrstica = i
+                            End If
+                        Next
+                    End If
+
+                    ' nalaganje list value v grid
+                    For Each DR As DataRow In .Rows
+                        ' Rows are split into lines only when a NAZIV or OPIS column exists beyond
+                        ' the first column. Index 0 is treated as none.
+                        If Not (nNazivVrstica = 0) Then
+                            ' Each line break in the name becomes a separate list item. Only the
+                            ' first item carries the column 0 value.
+                            a = Split(DR.Item(nNazivVrstica).ToString, vbCrLf)    ' ugotovi če je besde daljša od širine in jo je treba prelomiti
+                            For k = 0 To a.LongLength - 1                         ' gre skoz preloimljene vrstice
+                                oTempItems = New System.Windows.Forms.ListViewItem
+
+                                If k = 0 Then oTempItems.Text = DR.Item(0).ToString
+
+                                If _sSifrant = "DOBAVNICA" Then
+
+                                    For j = 1 To .Columns.Count - 1      ' število stolpcev
+                                        ss = DR.Item(j).ToString
+                                        ' A format is applied through CDbl, so a value that is not
+                                        ' numeric lands in the Catch below.
+                                        If aDGVC.Item(j)._sNumberFormat.ToString <> "" And ss.ToString <> "" Then ss = Format(CDbl(ss), aDGVC.Item(j)._sNumberFormat.ToString)
+                                        oTempItems.SubItems.Add(ss.ToString)
+                                    Next
+
+                                Else
+                                    For j = 1 To .Columns.Count - 1      ' število stolpcev
+                                        If j = nNazivVrstica Then
+                                            oTempItems.SubItems.Add(a(k).ToString)
+                                            If a(k).ToString <> "" Then
+                                                ' The column widens to its longest line, with commas
+                                                ' and dots not counted. Example: "AB,C.D" counts as
+                                                ' 4 characters, which gives 52 pixels.
+                                                If ListView1.Columns(j).Width < Replace(Replace(a(k).ToString, ",", ""), ".", "").Length * nMnoznikDolzineStolpca Then
+                                                    ListView1.Columns(j).Width = Replace(Replace(a(k).ToString, ",", ""), ".", "").Length * nMnoznikDolzineStolpca
+                                                End If
+                                            End If
+                                        Else
+                                            If k > 0 Then
+                                                oTempItems.SubItems.Add(String.Empty)
+                                            Else
+                                                oTempItems.SubItems.Add(DR.Item(j).ToString)
+                                            End If
+                                        End If
+                                    Next
+                                End If
+
+                                ListView1.Items.Add(oTempItems)
+                            Next
+                        Else                        ' brez izračuna dolžine versitce
+                            oTempItems = New System.Windows.Forms.ListViewItem
+                            oTempItems.Text = DR.Item(0).ToString
+
+                            For j = 1 To .Columns.Count - 1
+                                oTempItems.SubItems.Add(DR.Item(j).ToString)
+                            Next
+                            ListView1.Items.Add(oTempItems)
+                        End If
+                    Next                ' gre cez vse vrstice
+
+                End If
+                ListView1.Visible = True
+            End With
+
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName)
+        Finally
+            osend.Clear()
+            osend.Dispose()
+            osend = Nothing
+            oTempItems = Nothing
+            dataY = Nothing
+        End Try
+
     End Sub
+
+    ' JeCifradSifra Čeprv pomni v polju se nahaja šifra, kaj, potem ga vrne
+    ' Sicer če tam noto šifre, vrne vrednost
+    Private Function JeCifraSifra(ByVal cKaj As String, Optional ByVal ndol As Integer = 7) As String
+        Dim yy As String = Trim(cKaj)
+        Dim yi As Boolean
+        If yy = "" Then Return ""
+        If yy.StartsWith("0") Or Not IsNumeric(yy) Then       ' če ob prvi prvi nisig da ne more biti šifra. Po novem ta šifra ne sme biti 0
+            yi = True
+        Else
+            yi = False
+        End If
+
+        If yi Then              ' ni šifra
+            Return yy
+        Else                    ' vrni šifro
+            yy = Space(ndol) & yy
+            Return Mid(yy, yy.Length - ndol + 1, ndol)
+        End If
+    End Function
 
     Private Sub BindingNavigator1_RefreshItems(ByVal sender As Object, ByVal e As System.EventArgs) Handles BindingNavigator1.RefreshItems
     End Sub
