@@ -878,6 +878,9 @@ Public Class SifrantF3All
 
                 End If
                 ListView1.Visible = True
+                ' Mono paints no column headers on a list shown again after it was hidden, until
+                ' its view is set anew.
+                ListView1.View = View.List : ListView1.View = View.Details
             End With
 
         Catch ex As Exception
