@@ -473,17 +473,20 @@ Public Class SifrantF3All
             Exit Sub
         End If
 
-        Leva = 0
+        Leva = IIf(SorOrder = "ASCENDING", -1, 0)
         Desna = bs.Count - 1
         ' An empty list leaves the position unchanged.
         If Desna = -1 Then
             Exit Sub
         End If
+        If SorOrder = "DESCENDING" Then Desna = bs.Count
 
         ' Binary search over the sorted view. Each bound moves onto the midpoint itself, not past
         ' it, so a range two rows wide would never shrink. The two lines below collapse it
         ' instead: to the right row when ascending, to the left row when descending. Int((Desna -
-        ' Leva) / 2) = 0 means the bounds are at most one apart.
+        ' Leva) / 2) = 0 means the bounds are at most one apart. The bound collapsed away from
+        ' starts one row outside the list (before the first row when ascending, after the last
+        ' when descending), so the row it stands on has always been compared.
         Do Until Desna = Leva
             If SorOrder = "DESCENDING" And Int((Desna - Leva) / 2) = 0 Then Desna = Leva      ' prva dva elementa sta organizirana
             If SorOrder = "ASCENDING" And Int((Desna - Leva) / 2) = 0 Then Leva = Desna        ' prva dva elementa sta organizirana
@@ -589,8 +592,8 @@ Public Class SifrantF3All
         Loop
 
         ' With no exact match, ascending order lands on the nearest following row, and on the last
-        ' row when the search is past the end. Example: rows A, C, E with search "B" probe C, then
-        ' collapse to 1, so C is selected. Search "Z" ends on E.
+        ' row when the search is past the end. Example: rows A, C, E with search "B" probe A and C,
+        ' then collapse to 1, so C is selected. Search "Z" ends on E, search "0" on A.
         bs.Position = Desna
     End Sub
 

@@ -309,5 +309,25 @@ Public Class SifrantiTests
         Assert.Equal({_nVrstica, _nVrstica}, _aNajdeno.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' The lookup's search also lands on the row at the end of the list that the seek reaches without
+    ''' probing it: "0" on 00 before 10 when the codes ascend, "00" on 00 after 10 when they descend.
+    ''' </summary>
+    <Theory>
+    <InlineData(False, "0")>
+    <InlineData(True, "00")>
+    Public Sub SifrantF3All_IskanjeNajdeVrsticoNaKoncuSeznama(ByVal _bPadajoce As Boolean, ByVal _sIskano As String)
+        Using _objOdgovori = Odgovori(AddressOf Nepricakovano), _objF3 As New SifrantF3All
+            _objF3._sSifrant = "OBRENOTA"
+            _objF3._sSifrantDIC = "OBRENOTA"
+            _objF3._sVrniPolje = "SIFRA"
+            _objF3.Show()
+            _objF3._objDGV1.Sort(_objF3._objDGV1.Columns("SIFRA"), If(_bPadajoce, ListSortDirection.Descending, ListSortDirection.Ascending))
+            _objF3.ToolStripTextBox1.Text = _sIskano
+            Assert.Equal("00", _objF3._sVrniPoljeVrednost)
+            _objF3.Close()
+        End Using
+    End Sub
+
 #End Region
 End Class
