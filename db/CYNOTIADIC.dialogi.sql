@@ -726,7 +726,8 @@ INSERT INTO NALEPKE (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP], WIDT
 ('P_CheckBox3', 1, 'CENA', 'Cena na nalepki', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_CheckBox3', 2, 'KODA', N'Črtna koda', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 GO
--- Bill of materials: a component row edited in Vzdrzevanje (F4_*), and the unit of a component in SplosnaRTF (P_*).
+-- Bill of materials: a component row edited in Vzdrzevanje (F4_*), picked by its number in the lookup of the menu entry
+-- (F3_*), and the unit of a component in SplosnaRTF (P_*).
 CREATE TABLE NORMATIV (
     [TIP] VARCHAR(40) NOT NULL, [ZAPST] INT NOT NULL DEFAULT 0,
     [OPIS] NVARCHAR(200) NULL, [DATAFIELD] NVARCHAR(400) NULL, [FORMULA] NVARCHAR(1000) NULL,
@@ -761,6 +762,11 @@ INSERT INTO NORMATIV (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP], WID
 ('F4_Polje', 10, 'PLANCENA', 'Planska cena:', 1, 10, 10, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),
 ('F4_Polje', 11, 'KALKCENA', 'Kalkulativna cena:', 1, 10, 11, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),
 ('F4_Polje', 12, 'DATUM', 'Datum cene:', 0, 10, 12, 0, 0, 150, 10, 'DD.MM.YYYY', NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Forma', 0, NULL, 'Normativi', 0, 0, 0, 520, 400, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 1, 'ZAPST', N'Zap. št.', 1, 0, 0, 60, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 2, 'SIFRA', 'Izdelek', 0, 0, 0, 100, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 3, 'PODSIFRA', 'Sestavina', 0, 0, 0, 100, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 4, 'NAZIVN', 'Naziv', 0, 0, 0, 200, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('F4_Button', 1, NULL, '&Shrani', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('F4_Button', 2, NULL, '&Prekini', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 GO
@@ -820,7 +826,8 @@ INSERT INTO PRENOSDOKMIT (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP],
 ('P_Button', 1, NULL, '&Shrani', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_Button', 2, NULL, '&Prekini', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 GO
--- Purchase price list (ProdajaVzdrzevanje): an article gives its prices, a price gives the price with VAT and the margin, and back.
+-- Purchase price list (ProdajaVzdrzevanje): an article gives its prices, a price gives the price with VAT and the margin, and back;
+-- the lookup of the menu entry (F3_*) picks the article.
 CREATE TABLE CENIKKUP (
     [TIP] VARCHAR(40) NOT NULL, [ZAPST] INT NOT NULL DEFAULT 0,
     [OPIS] NVARCHAR(200) NULL, [DATAFIELD] NVARCHAR(400) NULL, [FORMULA] NVARCHAR(1000) NULL,
@@ -838,6 +845,10 @@ CREATE TABLE CENIKKUP (
 GO
 INSERT INTO CENIKKUP (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP], WIDTH, HEIGHT, SIRINAOPISA, MAXDOLZINA, NUMBERFORMAT, STEVDEC, DEFAULTVREDNOST, SIFRANT, VRNIPOLJE, VRNIOPIS, SIRINAOPISAPOLJA) VALUES
 ('F4_Forma', 0, NULL, 'Nabavni cenik', 0, 0, 0, 460, 300, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Forma', 0, NULL, 'Cenik kupcev', 0, 0, 0, 420, 400, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 1, 'SIFRABLAGA', N'Šifra blaga', 0, 0, 0, 120, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 2, 'CENA', 'Cena', 1, 0, 0, 100, 0, NULL, NULL, '#,##0.00', NULL, NULL, NULL, NULL, NULL, NULL),
+('F3_Stolpec', 3, 'CENAZDDV', 'Cena z DDV', 1, 0, 0, 100, 0, NULL, NULL, '#,##0.00', NULL, NULL, NULL, NULL, NULL, NULL),
 ('F4_Polje', 1, 'SIFRABLAGA', N'Šifra blaga:', 0, 10, 1, 0, 0, 150, 15, '>', NULL, NULL, NULL, NULL, NULL, NULL),
 ('F4_Polje', 2, 'ZNABCENA', 'Nabavna cena:', 1, 10, 2, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),
 ('F4_Polje', 3, 'CENIK1', 'Cenik:', 1, 10, 3, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),

@@ -27,8 +27,8 @@ Public Class MDIParent
         _DodajVnos(_objSifranti, "Obračunske enote", Sub() mDic._Sifget("OBRENOTA", "SIFRA", Nothing, Nothing, False, False, "", ""))
         _DodajVnos(_objSifranti, "Grupe blaga", Sub() mDic._Sifget("GRUPEB", "SIFRA", Nothing, Nothing, False, False, "", ""))
         _DodajVnos(_objSifranti, "Izbira obračunske enote (F3)", Sub() mDic._MojInputBox("Obračunska enota:", "Šifrant", "", "OBRENOTA", "SIFRA"))
-        _DodajVnos(_objSifranti, "Normativi", Sub() mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST"))
-        _DodajVnos(_objSifranti, "Cenik kupcev", Sub() mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA"))
+        _DodajVnos(_objSifranti, "Normativi", Sub() mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST", mDic._MojInputBox("Zap. št. sestavine:", "Normativi", "", "NORMATIV", "ZAPST")))
+        _DodajVnos(_objSifranti, "Cenik kupcev", Sub() mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", mDic._MojInputBox("Šifra blaga:", "Cenik kupcev", "", "CENIKKUP", "SIFRABLAGA")))
 
         Dim _objTecaji As ToolStripMenuItem = _DodajMeni("&Tečajnice")
         _DodajVnos(_objTecaji, "Dnevni tečaji", Sub() mDic._Tecaj("TECAJ", New KeyEventArgs(Keys.F3)))

@@ -17,7 +17,7 @@ Public Class MojInputBox
         Select Case UCase(_sSifrant)
             ' Keep this list in step with the one in _objButtonSifrant_Click, or the button shows
             ' and does nothing. A Nothing code falls to Case Else.
-            Case "OBRENOTA", "GRUPEB", "SKLAD", "STROSKI", "TECAJ"
+            Case "OBRENOTA", "GRUPEB", "SKLAD", "STROSKI", "TECAJ", "NORMATIV", "CENIKKUP"
                 _objButtonSifrant.Visible = True
             Case Else
                 'zaenkrat ga ne rabimo
@@ -50,7 +50,7 @@ Public Class MojInputBox
 
     Private Sub _objButtonSifrant_Click(sender As System.Object, e As System.EventArgs) Handles _objButtonSifrant.Click
         Select Case UCase(_sSifrant)
-            Case "OBRENOTA", "GRUPEB", "SKLAD", "STROSKI"
+            Case "OBRENOTA", "GRUPEB", "SKLAD", "STROSKI", "NORMATIV", "CENIKKUP"
                 Dim objSifrant As New SifrantF3All
                 objSifrant._sSifrant = _sSifrant
                 objSifrant._sSifrantDIC = _sSifrant                 ' slovar šifranta je istoimenska tabela v "D"

@@ -265,6 +265,53 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' The menu entry of the bills of materials first asks which row: the box's lookup lists the rows,
+    ''' "2" finds the second, and the row opens with its values; "Shrani" changes it instead of adding one.
+    ''' </summary>
+    <Fact>
+    Public Sub Meni_NormativiVprasaZaVrsticoInJoPopravi()
+        Dim _nKorak As Integer = 0
+        Dim _sVrstica As String = Nothing
+        Dim _nVrstic As Integer = Baza.Vrstice("select ZAPST from NORMATIV").Rows.Count
+        Dim _objKolicina As Object = Baza.Vrstice("select KOLICINA from NORMATIV where ZAPST=2").Rows(0)(0)
+        Try
+            Using _objGlavno As New GlavnoOkno(True)
+                Dim _objVnos As ToolStripItem = AppVars._MDIParent.MenuStrip1.Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripItem)()).First(Function(i) i.Text = "Normativi")
+                Using Odgovori(Function(f)
+                                   Dim _objF3 As SifrantF3All = TryCast(f, SifrantF3All)
+                                   Select Case True
+                                       Case TypeOf f Is MojInputBox And _nKorak = 0
+                                           _nKorak = 1
+                                           f.BeginInvoke(Sub() CType(f, MojInputBox)._objButtonSifrant.PerformClick())
+                                       Case _objF3 IsNot Nothing And _nKorak = 1
+                                           _nKorak = 2
+                                           _objF3.ToolStripTextBox1.Text = "2"
+                                           Tipka(_objF3.ToolStripTextBox1.TextBox, Keys.Enter)
+                                       Case TypeOf f Is MojInputBox And _nKorak = 2
+                                           _nKorak = 3
+                                           CType(f, MojInputBox).DialogResult = DialogResult.OK
+                                       Case TypeOf f Is Vzdrzevanje And _nKorak = 3
+                                           _nKorak = 4
+                                           _sVrstica = mDic._VAR("ZAPST", f) & "/" & mDic._VAR("SIFRA", f)
+                                           Vnesi(f, "KOLICINA", 20)
+                                           f.BeginInvoke(Sub() Klikni(f, "Shrani"))
+                                       Case Else
+                                           Return False
+                                   End Select
+                                   Return True
+                               End Function)
+                    _objVnos.PerformClick()
+                End Using
+            End Using
+            Assert.Equal("2/OMARA-1", _sVrstica)
+            Assert.Equal(_nVrstic, Baza.Vrstice("select ZAPST from NORMATIV").Rows.Count)
+            Assert.Equal(20.0, CDbl(Baza.Vrstice("select KOLICINA from NORMATIV where ZAPST=2").Rows(0)(0)))
+        Finally
+            Izvedi("update NORMATIV set KOLICINA=" & Convert.ToString(_objKolicina, CultureInfo.InvariantCulture) & " where ZAPST=2")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Receipt costs: the amount is the amount in currency divided by the factor, whichever of the two
     ''' changes; "Prekini" ends the dialog without writing.
     ''' </summary>
