@@ -610,8 +610,9 @@ Public Class HiText
 
     ''' <summary>
     ''' Runs when focus leaves the whole field (the parts inside don't validate on their own). A
-    ''' date or number that parses is shown in its format, a typed code is looked up, and only then
-    ''' the form's _Validating runs, so it sees the description and _objSifDT of the code.
+    ''' date or number that parses is shown in its format (a number field refuses any other text),
+    ''' a typed code is looked up, and only then the form's _Validating runs, so it sees the
+    ''' description and _objSifDT of the code.
     ''' </summary>
     Private Sub HiText_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Validating
         Dim _sVrednost As String = _uTextBox.Text
@@ -625,6 +626,13 @@ Public Class HiText
             Me._Vsebina = CDate(_sVrednost).Date
         ElseIf _JeStevilka And Trim(_sVrednost) <> "" And IsNumeric(_sVrednost) Then
             Me._Vsebina = CDbl(_sVrednost)
+        ElseIf _JeStevilka Then
+            ' A number field takes numbers only: the forms' rules convert its value with CDbl.
+            _MojMsg(Prevodi._Prevedi("Napačen podatek!  Vrednost ") & Replace(_Opis, ":", "") & Prevodi._Prevedi(" mora biti številka!"), "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Replace(_Opis, ":", ""), "")
+            e.Cancel = True
+            _uTextBox.SelectAll()
+            BeginInvoke(New MethodInvoker(AddressOf _VrniFokus))
+            Exit Sub
         End If
 
         If Not _PreveriSifro() Then

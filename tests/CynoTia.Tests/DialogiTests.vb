@@ -425,6 +425,21 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' A number field takes numbers only: text the cash report's rules could not add up is refused with
+    ''' a message, and the balance stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub ProdajaSplosna_StevilskoPoljeZavrneBesedilo()
+        Dim _aSporocila As New List(Of String)
+        Using _objOdgovori = Sporocila(_aSporocila), _objForma As ProdajaSplosna = Forma(Of ProdajaSplosna)("BPOROCI")
+            Vnesi(_objForma, "GZNESEK", 50)
+            Assert.True(Vnesi(_objForma, "CZNESEK", "abc"))
+            Assert.Equal(50.0, Vrednost(_objForma, "BSTANJE"))
+        End Using
+        Assert.Equal({"Napačen podatek!  Vrednost Čeki mora biti številka!"}, _aSporocila.ToArray())
+    End Sub
+
+    ''' <summary>
     ''' An advance invoice on a header (its total looked up in NRACUN): the amount already linked to this
     ''' document, else what the other documents left; an advance used up is refused with a message.
     ''' </summary>
