@@ -17,7 +17,8 @@ INSERT INTO globnast (SPREMENLJIVKA, TIP, VREDNOST, OPIS, LABELA, VRSTA, COLOR, 
 GO
 INSERT INTO globnast (SPREMENLJIVKA, TIP, VREDNOST, OPIS, LABELA, VRSTA, COLOR, ZAPOREDJE) VALUES ('ZAKLJUCEKPOSLOVNEGADNE', 'N', '0', 'URA ZAKLJUCKA POSLOVNEGA DNE', 'H', NULL, '', 1)
 GO
--- Translations of the user interface (Prevodi._Prevedi).
+-- Translations of the user interface (Prevodi._Prevedi): TIP is the language, the user setting _gsTipPrevoda; a text
+-- without a row gets one with an empty translation the first time it is shown.
 CREATE TABLE slovar (
     SLOBESEDA VARCHAR(254) NOT NULL,
     TIP VARCHAR(10) NOT NULL,
@@ -25,4 +26,7 @@ CREATE TABLE slovar (
 )
 GO
 INSERT INTO slovar (SLOBESEDA, TIP, PREBESEDA) VALUES ('Opozorilo', 'EN', 'Warning')
+GO
+INSERT INTO slovar (SLOBESEDA, TIP, PREBESEDA) VALUES ('Glava dokumenta', 'EN', 'Document header'), (N'ŠIFRA: ', 'EN', 'CODE: '),
+(' NE OBSTAJA!', 'EN', ' DOES NOT EXIST!'), ('Polje ', 'EN', 'Field '), (' mora imeti vrednost!', 'EN', ' must have a value!')
 GO

@@ -7,6 +7,8 @@ Public Class MDIParent
     Private Sub MDIParent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Document entry refuses an empty user, so the user comes from the user-name setting.
         AppVars._gsUporabnik = New Encription()._Decrypt(My.Settings._gsUporabnikNaz)
+        ' The language of the translations (table slovar); empty is Slovenian, nothing translated.
+        AppVars._gsTipPrevoda = My.Settings._gsTipPrevoda
         ' The program is the travel-order application ("PN"), as its web references are named.
         AppVars._gsAplik = "PN"
         AddHandler Application.Idle, AddressOf _OmogociZadnjoModalno

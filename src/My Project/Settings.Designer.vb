@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace My
 
-    '''<summary>The settings of Settings.settings (user name, SQL login, paths, provider, web-service addresses).</summary>
+    '''<summary>The settings of Settings.settings (user name, SQL login, paths, provider, language of the translations, web-service addresses).</summary>
     <Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
@@ -68,6 +68,17 @@ Namespace My
             End Get
             Set(ByVal value As String)
                 Me("_gsPotDoSlik") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public Property _gsTipPrevoda() As String
+            Get
+                Return CType(Me("_gsTipPrevoda"), String)
+            End Get
+            Set(ByVal value As String)
+                Me("_gsTipPrevoda") = value
             End Set
         End Property
 

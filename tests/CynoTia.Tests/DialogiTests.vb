@@ -440,6 +440,24 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' The language of the user setting _gsTipPrevoda, taken when the main window starts, translates
+    ''' the dialogs' captions by the table slovar.
+    ''' </summary>
+    <Fact>
+    Public Sub Prevodi_JezikIzNastavitveUporabnika()
+        CynoTia.My.MySettings.Default._gsTipPrevoda = "EN"
+        Try
+            Using _objGlavno As New GlavnoOkno(True), _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("GLAVA")
+                Assert.Equal("Document header", _objForma.Text)
+            End Using
+        Finally
+            CynoTia.My.MySettings.Default._gsTipPrevoda = ""
+            AppVars._gsTipPrevoda = ""
+            Izvedi("delete from slovar where TIP='EN' and PREBESEDA=''")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' An advance invoice on a header (its total looked up in NRACUN): the amount already linked to this
     ''' document, else what the other documents left; an advance used up is refused with a message.
     ''' </summary>
