@@ -265,6 +265,53 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' The menu entry of the bills of materials first asks which row: the box's lookup lists the rows,
+    ''' "2" finds the second, and the row opens with its values; "Shrani" changes it instead of adding one.
+    ''' </summary>
+    <Fact>
+    Public Sub Meni_NormativiVprasaZaVrsticoInJoPopravi()
+        Dim _nKorak As Integer = 0
+        Dim _sVrstica As String = Nothing
+        Dim _nVrstic As Integer = Baza.Vrstice("select ZAPST from NORMATIV").Rows.Count
+        Dim _objKolicina As Object = Baza.Vrstice("select KOLICINA from NORMATIV where ZAPST=2").Rows(0)(0)
+        Try
+            Using _objGlavno As New GlavnoOkno(True)
+                Dim _objVnos As ToolStripItem = AppVars._MDIParent.MenuStrip1.Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripItem)()).First(Function(i) i.Text = "Normativi")
+                Using Odgovori(Function(f)
+                                   Dim _objF3 As SifrantF3All = TryCast(f, SifrantF3All)
+                                   Select Case True
+                                       Case TypeOf f Is MojInputBox And _nKorak = 0
+                                           _nKorak = 1
+                                           f.BeginInvoke(Sub() CType(f, MojInputBox)._objButtonSifrant.PerformClick())
+                                       Case _objF3 IsNot Nothing And _nKorak = 1
+                                           _nKorak = 2
+                                           _objF3.ToolStripTextBox1.Text = "2"
+                                           Tipka(_objF3.ToolStripTextBox1.TextBox, Keys.Enter)
+                                       Case TypeOf f Is MojInputBox And _nKorak = 2
+                                           _nKorak = 3
+                                           CType(f, MojInputBox).DialogResult = DialogResult.OK
+                                       Case TypeOf f Is Vzdrzevanje And _nKorak = 3
+                                           _nKorak = 4
+                                           _sVrstica = mDic._VAR("ZAPST", f) & "/" & mDic._VAR("SIFRA", f)
+                                           Vnesi(f, "KOLICINA", 20)
+                                           f.BeginInvoke(Sub() Klikni(f, "Shrani"))
+                                       Case Else
+                                           Return False
+                                   End Select
+                                   Return True
+                               End Function)
+                    _objVnos.PerformClick()
+                End Using
+            End Using
+            Assert.Equal("2/OMARA-1", _sVrstica)
+            Assert.Equal(_nVrstic, Baza.Vrstice("select ZAPST from NORMATIV").Rows.Count)
+            Assert.Equal(20.0, CDbl(Baza.Vrstice("select KOLICINA from NORMATIV where ZAPST=2").Rows(0)(0)))
+        Finally
+            Izvedi("update NORMATIV set KOLICINA=" & Convert.ToString(_objKolicina, CultureInfo.InvariantCulture) & " where ZAPST=2")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Receipt costs: the amount is the amount in currency divided by the factor, whichever of the two
     ''' changes; "Prekini" ends the dialog without writing.
     ''' </summary>
@@ -375,6 +422,39 @@ Public Class DialogiTests
             Vnesi(_objForma, "GNAKAZILO", 20)
             Assert.Equal({150.0, 50, 100}, {"BSTANJE", "SUMNAKAZIL", "BOSTANEK"}.Select(Function(p) Vrednost(_objForma, p)).ToArray())
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A number field takes numbers only: text the cash report's rules could not add up is refused with
+    ''' a message, and the balance stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub ProdajaSplosna_StevilskoPoljeZavrneBesedilo()
+        Dim _aSporocila As New List(Of String)
+        Using _objOdgovori = Sporocila(_aSporocila), _objForma As ProdajaSplosna = Forma(Of ProdajaSplosna)("BPOROCI")
+            Vnesi(_objForma, "GZNESEK", 50)
+            Assert.True(Vnesi(_objForma, "CZNESEK", "abc"))
+            Assert.Equal(50.0, Vrednost(_objForma, "BSTANJE"))
+        End Using
+        Assert.Equal({"Napačen podatek!  Vrednost Čeki mora biti številka!"}, _aSporocila.ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' The language of the user setting _gsTipPrevoda, taken when the main window starts, translates
+    ''' the dialogs' captions by the table slovar.
+    ''' </summary>
+    <Fact>
+    Public Sub Prevodi_JezikIzNastavitveUporabnika()
+        CynoTia.My.MySettings.Default._gsTipPrevoda = "EN"
+        Try
+            Using _objGlavno As New GlavnoOkno(True), _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("GLAVA")
+                Assert.Equal("Document header", _objForma.Text)
+            End Using
+        Finally
+            CynoTia.My.MySettings.Default._gsTipPrevoda = ""
+            AppVars._gsTipPrevoda = ""
+            Izvedi("delete from slovar where TIP='EN' and PREBESEDA=''")
+        End Try
     End Sub
 
     ''' <summary>
