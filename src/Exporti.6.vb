@@ -262,6 +262,7 @@ Partial Module Exporti
                                         If IsNumeric(Replace(_objDataTable.Rows(_i).Item(_iCol).ToString, ".", "")) And (InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ".") > 0 Or InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ",") > 0) Then
 
                                             If InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ",") < InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ".") Then
+                                                _objWrkSheet.Cells(_i + 1, _iRow).Value = Replace(_objWrkSheet.Cells(_i + 1, _iRow).Value, ".", ",")
                                                 ' Example: for "1,234.56" the count is 8 - 6 = 2,
                                                 ' giving "###,###,##0.00". At most 9 decimal zeros
                                                 ' are available.

@@ -491,6 +491,7 @@ PROCEED_STARI_XLSX:
                                         ' characters after it, so 12.50 gives 2 and
                                         ' "###,###,##0.00".
                                         If InStr(_objDataTable.Rows(_nRow).Item(_nColPom).ToString, ",") < InStr(_objDataTable.Rows(_nRow).Item(_nColPom).ToString, ".") Then
+                                            _objXLSSheet.Cells(_nRow + 1, _nColIdx).Value = Replace(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, ".", ",")
                                             _nDecimal = Len(_objDataTable.Rows(_nRow).Item(_nColPom).ToString) - InStr(_objDataTable.Rows(_nRow).Item(_nColPom).ToString, ".")
                                         Else
                                             ' Otherwise the comma is the decimal mark, so 1.234,5

@@ -2,10 +2,13 @@
 ' There is no Excel (and no COM) here: a workbook keeps in memory what the code puts into its
 ' sheets (cell values, number formats, fonts, row heights, bottom borders, page breaks, page
 ' setup, pasted pictures), and SaveAs writes the sheets to the named file as an Excel 2003 XML
-' workbook (SpreadsheetML), which LibreOffice and Excel open. Values are kept as given; when the
-' file is written, a value that reads as a number (or, with "/", as a month-first date) the way
-' Excel reads typed input under en-US is written as one. Pasted pictures are kept in memory only,
-' as SpreadsheetML has no pictures. Written from the calls in Exporti.6.vb and Exporti.7.vb only.
+' workbook (SpreadsheetML), which LibreOffice and Excel open. Text put into a cell is read as Excel
+' reads typed input: a number written the en-US way (1,234.5), else one with a decimal comma and
+' dots between thousands (1234,5 or 1.234,5, as Excel reads it under the program's Slovenian
+' settings), a month-first date with "/" (12/31/2024), else it stays text; a cell formatted as
+' text ("@") keeps text as it is. The value read back is the number or date. Pasted pictures are
+' kept in memory only, as SpreadsheetML has no pictures. Written from the calls in Exporti.6.vb and
+' Exporti.7.vb and _IzvozExcelDT (Exporti.8.vb) only.
 
 Imports System.IO
 Imports System.Text
@@ -399,7 +402,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return _oVrednost
             End Get
             Set(ByVal value As Object)
-                _oVrednost = value
+                _oVrednost = _Vnos(value)
             End Set
         End Property
 
@@ -409,9 +412,28 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return _oVrednost
             End Get
             Set(ByVal value As Object)
-                _oVrednost = value
+                _oVrednost = _Vnos(value)
             End Set
         End Property
+
+        ''' <summary>
+        ''' What the cell keeps of a value put into it: text is read as typed input (see the top of
+        ''' the file), other values are kept.
+        ''' </summary>
+        Private Function _Vnos(ByVal _oVnos As Object) As Object
+            If Not TypeOf _oVnos Is String OrElse _sOblika = "@" Then Return _oVnos
+            Dim _sBesedilo As String = CStr(_oVnos).Trim
+            Dim _objUS As CultureInfo = CultureInfo.GetCultureInfo("en-US")
+            If RegularExpressions.Regex.IsMatch(_sBesedilo, "^[-+]?(\d{1,3}(,\d{3})+|\d+)(\.\d+)?$") Then
+                Return Double.Parse(_sBesedilo, NumberStyles.Float Or NumberStyles.AllowThousands, _objUS)
+            End If
+            If RegularExpressions.Regex.IsMatch(_sBesedilo, "^[-+]?(\d{1,3}(\.\d{3})+|\d+)(,\d+)?$") Then
+                Return Double.Parse(_sBesedilo.Replace(".", "").Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
+            End If
+            Dim _dDatum As Date
+            If Date.TryParseExact(_sBesedilo, {"M/d/yy", "M/d/yyyy"}, _objUS, DateTimeStyles.None, _dDatum) Then Return _dDatum
+            Return _oVnos
+        End Function
 
         Public Property NumberFormat As Object
             Get
@@ -488,12 +510,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Return "s" & (_nMesto + 1)
         End Function
 
-        ''' <summary>
-        ''' The value as written to the file, and its type: a number or date as Excel reads typed
-        ''' input under en-US, else the text.
-        ''' </summary>
+        ''' <summary>The value as written to the file, and its type.</summary>
         Friend Function _Besedilo(ByRef _sTip As String) As String
-            Dim _objUS As CultureInfo = CultureInfo.GetCultureInfo("en-US")
             If TypeOf _oVrednost Is Date Then
                 _sTip = "DateTime"
                 Return CDate(_oVrednost).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)
@@ -505,17 +523,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             If IsNumeric(_oVrednost) AndAlso Not TypeOf _oVrednost Is String Then
                 _sTip = "Number"
                 Return Convert.ToDouble(_oVrednost).ToString("R", CultureInfo.InvariantCulture)
-            End If
-            Dim _sBesedilo As String = CStr(_oVrednost).Trim
-            Dim _nStevilo As Double
-            If _sBesedilo <> "" AndAlso Double.TryParse(_sBesedilo, NumberStyles.Float Or NumberStyles.AllowThousands, _objUS, _nStevilo) Then
-                _sTip = "Number"
-                Return _nStevilo.ToString("R", CultureInfo.InvariantCulture)
-            End If
-            Dim _dDatum As Date
-            If _sBesedilo.Contains("/") AndAlso Date.TryParseExact(_sBesedilo, {"M/d/yy", "M/d/yyyy"}, _objUS, DateTimeStyles.None, _dDatum) Then
-                _sTip = "DateTime"
-                Return _dDatum.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)
             End If
             _sTip = "String"
             Return CStr(_oVrednost)
