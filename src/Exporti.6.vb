@@ -244,10 +244,11 @@ Partial Module Exporti
                                     If ((Mid(_sTest, 3, 1) = "." And Mid(_sTest, 6, 1) = ".") Or (Mid(_sTest, 3, 1) = "/" And Mid(_sTest, 6, 1) = "/")) And _bDate = True Then
                                         _objWrkSheet.Cells(_i + 1, _iRow).Value = Trim(_objWrkSheet.Cells(_i + 1, _iRow).Value)
                                         ' Day and month are swapped for the month-first en-US
-                                        ' reading, and the year is taken from characters 7 and 8.
-                                        ' For example, "31.12.24" becomes "12.31.24". It is then
-                                        ' written as "12/31/24" and shown as dd/mm/yy.
-                                        _sDatuma = {Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 4, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 1, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 7, 2)}
+                                        ' reading, and the year is the whole rest from character 7
+                                        ' up to a time after it. For example, "31.12.2024" becomes
+                                        ' "12.31.2024". It is then written as "12/31/2024" and shown
+                                        ' as dd/mm/yy.
+                                        _sDatuma = {Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 4, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 1, 2), ".", Split(Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 7), " ")(0)}
 
                                         _sDatum = String.Concat(_sDatuma)
                                         _objWrkSheet.Cells(_i + 1, _iRow).Value = _sDatum

@@ -472,10 +472,11 @@ PROCEED_STARI_XLSX:
 
                                     _objXLSSheet.Cells(_nRow + 1, _nColIdx).Value = Trim(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value)
 
-                                    ' Characters 4-5, 1-2 and 7-8 are reordered month first. For
-                                    ' example, 18.11.03 becomes 11.18.03, which en-us reads as 18
-                                    ' November, and the format then shows it as dd/mm/yy.
-                                    _sDateDMY = Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 4, 2) & "." & Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 1, 2) & "." & Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 7, 2)
+                                    ' Characters 4-5, 1-2 and the year from 7 on (up to a time
+                                    ' after it) are reordered month first. For example, 18.11.2003
+                                    ' becomes 11.18.2003, which en-us reads as 18 November, and the
+                                    ' format then shows it as dd/mm/yy.
+                                    _sDateDMY = Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 4, 2) & "." & Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 1, 2) & "." & Split(Mid(_objXLSSheet.Cells(_nRow + 1, _nColIdx).Value, 7), " ")(0)
 
                                     _objXLSSheet.Cells(_nRow + 1, _nColIdx).Value = _sDateDMY
                                     _objXLSSheet.Cells(_nRow + 1, _nColIdx).NumberFormat = "dd/mm/yy;@"

@@ -318,6 +318,17 @@ Public Class ExportiTests
 #End Region
 
 #Region "Pravila"
+    ''' <summary>A date of the report table is a date in the workbook, with its whole year.</summary>
+    <Theory>
+    <InlineData("Excel")>
+    <InlineData("Excel (stari izvoz)")>
+    Public Sub Excel_DatumZVsoLetnico(ByVal _sIzvoz As String)
+        Dim _objDT As DataTable = Izpis()
+        _objDT.Rows(4)("Col2") = "15.12.2026"
+        Izvozi(_sIzvoz, _objDT)
+        Assert.Contains("<ss:Data ss:Type=""DateTime"">2026-12-15T00:00:00.000</ss:Data>", File.ReadAllText(Datoteka("IzpisTEST.xls")))
+    End Sub
+
     <Theory>
     <InlineData(-1, 0, 0, "F", 1)>
     <InlineData(-1, 0, 0, "B", 8)>
