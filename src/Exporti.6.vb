@@ -28,7 +28,7 @@ Partial Module Exporti
         Dim _Range As Excel.Range
         Dim _objPocakaj As New Pocakaj
         ' The user's culture is saved here. It is used briefly for date detection and restored
-        ' once the workbook is saved.
+        ' once the workbook is saved, and in Finally when the export ends early or fails.
         Dim _objCultureInfo As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Dim _Rezultat As DialogResult = Windows.Forms.DialogResult.No
         Dim _bXls97IliJutri As Boolean = True
@@ -415,6 +415,7 @@ Partial Module Exporti
             _objWrkBook = Nothing
             _Range = Nothing
             _objWrkSheet = Nothing
+            System.Threading.Thread.CurrentThread.CurrentCulture = _objCultureInfo
             _objPocakaj.Close()
             _objPocakaj.Dispose()
             _objPocakaj = Nothing

@@ -631,6 +631,7 @@ PROCEED_STARI_XLSX:
             _objXLSWorkBook = Nothing
             _objXLSRange = Nothing
             _objXLSSheet = Nothing
+            System.Threading.Thread.CurrentThread.CurrentCulture = _ciSave
             ' The wait window is closed on every path, including the early exits from the
             ' open-file prompts.
             _objPocakaj.Close()

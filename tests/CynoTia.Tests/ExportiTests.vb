@@ -329,6 +329,25 @@ Public Class ExportiTests
         Assert.Contains("<ss:Data ss:Type=""DateTime"">2026-12-15T00:00:00.000</ss:Data>", File.ReadAllText(Datoteka("IzpisTEST.xls")))
     End Sub
 
+    ''' <summary>
+    ''' An export that fails (a plain table, without the columns of a report table) leaves the thread
+    ''' in the user's culture, in which the program then reads dates and numbers.
+    ''' </summary>
+    <Fact>
+    Public Sub Excel_NeuspelIzvozPustiKulturoUporabnika()
+        Dim _objDT As New DataTable
+        _objDT.Columns.Add("STEVILKA")
+        _objDT.Rows.Add("2024X00000001")
+        Dim _aKulture As New List(Of String)
+        Using Odgovarjaj(New List(Of String))
+            Exporti._IzvozExcel(Datoteka("Tabela"), _objDT)
+            _aKulture.Add(Threading.Thread.CurrentThread.CurrentCulture.Name)
+            Exporti._IzvozExcel_old(Datoteka("Tabela"), _objDT)
+            _aKulture.Add(Threading.Thread.CurrentThread.CurrentCulture.Name)
+        End Using
+        Assert.Equal({"sl-SI", "sl-SI"}, _aKulture)
+    End Sub
+
     <Theory>
     <InlineData(-1, 0, 0, "F", 1)>
     <InlineData(-1, 0, 0, "B", 8)>
