@@ -332,7 +332,7 @@ Prehod_v_Nov_Row:
                         File.Delete(CurDir.ToString & "\" & _aLogoTipi(i)._sPotDoLogotipa)
                     End If
                     Dim _objBitmap As Image = _VrniSlikoFromLogotipi(_aLogoTipi(i)._sPotDoLogotipa, False)
-                    _objBitmap.Save(CurDir.ToString & "\" & _aLogoTipi(i)._sPotDoLogotipa)
+                    _objBitmap.Save(Path.Combine(CurDir, _aLogoTipi(i)._sPotDoLogotipa))
 
                     _objBitmap.Dispose()
                     _objBitmap = Nothing

@@ -501,7 +501,7 @@ Partial Module Exporti
                         End If
 
                         Dim _o As Image = HiBrowseModul._VrniSlikoFromLogotipi(_aLogoTipi(_iPicture)._sPotDoLogotipa, False)
-                        _o.Save(CurDir().ToString & "\" & _aLogoTipi(_iPicture)._sPotDoLogotipa)
+                        _o.Save(Path.Combine(CurDir(), _aLogoTipi(_iPicture)._sPotDoLogotipa))
                         _o.Dispose()
                         _o = Nothing
 

@@ -186,11 +186,11 @@ Partial Module Exporti
                                 End If
                                 Dim _imgUp As System.Drawing.Image
                                 _imgUp = _VrniSlikoFromLogotipi(Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1), False)
-                                _imgUp.Save(CurDir().ToString & "\" & Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1))
+                                _imgUp.Save(Path.Combine(CurDir(), Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1)))
 
                                 Dim imgFromFile As Bitmap
                                 Dim img As Bitmap
-                                imgFromFile = System.Drawing.Image.FromFile(CurDir().ToString & "\" & Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1))
+                                imgFromFile = System.Drawing.Image.FromFile(Path.Combine(CurDir(), Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1)))
                                 ' Paste puts the picture at the active cell, so the target cell
                                 ' must be selected first.
                                 _objWrkSheet.Cells(_i + 1, _iRow).select()

@@ -122,7 +122,7 @@ Partial Module Exporti
                     ' is not found as given, the path is taken under the current directory.
                     If System.IO.File.Exists(scurY) = False Then
                         If System.IO.File.Exists(CurDir.ToString & "\" & scurY) Then System.IO.File.Delete(CurDir.ToString & "\" & scurY)
-                        scurY = CurDir.ToString & "\" & scurY
+                        scurY = Path.Combine(CurDir, scurY)
                     Else
                         System.IO.File.Delete(scurY)
                     End If

@@ -78,6 +78,14 @@ Public Class ExportiTests
         Return _objDT
     End Function
 
+    ''' <summary>The table of Izpis with the logo of the sample data (LOGOTIPI) 40 x 15 mm at the end of page 2.</summary>
+    Private Shared Function ZLogotipom() As DataTable
+        Dim _objDT As DataTable = Izpis()
+        Dodaj(_objDT, 2, 15, {"/SLIKA/;CynoTia.png", Pisava, "L", 0})
+        _objDT.Rows(_objDT.Rows.Count - 1)("CurrentX2") = 40
+        Return _objDT
+    End Function
+
     ''' <summary>
     ''' The preview of the table, its Izvoz menu item _sIzvoz clicked. Its questions get Yes, its
     ''' messages OK; the texts of both are returned.
@@ -94,10 +102,18 @@ Public Class ExportiTests
         Return _aSporocila
     End Function
 
-    ''' <summary>Answers the questions with Yes and the messages with OK; their texts go to _aSporocila.</summary>
+    ''' <summary>
+    ''' Answers the questions with Yes and the messages with OK; their texts go to _aSporocila. The
+    ''' system's message box of a failed export is closed, its caption noted.
+    ''' </summary>
     Private Shared Function Odgovarjaj(ByVal _aSporocila As List(Of String)) As Timer
         Return Dialogi.Odgovori(Function(f)
                                     Dim _objMsg = TryCast(f, MojMsgBox)
+                                    If _objMsg Is Nothing And f.GetType().Name = "MessageBoxForm" Then
+                                        _aSporocila.Add(f.Text)
+                                        f.Close()
+                                        Return True
+                                    End If
                                     If _objMsg Is Nothing Then Return False
                                     _aSporocila.Add(_objMsg.RichTextBox1.Text)
                                     If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
@@ -315,6 +331,22 @@ Public Class ExportiTests
             vbCrLf & "Šal".PadRight(42) & "42,00" & Chr(12)
         Assert.Equal(_sPricakovano, File.ReadAllText(_sPrn, _objCp1250))
     End Sub
+
+    ''' <summary>
+    ''' A layout with a logo (LOGOTIPI) exports with it also under the README start, where Mono maps
+    ''' the program's Windows paths (MONO_IOMAP=all).
+    ''' </summary>
+    <Theory>
+    <InlineData("Excel", "IzpisTEST.xls", "Šal")>
+    <InlineData("RTF", "", "[SLIKA] ")>
+    <InlineData("PDF", "IzpisTEST.pdf", "/Subtype /Image")>
+    Public Sub Logotip_IzvozZLogotipom(ByVal _sIzvoz As String, ByVal _sDatoteka As String, ByVal _sVsebuje As String)
+        Izvozi(_sIzvoz, ZLogotipom())
+        Dim _sIzvozeno As String = File.ReadAllText(If(_sDatoteka = "", _sRtf, Datoteka(_sDatoteka)))
+        Assert.Contains(_sVsebuje, _sIzvozeno)
+        If _sIzvoz = "RTF" Then Assert.Contains("CynoTia.png; stran 2", _sIzvozeno)
+    End Sub
+
 #End Region
 
 #Region "Pravila"
