@@ -4,8 +4,8 @@
 ' fonts (Helvetica, Times, Courier with their bold/italic faces; WinAnsi encoding, where the
 ' letters of code page 1250 that WinAnsi lacks, such as č, ć, đ, are added by a Differences
 ' array, so text is written in code page 1250), and pictures as JPEG (DCTDecode) image objects.
-' Positions and sizes are in the unit chosen (millimetres), measured from the top left corner of
-' the page. Text widths for alignment are measured on the matching system font (PDFLoadAFM).
+' Positions and sizes are in the unit chosen (millimetres): x from the left margin the program
+' sets (PDFLeftMargin), y from the top of the page (the program starts its rows at its top margin). Text widths for alignment are measured on the matching system font (PDFLoadAFM).
 ' PDFEndDoc writes the file PDFFileName and, with PDFView, opens it with the system's viewer.
 
 Imports System.IO
@@ -156,7 +156,7 @@ Public Class cPDF
 #Region "Drawing"
 
     Public Sub PDFDrawLine(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
-        _Dodaj("0.57 w 0 0 0 RG " & _St(x1 * _nK) & " " & _St(_Y(y1)) & " m " & _St(x2 * _nK) & " " & _St(_Y(y2)) & " l S")
+        _Dodaj("0.57 w 0 0 0 RG " & _St(_X(x1)) & " " & _St(_Y(y1)) & " m " & _St(_X(x2)) & " " & _St(_Y(y2)) & " l S")
     End Sub
 
     ''' <summary>Draws the picture file (JPEG, or any format the system reads) into the box.</summary>
@@ -197,14 +197,14 @@ Public Class cPDF
 
     ''' <summary>Fills the box x, y (top left), w, h with the fill colour.</summary>
     Public Sub PDFFillRect(ByVal x As Double, ByVal y As Double, ByVal w As Double, ByVal h As Double)
-        _Dodaj(_Barva(_cPolnilo) & " rg " & _St(x * _nK) & " " & _St(_Y(y + h)) & " " & _St(w * _nK) & " " & _St(h * _nK) & " re f")
+        _Dodaj(_Barva(_cPolnilo) & " rg " & _St(_X(x)) & " " & _St(_Y(y + h)) & " " & _St(w * _nK) & " " & _St(h * _nK) & " re f")
     End Sub
 
     ''' <summary>Writes one line of text with its baseline starting at x, y.</summary>
     Public Sub PDFTextOut(ByVal Text As String, ByVal x As Double, ByVal y As Double)
         If Not _dPisave.ContainsKey(_sPisava) Then _dPisave(_sPisava) = _Objekt(_Bajti(_OpisPisave(_sPisava)))
         Dim _ms As New MemoryStream
-        Dim _aUkaz As Byte() = _Bajti("BT /F" & _dPisave(_sPisava) & " " & _St(_nVelikost) & " Tf " & _Barva(_cBesedilo) & " rg " & _St(x * _nK) & " " & _St(_Y(y)) & " Td (")
+        Dim _aUkaz As Byte() = _Bajti("BT /F" & _dPisave(_sPisava) & " " & _St(_nVelikost) & " Tf " & _Barva(_cBesedilo) & " rg " & _St(_X(x)) & " " & _St(_Y(y)) & " Td (")
         _ms.Write(_aUkaz, 0, _aUkaz.Length)
         For Each _bZnak As Byte In _objCp1250.GetBytes(Text)
             If _bZnak = 40 OrElse _bZnak = 41 OrElse _bZnak = 92 Then _ms.WriteByte(92)
@@ -227,6 +227,11 @@ Public Class cPDF
 #End Region
 
 #Region "Helpers"
+
+    ''' <summary>The page's x in points of x from the left margin.</summary>
+    Private Function _X(ByVal x As Double) As Double
+        Return (PDFLeftMargin + x) * _nK
+    End Function
 
     Private Function _Y(ByVal y As Double) As Double
         Return _nVisinaStr - y * _nK
@@ -301,7 +306,7 @@ Public Class cPDF
                                                   " /ColorSpace " & _sBarve & " /BitsPerComponent 8 /Filter /DCTDecode /Length " & _aJpeg.Length &
                                                   " >>" & vbLf & "stream" & vbLf, _aJpeg, vbLf & "endstream"))
         _lSlike.Add(_nSlika)
-        _Dodaj("q " & _St(w * _nK) & " 0 0 " & _St(h * _nK) & " " & _St(x * _nK) & " " & _St(_Y(y + h)) & " cm /Im" & _nSlika & " Do Q")
+        _Dodaj("q " & _St(w * _nK) & " 0 0 " & _St(h * _nK) & " " & _St(_X(x)) & " " & _St(_Y(y + h)) & " cm /Im" & _nSlika & " Do Q")
     End Sub
 
     ''' <summary>

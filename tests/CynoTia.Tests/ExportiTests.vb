@@ -347,6 +347,16 @@ Public Class ExportiTests
         If _sIzvoz = "RTF" Then Assert.Contains("CynoTia.png; stran 2", _sIzvozeno)
     End Sub
 
+    ''' <summary>The cells of the PDF start at the user's left margin (ROB_LEVO, mm), not at the paper's edge.</summary>
+    <Fact>
+    Public Sub Pdf_CeliceOdLevegaRobaUporabnika()
+        Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'ROB_LEVO', '20')")
+        Izvozi("PDF")
+        Dim _sPdf As String = _objCp1250.GetString(File.ReadAllBytes(Datoteka("IzpisTEST.pdf")))
+        ' 20 mm are 56.693 pt: the title and the line start there.
+        Assert.Matches("rg 56\.693 [\d.]+ Td \(Ra", _sPdf)
+        Assert.Matches("RG 56\.693 [\d.]+ m 595\.276 [\d.]+ l S", _sPdf)
+    End Sub
 #End Region
 
 #Region "Pravila"
