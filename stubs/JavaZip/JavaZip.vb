@@ -193,7 +193,8 @@ Namespace java.util.zip
 
     ''' <summary>
     ''' Writes a zip archive entry by entry. Each entry is held in memory until closeEntry (or the
-    ''' next putNextEntry, or close) and then written deflated; close writes the archive's directory.
+    ''' next putNextEntry, or close) and then written deflated (stored when empty); close writes the
+    ''' archive's directory.
     ''' </summary>
     Public Class ZipOutputStream
         Inherits java.io.OutputStream
@@ -231,7 +232,9 @@ Namespace java.util.zip
             Dim e As ZipEntry = _objVnos
             Dim aSurovo() As Byte = _objPodatki.ToArray()
             Dim aStisnjeno() As Byte
-            If e.isDirectory() Then
+            ' A folder, and an empty file (for which DeflateStream writes no block at all), are
+            ' stored, as zip programs store them.
+            If e.isDirectory() OrElse aSurovo.Length = 0 Then
                 e.Metoda = 0
                 aStisnjeno = aSurovo
             Else

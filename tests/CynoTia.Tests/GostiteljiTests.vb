@@ -342,7 +342,7 @@ Public Class GostiteljiTests
 
 #Region "Zip"
 
-    ''' <summary>The files of a folder zipped into one archive and unzipped into another folder.</summary>
+    ''' <summary>The files of a folder, an empty one among them, zipped into one archive and unzipped into another folder.</summary>
     <Fact>
     Public Sub ZipIxdero_StisneMapoInJoRazpakira()
         Dim _sVir As String = NovaMapa(), _sCilj As String = NovaMapa()
@@ -351,14 +351,21 @@ Public Class GostiteljiTests
         _objNakljucno.NextBytes(_aPodatki)
         File.WriteAllText(Path.Combine(_sVir, "opis.txt"), "Potni nalog 2024X00000001" & vbCrLf, Encoding.UTF8)
         File.WriteAllBytes(Path.Combine(_sVir, "priloga.bin"), _aPodatki)
+        File.WriteAllBytes(Path.Combine(_sVir, "prazna.txt"), {})
         Dim _sArhiv As String = Path.Combine(NovaMapa(), "arhiv.zip")
 
         Assert.True(ZipIxdero.Compress(Directory.GetFiles(_sVir), _sArhiv))
         Assert.True(ZipIxdero.Uncompress(_sArhiv, _sCilj & Path.DirectorySeparatorChar))
 
-        Assert.Equal({"opis.txt", "priloga.bin"}, Directory.GetFiles(_sCilj).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal({"opis.txt", "prazna.txt", "priloga.bin"}, Directory.GetFiles(_sCilj).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
         Assert.Equal("Potni nalog 2024X00000001" & vbCrLf, File.ReadAllText(Path.Combine(_sCilj, "opis.txt"), Encoding.UTF8))
         Assert.Equal(_aPodatki, File.ReadAllBytes(Path.Combine(_sCilj, "priloga.bin")))
+        Assert.Empty(File.ReadAllBytes(Path.Combine(_sCilj, "prazna.txt")))
+        ' As zip tools check it: the empty file's entry in the archive's directory is stored, or
+        ' deflated to at least the two bytes of an empty block.
+        Dim _aArhiv As Byte() = File.ReadAllBytes(_sArhiv)
+        Dim _nMesto As Integer = Enumerable.Range(0, _aArhiv.Length - 46).First(Function(p) BitConverter.ToUInt32(_aArhiv, p) = &H2014B50UI AndAlso Encoding.UTF8.GetString(_aArhiv, p + 46, BitConverter.ToUInt16(_aArhiv, p + 28)) = "prazna.txt")
+        Assert.True(BitConverter.ToUInt16(_aArhiv, _nMesto + 10) = 0 Or BitConverter.ToUInt32(_aArhiv, _nMesto + 20) >= 2)
     End Sub
 
     ''' <summary>
