@@ -38,7 +38,7 @@ Public Class MDIParent
         Dim _objOrodja As ToolStripMenuItem = _DodajMeni("O&rodja")
         _DodajVnos(_objOrodja, "Prejeta naročila (e-pošta)", Sub() ePosta._PrejetaNarocila("10"))
         _DodajVnos(_objOrodja, "Zemljevid strank", Sub() Zemljevid_Funkcije._ZemljevidStrank())
-        _DodajVnos(_objOrodja, "Naslov na zemljevidu", Sub() Zemljevid_Funkcije._OdpriZemljevid("SI", mDic._MojInputBox("Kraj:", "Zemljevid"), "", ""))
+        _DodajVnos(_objOrodja, "Naslov na zemljevidu", AddressOf _NaslovNaZemljevidu)
         _DodajVnos(_objOrodja, "Skeniranje", Sub() _OdpriObrazec(New Form1, Nothing))
         _DodajVnos(_objOrodja, "Brskalnik", Sub() _OdpriObrazec(New WebBrowser11, Nothing))
 
@@ -46,6 +46,14 @@ Public Class MDIParent
         _DodajVnos(_objObrazci, "Blagajniško poročilo", Sub() _OdpriObrazec(New ProdajaSplosna, "BPOROCI"))
         _DodajVnos(_objObrazci, "Glava dokumenta", Sub() _OdpriObrazec(New SplosnaRTF, "GLAVA"))
         _DodajVnos(_objObrazci, "Knjižbe", Sub() KnjModul._NaloziKnjSplosna("KNJIZBE"))
+    End Sub
+
+    ''' <summary>
+    ''' The map of the place typed at the "Kraj:" prompt; Prekini (or no place) opens nothing.
+    ''' </summary>
+    Private Sub _NaslovNaZemljevidu()
+        Dim _sKraj As String = mDic._MojInputBox("Kraj:", "Zemljevid")
+        If _sKraj <> "" Then Zemljevid_Funkcije._OdpriZemljevid("SI", _sKraj, "", "")
     End Sub
 
     Private Function _DodajMeni(ByVal _sNaziv As String) As ToolStripMenuItem

@@ -1,13 +1,11 @@
 ' Stand-in for the GMap.NET WinForms map control (old 1.x API: GMapControl, GMapOverlay, GMapRoute),
 ' which no registry here serves and whose tile servers can't be reached. Instead of map tiles it
-' draws a plain background with a latitude/longitude grid in the web-mercator projection, and on
-' it the routes (as lines) and markers of its overlays, centred on Position at the given Zoom.
-' Dragging with the right mouse button moves the map. Geocoding answers from GMaps.GeocoderCache,
-' and for keywords that are not there centres the map on the markers it shows.
+' draws a plain background, and on it the routes (as lines) and markers of its overlays in the
+' web-mercator projection, centred on Position at the given Zoom. Geocoding answers from the
+' places GMaps knows (GMaps.vb).
 Imports System.Collections.Generic
 Imports System.Collections.ObjectModel
 Imports System.Drawing
-Imports System.Globalization
 Imports System.Windows.Forms
 
 Namespace GMap.NET.WindowsForms
@@ -85,6 +83,7 @@ Namespace GMap.NET.WindowsForms
         Private _objPosition As PointLatLng
         Friend Overlay As GMapOverlay
 
+        ' Set by the program; the markers are drawn without tooltips and take no mouse input here.
         Public ToolTipText As String = ""
         Public ToolTipMode As MarkerTooltipMode = MarkerTooltipMode.OnMouseOver
         Public IsHitTestVisible As Boolean = True
@@ -105,9 +104,6 @@ Namespace GMap.NET.WindowsForms
 
         ''' <summary>Draws the marker whose point lies at local pixel p.</summary>
         Protected Friend MustOverride Sub OnRender(ByVal g As Graphics, ByVal p As Point)
-
-        ''' <summary>The pixel area the marker covers when its point lies at p.</summary>
-        Protected Friend MustOverride Function GetBounds(ByVal p As Point) As Rectangle
     End Class
 
     ''' <summary>The map control.</summary>
@@ -116,10 +112,6 @@ Namespace GMap.NET.WindowsForms
 
         Private _objPosition As PointLatLng
         Private _nZoom As Integer
-        Private _objHover As GMapMarker
-        Private _bVlecem As Boolean
-        Private _objVlekaOd As Point
-        Private _objVlekaSredina As PointF
 
         Public MapType As MapType = MapType.GoogleMap
         Public MinZoom As Integer = 0
@@ -164,26 +156,14 @@ Namespace GMap.NET.WindowsForms
         End Property
 
         ''' <summary>
-        ''' Centres the map on the point GMaps.GeocoderCache holds for the keywords and returns True.
-        ''' For keywords it does not hold there is no server to ask: the map is centred on the middle
-        ''' of the markers it shows (or stays where it is when there are none) and the answer is False.
+        ''' Centres the map on the place the geocoder finds for the keywords and returns True; for
+        ''' keywords it does not know the map stays where it is and the answer is False.
         ''' </summary>
         Public Function SetCurrentPositionByKeywords(ByVal keys As String) As Boolean
             Dim p As PointLatLng
-            If Manager.GeocoderCache.TryGetValue(If(keys, ""), p) Then
-                Position = p
-                Return True
-            End If
-            Dim nMinLat As Double = Double.MaxValue, nMaxLat As Double = Double.MinValue
-            Dim nMinLng As Double = Double.MaxValue, nMaxLng As Double = Double.MinValue
-            For Each o As GMapOverlay In Overlays
-                For Each m As GMapMarker In o.Markers
-                    nMinLat = Math.Min(nMinLat, m.Position.Lat) : nMaxLat = Math.Max(nMaxLat, m.Position.Lat)
-                    nMinLng = Math.Min(nMinLng, m.Position.Lng) : nMaxLng = Math.Max(nMaxLng, m.Position.Lng)
-                Next
-            Next
-            If nMinLat <= nMaxLat Then Position = New PointLatLng((nMinLat + nMaxLat) / 2, (nMinLng + nMaxLng) / 2)
-            Return False
+            If Not Manager.GeocoderCache.TryGetValue(If(keys, ""), p) Then Return False
+            Position = p
+            Return True
         End Function
 
         ''' <summary>Centres the route and picks the largest zoom at which all its points are visible.</summary>
@@ -240,7 +220,6 @@ Namespace GMap.NET.WindowsForms
             MyBase.OnPaint(e)
             Dim g As Graphics = e.Graphics
             g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
-            NarisiMrezo(g)
 
             For Each o As GMapOverlay In Overlays
                 For Each r As GMapRoute In o.Routes
@@ -261,85 +240,6 @@ Namespace GMap.NET.WindowsForms
                     m.OnRender(g, FromLatLngToLocal(m.Position))
                 Next
             Next
-
-            For Each o As GMapOverlay In Overlays
-                For Each m As GMapMarker In o.Markers
-                    If m.ToolTipText <> "" AndAlso (m.ToolTipMode = MarkerTooltipMode.Always OrElse m Is _objHover) Then
-                        NarisiNamig(g, m)
-                    End If
-                Next
-            Next
-        End Sub
-
-        ' Grid lines every "round" number of degrees, at least 80 pixels apart, with their values.
-        Private Sub NarisiMrezo(ByVal g As Graphics)
-            Dim aKoraki() As Double = {0.0001, 0.0002, 0.0005, 0.001, 0.002, 0.005, 0.01, 0.02, 0.05, 0.1, 0.2, 0.5, 1, 2, 5, 10, 20, 30}
-            Dim nPixNaStop As Double = 256 * 2 ^ _nZoom / 360
-            Dim nKorak As Double = 30
-            For Each k As Double In aKoraki
-                If k * nPixNaStop >= 80 Then
-                    nKorak = k
-                    Exit For
-                End If
-            Next
-            Dim p1 As PointLatLng = FromLocalToLatLng(0, Height)
-            Dim p2 As PointLatLng = FromLocalToLatLng(Width, 0)
-            Using pen As New Pen(Color.FromArgb(200, 196, 186)), br As New SolidBrush(Color.Gray)
-                Dim n As Double = Math.Ceiling(p1.Lng / nKorak) * nKorak
-                Do While n <= p2.Lng
-                    Dim x As Integer = FromLatLngToLocal(New PointLatLng(_objPosition.Lat, n)).X
-                    g.DrawLine(pen, x, 0, x, Height)
-                    g.DrawString(n.ToString("0.####", CultureInfo.InvariantCulture) & "°", Font, br, x + 2, Height - 16)
-                    n += nKorak
-                Loop
-                n = Math.Ceiling(Math.Max(-85, p1.Lat) / nKorak) * nKorak
-                Do While n <= Math.Min(85, p2.Lat)
-                    Dim y As Integer = FromLatLngToLocal(New PointLatLng(n, _objPosition.Lng)).Y
-                    g.DrawLine(pen, 0, y, Width, y)
-                    g.DrawString(n.ToString("0.####", CultureInfo.InvariantCulture) & "°", Font, br, Width - 60, y + 2)
-                    n += nKorak
-                Loop
-            End Using
-        End Sub
-
-        Private Sub NarisiNamig(ByVal g As Graphics, ByVal m As GMapMarker)
-            Dim r As Rectangle = m.GetBounds(FromLatLngToLocal(m.Position))
-            Dim sz As SizeF = g.MeasureString(m.ToolTipText, Font)
-            Dim box As New RectangleF(r.Right + 4, r.Top, sz.Width + 6, sz.Height + 4)
-            g.FillRectangle(Brushes.LightYellow, box)
-            g.DrawRectangle(Pens.DimGray, box.X, box.Y, box.Width, box.Height)
-            g.DrawString(m.ToolTipText, Font, Brushes.Black, box.X + 3, box.Y + 2)
-        End Sub
-
-        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-            If e.Button = MouseButtons.Right Then
-                _bVlecem = True
-                _objVlekaOd = e.Location
-                _objVlekaSredina = VSvet(_objPosition, _nZoom)
-            End If
-            MyBase.OnMouseDown(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-            If e.Button = MouseButtons.Right Then _bVlecem = False
-            MyBase.OnMouseUp(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
-            If _bVlecem Then
-                Position = IzSveta(New PointF(_objVlekaSredina.X - (e.X - _objVlekaOd.X), _objVlekaSredina.Y - (e.Y - _objVlekaOd.Y)), _nZoom)
-            End If
-            Dim objNad As GMapMarker = Nothing
-            For Each o As GMapOverlay In Overlays
-                For Each m As GMapMarker In o.Markers
-                    If m.IsHitTestVisible AndAlso m.GetBounds(FromLatLngToLocal(m.Position)).Contains(e.Location) Then objNad = m
-                Next
-            Next
-            If objNad IsNot _objHover Then
-                _objHover = objNad
-                Invalidate()
-            End If
-            MyBase.OnMouseMove(e)
         End Sub
     End Class
 
@@ -368,9 +268,6 @@ Namespace GMap.NET.WindowsForms.Markers
             End Using
         End Sub
 
-        Protected Friend Overrides Function GetBounds(ByVal p As Point) As Rectangle
-            Return New Rectangle(p.X - 8, p.Y - 26, 16, 26)
-        End Function
     End Class
 
     Public Class GMapMarkerGoogleGreen
@@ -404,9 +301,6 @@ Namespace GMap.NET.WindowsForms.Markers
             End Using
         End Sub
 
-        Protected Friend Overrides Function GetBounds(ByVal p As Point) As Rectangle
-            Return New Rectangle(p.X - 8, p.Y - 8, 16, 16)
-        End Function
     End Class
 
 End Namespace

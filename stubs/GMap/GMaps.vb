@@ -1,10 +1,11 @@
 ' Stand-in for the GMap.NET map library (old 1.x API: GMaps, PointLatLng, MapRoute and the enums),
 ' which no registry here serves and whose map, geocoding and routing servers can't be reached.
-' Instead of asking a server, GMaps answers from what the program gives it: geocoding looks the
-' keywords up in GeocoderCache (a plain dictionary the program fills with places whose
-' coordinates its own data holds), and a route between two points is the straight line between them.
+' Instead of asking a server, geocoding looks the keywords up in a small list of places with their
+' coordinates that ships with the stand-in (Kraji.txt, the places of the sample data) and finds
+' nothing for others; a route between two points is the straight line between them.
 Imports System.Collections.Generic
 Imports System.Globalization
+Imports System.IO
 
 Namespace GMap.NET
 
@@ -108,11 +109,20 @@ Namespace GMap.NET
         Public UsePlacemarkCache As Boolean
         Public Language As LanguageType = LanguageType.Slovenian
 
-        ''' <summary>
-        ''' The only geocoder here: keywords (an address such as "street,post,country") to a point.
-        ''' The program fills it from coordinates its own data holds.
-        ''' </summary>
-        Public ReadOnly GeocoderCache As New Dictionary(Of String, PointLatLng)(New KeywordComparer())
+        ''' <summary>The only geocoder here: the keywords of the places of Kraji.txt to their points.</summary>
+        Friend ReadOnly GeocoderCache As Dictionary(Of String, PointLatLng) = NaloziKraje()
+
+        Private Shared Function NaloziKraje() As Dictionary(Of String, PointLatLng)
+            Dim d As New Dictionary(Of String, PointLatLng)(New KeywordComparer())
+            Using r As New StreamReader(GetType(GMaps).Assembly.GetManifestResourceStream("Kraji.txt"), System.Text.Encoding.UTF8)
+                Do While r.Peek() >= 0
+                    Dim aDeli As String() = r.ReadLine().Split(";"c)
+                    If aDeli.Length <> 3 OrElse aDeli(0).StartsWith("#") Then Continue Do
+                    d(aDeli(0)) = New PointLatLng(Double.Parse(aDeli(1), CultureInfo.InvariantCulture), Double.Parse(aDeli(2), CultureInfo.InvariantCulture))
+                Loop
+            End Using
+            Return d
+        End Function
 
         ''' <summary>
         ''' The route between two points: with no road network at hand it is the straight line from

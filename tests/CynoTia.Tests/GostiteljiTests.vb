@@ -219,7 +219,7 @@ Public Class GostiteljiTests
 
     ''' <summary>
     ''' The map of the customers asks for a phone and a start date and draws one marker per logged
-    ''' position from that date on, in time order, centred on them.
+    ''' position from that date on, in time order, centred on Ljubljana.
     ''' </summary>
     <Fact>
     Public Sub RisiZemljevidStrank_NarisePolozajeIzGpsLoga()
@@ -251,7 +251,45 @@ Public Class GostiteljiTests
         Assert.StartsWith("46.1512/14.3312 ", _aOznake(0))
         Assert.StartsWith("46.5547/15.6459 ", _aOznake(2))
         Assert.Contains("2024", _aOznake(0))
-        Assert.Equal("{Lat=46.352950, Lng=14.988550}", _sSredina)
+        Assert.Equal("{Lat=46.056900, Lng=14.505800}", _sSredina)
+    End Sub
+
+    ''' <summary>
+    ''' Orodja → "Naslov na zemljevidu" marks the place typed at the "Kraj:" prompt where it lies;
+    ''' Prekini opens no map.
+    ''' </summary>
+    <Fact>
+    Public Sub NaslovNaZemljevidu_KrajNaSvojemMestuPrekiniNeOdpreZemljevida()
+        Dim _aOdgovori As New Queue(Of String)({"Maribor", ""})
+        Dim _aOdprto As New List(Of String)
+        Dim _objOrodja As ToolStripMenuItem = AppVars._MDIParent.MenuStrip1.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "O&rodja")
+        Dim _objMeni As ToolStripItem = _objOrodja.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Naslov na zemljevidu")
+        Using New Odgovor(Function(f)
+                              If TypeOf f Is MojInputBox Then
+                                  Dim _sKraj As String = _aOdgovori.Dequeue()
+                                  CType(f, MojInputBox)._objTextBox.Text = _sKraj
+                                  If _sKraj = "" Then CType(f, MojInputBox)._CancelButton.PerformClick() Else CType(f, MojInputBox)._OKButton.PerformClick()
+                                  Return True
+                              End If
+                              Dim _objZemljevid = TryCast(f, Zemljevid)
+                              If _objZemljevid IsNot Nothing Then
+                                  _aOdprto.Add(_objZemljevid.GMapControl1.Position.ToString & " " & String.Join(",", _objZemljevid.GMapControl1.Overlays.SelectMany(Function(o) o.Markers).Select(Function(m) m.Position.ToString).Distinct()))
+                                  _objZemljevid.Close()
+                                  Return True
+                              End If
+                              ' The GPS viewer's questions, had it opened instead.
+                              If f.GetType() Is GetType(Form) AndAlso f.CancelButton IsNot Nothing Then
+                                  _aOdprto.Add(f.Text)
+                                  CType(f.CancelButton, Button).PerformClick()
+                                  Return True
+                              End If
+                              Return False
+                          End Function, 60)
+            _objMeni.PerformClick()
+            _objMeni.PerformClick()
+        End Using
+        Assert.Empty(_aOdgovori)
+        Assert.Equal({"{Lat=46.554700, Lng=15.645900} {Lat=46.554700, Lng=15.645900}"}, _aOdprto)
     End Sub
 
 #End Region
