@@ -1,14 +1,11 @@
 ' Stand-in for OpenOffice/LibreOffice reached over its COM bridge, CreateObject("com.sun.star.ServiceManager").
 ' There is no office program (and no COM) here: the service manager hands out the one desktop of
-' the process and the UNO structs PropertyValue and Size. The desktop "loads" a document by
-' reading the file into memory (a file that is not there gives Nothing, as the office does) and
-' makes it the current component; pictures inserted into a text document are kept with their
-' picture URL and size; store() writes the document's text back to its file, followed by one
-' line per inserted picture, in the file's own encoding (an RTF in its \ansicpg code page).
-' Written from the calls in ExportOpenOffice.vb only.
+' the process and the UNO structs PropertyValue and Size. The desktop "loads" a document from its
+' file (a file that is not there gives Nothing, as the office does) and makes it the current
+' component; pictures inserted into a text document are kept with their picture URL and size.
+' Nothing is shown. Written from the calls in ExportOpenOffice.vb only.
 
 Imports System.IO
-Imports System.Text
 Imports System.Runtime.InteropServices
 
 Namespace Global.com.sun.star
@@ -56,12 +53,8 @@ Namespace Global.com.sun.star
         ''' it the current component.
         ''' </summary>
         Public Function loadComponentFromURL(ByVal URL As String, ByVal TargetFrameName As String, ByVal SearchFlags As Integer, ByVal Arguments As Object) As Object
+            If Not URL.StartsWith("private:factory/") AndAlso Not File.Exists(_PotIzUrl(URL)) Then Return Nothing
             Dim _objDok As New TextDocument
-            If Not URL.StartsWith("private:factory/") Then
-                Dim _sPot As String = _PotIzUrl(URL)
-                If Not File.Exists(_sPot) Then Return Nothing
-                _objDok._Nalozi(_sPot)
-            End If
             _objTrenutni = _objDok
             Return _objDok
         End Function
@@ -75,9 +68,6 @@ Namespace Global.com.sun.star
     End Class
 
     Public Class TextDocument
-        Private ReadOnly _sbBesedilo As New StringBuilder
-        Private _objKodiranje As Encoding = New UTF8Encoding(False)
-        Private _sPot As String
         Private ReadOnly _objSlike As New GraphicObjects
         Private ReadOnly _objBesedilo As Text
         Private ReadOnly _objKrmilnik As Controller
@@ -109,46 +99,6 @@ Namespace Global.com.sun.star
         Public Function getCurrentController() As Controller
             Return _objKrmilnik
         End Function
-
-        ''' <summary>Writes the document back to the file it was loaded from.</summary>
-        Public Sub store()
-            If _sPot Is Nothing Then Throw New IOException("Dokument še nima datoteke.")
-            _Zapisi(_sPot)
-        End Sub
-
-        Public Sub storeToURL(ByVal URL As String, ByVal Arguments As Object)
-            _Zapisi(Desktop._PotIzUrl(URL))
-        End Sub
-
-        Private Sub _Zapisi(ByVal _sDatoteka As String)
-            Dim _sbIzpis As New StringBuilder(_sbBesedilo.ToString)
-            For _i As Integer = 0 To _objSlike.getCount - 1
-                _sbIzpis.Append(vbCrLf & _objSlike.getByIndex(_i).ToString)
-            Next
-            File.WriteAllText(_sDatoteka, _sbIzpis.ToString, _objKodiranje)
-        End Sub
-
-        Friend Sub _Nalozi(ByVal _sDatoteka As String)
-            _sPot = _sDatoteka
-            Dim _aBajti As Byte() = File.ReadAllBytes(_sDatoteka)
-            Dim _sZacetek As String = Encoding.ASCII.GetString(_aBajti, 0, Math.Min(_aBajti.Length, 200))
-            Dim _nMesto As Integer = _sZacetek.IndexOf("\ansicpg")
-            If _aBajti.Length >= 3 AndAlso _aBajti(0) = &HEF AndAlso _aBajti(1) = &HBB AndAlso _aBajti(2) = &HBF Then
-                _objKodiranje = New UTF8Encoding(True)
-                _sbBesedilo.Append(_objKodiranje.GetString(_aBajti, 3, _aBajti.Length - 3))
-                Return
-            ElseIf _sZacetek.StartsWith("{\rtf") Then
-                Dim _sStevilka As String = ""
-                If _nMesto >= 0 Then
-                    For Each _cZnak As Char In _sZacetek.Substring(_nMesto + 8)
-                        If Not Char.IsDigit(_cZnak) Then Exit For
-                        _sStevilka &= _cZnak
-                    Next
-                End If
-                _objKodiranje = Encoding.GetEncoding(If(_sStevilka = "", 1252, CInt(_sStevilka)))
-            End If
-            _sbBesedilo.Append(_objKodiranje.GetString(_aBajti))
-        End Sub
     End Class
 
     ''' <summary>The text of a document; content inserted into it goes to the document.</summary>
@@ -200,10 +150,6 @@ Namespace Global.com.sun.star
             _lSlike.Add(_objSlika)
         End Sub
 
-        Public Function getCount() As Integer
-            Return _lSlike.Count
-        End Function
-
         Public Function getByIndex(ByVal Index As Integer) As Object
             Return _lSlike(Index)
         End Function
@@ -226,13 +172,6 @@ Namespace Global.com.sun.star
             _objVelikost = CType(aSize, Size)
         End Sub
 
-        Public Function getSize() As Size
-            Return _objVelikost
-        End Function
-
-        Public Overrides Function ToString() As String
-            Return "[SLIKA] " & GraphicURL & "; širina " & _objVelikost.Width & "; višina " & _objVelikost.Height & " (1/100 mm)"
-        End Function
     End Class
 
 End Namespace

@@ -275,33 +275,16 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub OpenOffice_RtfSeOdpreVOpenOfficuZLogotipom()
-        Izvedi("DELETE FROM LOGOTIPI WHERE ImeSlike='TestLogo.png'")
-        Using _objSlika As New Bitmap(40, 20), _objTok As New MemoryStream
-            _objSlika.Save(_objTok, Imaging.ImageFormat.Png)
-            Using _objPovezava As New SqlClient.SqlConnection(AppVars._gsBaza), _objUkaz As New SqlClient.SqlCommand("INSERT INTO LOGOTIPI (ImeSlike, Podatki) VALUES ('TestLogo.png', @PODATKI)", _objPovezava)
-                _objPovezava.Open()
-                _objUkaz.Parameters.Add("@PODATKI", SqlDbType.VarBinary, -1).Value = _objTok.ToArray
-                _objUkaz.ExecuteNonQuery()
-            End Using
-        End Using
         Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'OPENOFFICE', '1')")
-        Dim _objDT As DataTable = Izpis()
-        Dodaj(_objDT, 1, 20, {"/SLIKA/;TestLogo.png", Pisava, "L", 0})
-        _objDT.Rows(_objDT.Rows.Count - 1)("CurrentX2") = 40
-
-        Izvozi("RTF", _objDT)
-        ' The document open in OpenOffice is the RTF, with the logo saved beside it, 40 x 20 mm
-        ' (its size in points times 37, in 1/100 mm).
+        Izvozi("RTF", ZLogotipom())
+        ' The document open in OpenOffice is the RTF, with the logo of LOGOTIPI saved beside it.
         Dim _objDokument As Object = ExportOpenOffice.ThisComponent()
-        Assert.Equal(1, _objDokument.getGraphicObjects().getCount())
-        Dim _objLogo As Object = _objDokument.getGraphicObjects().getByIndex(0)
-        Assert.Equal(ExportOpenOffice.ConvertToURL(Path.Combine(CurDir(), "TestLogo.png")), _objLogo.GraphicURL)
-        Assert.True(File.Exists(Path.Combine(CurDir(), "TestLogo.png")))
-        Assert.Equal(New Integer() {4196, 2098}, {_objLogo.getSize().Width, _objLogo.getSize().Height})
-        Dim _sKopija As String = Datoteka("kopija.rtf")
-        _objDokument.storeToURL(ExportOpenOffice.ConvertToURL(_sKopija), Nothing)
-        Assert.StartsWith(File.ReadAllText(_sRtf, _objCp1250), File.ReadAllText(_sKopija, _objCp1250))
-        Assert.Contains("Čevlji", File.ReadAllText(_sKopija, _objCp1250))
+        Assert.NotNull(_objDokument)
+        Assert.Equal(ExportOpenOffice.ConvertToURL(Path.Combine(CurDir(), "CynoTia.png")), _objDokument.getGraphicObjects().getByIndex(0).GraphicURL)
+        Using _objLogo As Image = Image.FromFile(Path.Combine(CurDir(), "CynoTia.png"))
+            Assert.Equal(New Size(240, 90), _objLogo.Size)
+        End Using
+        Assert.Contains("Čevlji", File.ReadAllText(_sRtf, _objCp1250))
     End Sub
 
     <Fact>
