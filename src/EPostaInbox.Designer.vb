@@ -82,8 +82,8 @@ Partial Class EPostaInbox
         '
         'SplitContainer1.Panel1
         '
-        Me.SplitContainer1.Panel1.Controls.Add(Me._objInBoxDGV)
         Me.SplitContainer1.Panel1.Controls.Add(Me._objBodyRTB)
+        Me.SplitContainer1.Panel1.Controls.Add(Me._objInBoxDGV)
         '
         'SplitContainer1.Panel2
         '

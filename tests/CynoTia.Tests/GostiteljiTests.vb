@@ -76,8 +76,8 @@ Public Class GostiteljiTests
 #Region "Posta"
 
     ''' <summary>
-    ''' The inbox lists the mails of the documents' folder beside the orders of the unit and year;
-    ''' "Prenesi v bazo" keeps the chosen mail with the chosen order.
+    ''' The inbox lists the mails of the documents' folder beside the orders of the unit and year, and
+    ''' shows the text of the mail clicked; "Prenesi v bazo" keeps the chosen mail with the chosen order.
     ''' </summary>
     <Fact>
     Public Sub PrejetaNarocila_PrikazePostoInPrenesePostoKNarocilu()
@@ -85,7 +85,7 @@ Public Class GostiteljiTests
                   Posta("Gradnje Kos <narocila@kos.si>", "Naročilo N-118/24", "Mon, 06 May 2024 08:15:00 +0200", "Prosimo za 200 vijakov M8x40."),
                   Posta("Mizarstvo Vidmar <info@vidmar.si>", "Dopolnitev naročila MV-0042", "Thu, 16 May 2024 10:30:00 +0200", "Dodajte še 12 plošč."))
         Dim _sLeto As String = AppVars._gsLetoKnjizenja
-        Dim _aPosta As New List(Of String), _sDokumenti As String = "", _sTelo As String = ""
+        Dim _aPosta As New List(Of String), _sDokumenti As String = "", _sTelo As String = "", _bTeloVidno As Boolean
         AppVars._gsLetoKnjizenja = "2024"
         Try
             Using Dialogi.Odgovori(Function(f)
@@ -99,6 +99,7 @@ Public Class GostiteljiTests
                                        _objInbox._objBodyRTB.Text = ""
                                        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(_objInbox._objInBoxDGV, New Object() {New DataGridViewCellEventArgs(1, 1)})
                                        _sTelo = _objInbox._objBodyRTB.Text
+                                       _bTeloVidno = Not _objInbox._objBodyRTB.Bounds.IntersectsWith(_objInbox._objInBoxDGV.Bounds) And _objInbox._objBodyRTB.Height > 0
                                        _objInbox._objDokumentBS.Position = _objInbox._objDokumentBS.Find("STEVILKA", "2024K10000002")
                                        _objInbox._GumbShrani.PerformClick()
                                        Return True
@@ -112,6 +113,8 @@ Public Class GostiteljiTests
         Assert.Equal({"Gradnje Kos <narocila@kos.si>|Naročilo N-118/24|m1", "Mizarstvo Vidmar <info@vidmar.si>|Dopolnitev naročila MV-0042|m2"}, _aPosta)
         Assert.Equal("2024K10000003,2024K10000002,2024K10000001", _sDokumenti)
         Assert.Equal("Dodajte še 12 plošč.", _sTelo)
+        ' The text lies below the list of mails, not under it.
+        Assert.True(_bTeloVidno)
         Assert.Equal("2024K10000002_m2.txt", Baza.Vrstice("select Picture1Path from NAROCILOK where STEVILKA='2024K10000002'").Rows(0)(0))
         Dim _sPriloga As String = Encoding.UTF8.GetString(Baza.Vrstice("select [BINARY] from DATOTEKE_BINARY where POT='2024K10000002_m2.txt'").Rows(0)(0))
         Assert.Contains("Od: Mizarstvo Vidmar <info@vidmar.si>", _sPriloga)
