@@ -166,7 +166,7 @@ Partial Class Form1
         Me.txtBtm.Name = "txtBtm"
         Me.txtBtm.Size = New System.Drawing.Size(56, 20)
         Me.txtBtm.TabIndex = 12
-        Me.txtBtm.Text = "6.0"
+        Me.txtBtm.Text = "6"
         '
         'lblBtm
         '
@@ -182,7 +182,7 @@ Partial Class Form1
         Me.txtRight.Name = "txtRight"
         Me.txtRight.Size = New System.Drawing.Size(56, 20)
         Me.txtRight.TabIndex = 10
-        Me.txtRight.Text = "6.0"
+        Me.txtRight.Text = "6"
         '
         'lblRight
         '
@@ -198,7 +198,7 @@ Partial Class Form1
         Me.txtLeft.Name = "txtLeft"
         Me.txtLeft.Size = New System.Drawing.Size(56, 20)
         Me.txtLeft.TabIndex = 8
-        Me.txtLeft.Text = "0.0"
+        Me.txtLeft.Text = "0"
         '
         'lblLeft
         '
@@ -214,7 +214,7 @@ Partial Class Form1
         Me.txtTop.Name = "txtTop"
         Me.txtTop.Size = New System.Drawing.Size(56, 20)
         Me.txtTop.TabIndex = 6
-        Me.txtTop.Text = "0.0"
+        Me.txtTop.Text = "0"
         '
         'lblTop
         '

@@ -347,6 +347,33 @@ Public Class GostiteljiTests
         Assert.Equal(2, Regex.Matches(_sPdf, "/Type\s*/Page\b").Count)
     End Sub
 
+    ''' <summary>
+    ''' The default frame of a scan, 0 to 6 inches each way, is 6 inches at any culture: at 100 dpi a
+    ''' page of 600 x 600 pixels, also in Slovenian, where "6.0" reads as 60.
+    ''' </summary>
+    <Fact>
+    Public Sub Skeniranje_PrivzetiOkvirJeSestPalcev()
+        Dim _objKultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("sl-SI")
+        Try
+            Using _objForma As New Form1
+                Using New Odgovor(Function(f)
+                                      If f IsNot _objForma Then Return False
+                                      _objForma.CheckBox1.Checked = True
+                                      _objForma.chkUseInt.Checked = False
+                                      _objForma.cmdAcquire.PerformClick()
+                                      _objForma.Hide()
+                                      Return True
+                                  End Function, 60)
+                    _objForma.ShowDialog()
+                End Using
+                Assert.Equal(New Size(600, 600), _objForma.PictureBox1.Image.Size)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = _objKultura
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Spletne storitve"
