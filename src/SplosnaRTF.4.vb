@@ -472,9 +472,10 @@ Partial Public Class SplosnaRTF
 
         ' The dialog starts with the current selection colour. If it is cancelled, that same
         ' colour is applied again and the text does not change.
+        ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionColor
+        ColorDialog1.ShowDialog()
+
         If arrControls.Length > 0 Then
-            ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionColor
-            ColorDialog1.ShowDialog()
             If DirectCast(arrControls(0), RichTextBox).SelectedText.Length > 0 Then
                 DirectCast(arrControls(0), RichTextBox).SelectionColor = ColorDialog1.Color
             Else
@@ -489,9 +490,10 @@ Partial Public Class SplosnaRTF
 
         Dim arrControls() As Control = Me.Controls.Find("RichTextBox", True)
 
+        ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionBackColor
+        ColorDialog1.ShowDialog()
+
         If arrControls.Length > 0 Then
-            ColorDialog1.Color = DirectCast(arrControls(0), RichTextBox).SelectionBackColor
-            ColorDialog1.ShowDialog()
             If DirectCast(arrControls(0), RichTextBox).SelectedText.Length > 0 Then
                 DirectCast(arrControls(0), RichTextBox).SelectionBackColor = ColorDialog1.Color
             Else
