@@ -4,7 +4,9 @@ Imports System.Text
 ''' <summary>
 ''' Sends raw text (printer control codes included) to a printer. Here printers are reached
 ''' through CUPS: the text goes to the printer's queue with "lp -d printer" when an lp command is
-''' on the path; without one it is added to the file printer.prn in the temp folder.
+''' on the path; without one it is added to the file PRINTER.prn in the temp folder. A printer's
+''' name is the same in any case, as on Windows and in CUPS (the style codes of PrinterRawModul go
+''' to the upper-cased name), so the file has the name in upper case.
 ''' </summary>
 Public Class PrinterRaw
 
@@ -27,7 +29,7 @@ Public Class PrinterRaw
                     Return _objLp.ExitCode = 0
                 End Using
             End If
-            Using _objDatoteka As New FileStream(Path.Combine(Path.GetTempPath, _sImeTiskalnika & ".prn"), FileMode.Append, FileAccess.Write)
+            Using _objDatoteka As New FileStream(Path.Combine(Path.GetTempPath, _sImeTiskalnika.ToUpperInvariant & ".prn"), FileMode.Append, FileAccess.Write)
                 _objDatoteka.Write(_aBajti, 0, _aBajti.Length)
             End Using
             Return True

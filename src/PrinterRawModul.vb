@@ -3,15 +3,15 @@ Imports System
 Module PrinterRawModul
 
     ''' <summary>
-    ''' The printer name is matched by substring after upper-casing; the codes go to the printer as
-    ''' it is named. Any style with no code for the brand, or a name matching no brand, sends an
+    ''' The printer name is matched by substring after upper-casing, and that upper-cased name is
+    ''' what gets sent. Any style with no code for the brand, or a name matching no brand, sends an
     ''' empty string.
     ''' </summary>
     Function _TiskOblika(ByVal _sImeTiskalnika As String, ByVal _sKoda As OblikaTiska) As Boolean
         Dim zChrPrinterCode As String = ""
-        Dim _sZnamka As String = _sImeTiskalnika.ToUpper
+        _sImeTiskalnika = _sImeTiskalnika.ToUpper
         ' Epson/Fujitsu is tested first, so a name that also contains IBM gets these codes.
-        If _sZnamka.Contains("EPSON") Or _sZnamka.Contains("FUJITSU") Then
+        If _sImeTiskalnika.Contains("EPSON") Or _sImeTiskalnika.Contains("FUJITSU") Then
             Select Case _sKoda
                 Case OblikaTiska.VELIKE_ON
                     zChrPrinterCode = Chr(27) & "W1"
@@ -53,7 +53,7 @@ Module PrinterRawModul
                     zChrPrinterCode = zChrPrinterCode & Chr(18)
             End Select
 
-        ElseIf _sZnamka.Contains("IBM") Then
+        ElseIf _sImeTiskalnika.Contains("IBM") Then
             Select Case _sKoda
                 Case OblikaTiska.VELIKE_ON
                     zChrPrinterCode = Chr(27) & "W1"

@@ -289,7 +289,7 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub TiskajNeposredno_BesediloPoStolpcihInPomikPapirjaZaStranjo()
-        Dim _sPrn As String = Path.Combine(Path.GetTempPath(), "Matricni-Epson.prn")
+        Dim _sPrn As String = Path.Combine(Path.GetTempPath(), "MATRICNI-EPSON.prn")
         If File.Exists(_sPrn) Then File.Delete(_sPrn)
         Using Dialogi.Odgovori(Function(f)
                                    If TypeOf f IsNot DokumentIzbTisk Then Return False
@@ -304,8 +304,9 @@ Public Class ExportiTests
                 _objPredogled._objNeposrednoTSB.PerformClick()
             End Using
         End Using
-        ' No lp here: the printer's file. Epson's start (reset, table, draft, pica, no condensed),
-        ' then a row for each line, 10 characters to the inch from the left margin.
+        ' No lp here: the printer's file (its name in upper case, as the style codes name it). Epson's
+        ' start (reset, table, draft, pica, no condensed), then a row for each line, 10 characters to
+        ' the inch from the left margin.
         Dim _sPricakovano As String = Chr(27) & "@" & Chr(27) & "t" & Chr(1) & Chr(27) & "x" & Chr(0) & Chr(27) & "P" & Chr(18) &
             vbCrLf & "Račun št. 7".PadRight(64) & "Žiga Šuštar" &
             vbCrLf & New String("-"c, 75) &
