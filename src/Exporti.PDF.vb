@@ -178,7 +178,7 @@ Partial Module Exporti
                 End If
                 For _iVrstica = 1 To objRW("MaxCol")
                     ' FontCn holds fields split by ";": 0 font name, 1 size, 2 to 4 flags
-                    ' compared with "True", 5 back colour, 6 font colour, 7 cell width, 8
+                    ' compared with "True", 5 font colour, 6 back colour, 7 cell width, 8
                     ' border digits.
                     _sFont = Split(objRW("FontC" & _iVrstica), ";")
                     scurX = objRW("Col" & _iVrstica).ToString
@@ -186,9 +186,8 @@ Partial Module Exporti
                     _XKoorIzp1 = objRW("CXC" & _iVrstica)
                     _YKoor2 = mDic.JeNul(objRW("MAXHEIGHTCRLF"), 0)
                     currentX = currentYmin
-                    ' _TekstPDF_old takes the back colour first, so field 5 (in _FontColor) is the
-                    ' back and field 6 (in _BackColor) the text colour; without them the cell is
-                    ' black text on white. FromWin32 reads BGR order, so 255 gives red.
+                    ' Without fields 5 and 6 the cell is white text on black. FromWin32 reads
+                    ' BGR order, so 255 gives red.
                     _FontColor = Color.White : _BackColor = Color.Black
                     If UBound(_sFont) > 4 Then _FontColor = System.Drawing.ColorTranslator.FromWin32(_sFont(5))
                     If UBound(_sFont) > 5 Then _BackColor = System.Drawing.ColorTranslator.FromWin32(_sFont(6))
