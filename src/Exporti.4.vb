@@ -423,16 +423,13 @@ Partial Module Exporti
                             End If
                         End If
 
-                        ' The cell is a paragraph of its own, framed at its place on the page.
-                        _objRobiRTF.WriteLine("\pard\pvpg\phpg\posx" & CStr(mDic._myRound(_nCXC2, 0)) & "\posy" & CStr(mDic._myRound(_nY, 0)) & "\absw" & CStr(mDic._myRound(_iRazlika, 0)))
-                        _TekstRtf_Table(_objRobiRTF, _
+                        _TekstRtf(_objRobiRTF, _
                                         _sTekst, _
                                         _nCXC2, _nY, _
                                         _objFont, _
                                         CDbl(mDic.JeNul(_rVr("MaxHeight") * 56.7, 0)), _
                                         _iRazlika, _nBackColor, _nForeColor, _
                                         _rVr("PorC" & CStr(_iCol)).ToString, "")
-                        _objRobiRTF.WriteLine("\par")
 
 
                         _nY = _nTopMargin

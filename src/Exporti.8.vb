@@ -39,6 +39,24 @@ Partial Module Exporti
     End Function
 
     'RTF
+    'Tekst v RTF
+    ''' <summary>
+    ''' Writes one cell as a paragraph of its own, framed at its place on the page: x and y in twips
+    ''' from the top left corner, _nSirina twips wide, with the text and formatting of
+    ''' _TekstRtf_Table.
+    ''' </summary>
+    Public Sub _TekstRtf(ByRef _objFileStrem As StreamWriter, _
+                         ByVal _sTekst As String, _
+                         ByVal _nX As Double, ByVal _nY As Double, _
+                         ByVal _objFont As Font, _
+                         ByVal _nVisina As Double, ByVal _nSirina As Double, _
+                         ByVal _cOzadje As System.Drawing.Color, ByVal _cPisava As System.Drawing.Color, _
+                         ByVal _sPoravnava As String, ByVal _sOkvir As String)
+        _objFileStrem.WriteLine("\pard\pvpg\phpg\posx" & CStr(mDic._myRound(_nX, 0)) & "\posy" & CStr(mDic._myRound(_nY, 0)) & "\absw" & CStr(mDic._myRound(_nSirina, 0)))
+        _TekstRtf_Table(_objFileStrem, _sTekst, _nX, _nY, _objFont, _nVisina, _nSirina, _cOzadje, _cPisava, _sPoravnava, _sOkvir)
+        _objFileStrem.WriteLine("\par")
+    End Sub
+
     'Črta v RTF
     ''' <summary>
     ''' Writes a line from (x1, y1) to (x2, y2), in twips from the top left corner of the page, as an
