@@ -174,19 +174,13 @@ Partial Module Exporti
     End Sub
 
     ' Types of the locals that _IzvozExcel_old declares and does not use.
-    Private Structure _STParam
-        Public _sPolje As String
-        Public _sVrednost As String
-    End Structure
-
-    Private Class objPomozneKolone
-        Public _sImeKolone As String
-        Public _nIndeks As Integer
+    Private Class _STParam
     End Class
 
-    Private Structure RangeRow
-        Public _nPrva As Integer
-        Public _nZadnja As Integer
-    End Structure
+    Private Class objPomozneKolone
+    End Class
+
+    Private Class RangeRow
+    End Class
 
 End Module
