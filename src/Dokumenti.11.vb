@@ -440,7 +440,7 @@ Partial Public Class Dokumenti
     End Sub
 
     Private Sub Excel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Excel.Click
-        Exporti._IzvozExcel(_gsPotDoIzpisov & "\" & _sTabelaPostavke & _gsUporabnik, _objPostavkeDT)
+        Exporti._IzvozExcelDT(_gsPotDoIzpisov & "\" & _sTabelaPostavke & _gsUporabnik, _objPostavkeDT)
     End Sub
 #End Region
 
@@ -464,7 +464,7 @@ Partial Public Class Dokumenti
     End Sub
 
     Private Sub ExcelSeznam_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcelSeznam.Click
-        Exporti._IzvozExcel(_gsPotDoIzpisov & "\" & _sTabelaGlava & _gsUporabnik, _objSeznamDT)
+        Exporti._IzvozExcelDT(_gsPotDoIzpisov & "\" & _sTabelaGlava & _gsUporabnik, _objSeznamDT)
     End Sub
 
     Private Sub ToolStripTextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripTextBox1.Click

@@ -105,6 +105,74 @@ Partial Module Exporti
         Return _nNajblizja
     End Function
 
+    'EXCEL
+    ''' <summary>
+    ''' Writes a plain table (a list or the lines of a form, not a report table) to a new Excel
+    ''' workbook: the column names in bold in the first row, then a row for each row of the table,
+    ''' text kept as text and numbers and dates as values. The workbook is saved under the name (a
+    ''' name without .xls or .xlsx gets the extension of the OFFICE2007 setting) and opened as
+    ''' _IzvozExcel opens it. The leading parameters are those of _IzvozExcel; only the table is
+    ''' written. Errors are logged and not rethrown.
+    ''' </summary>
+    Public Sub _IzvozExcelDT(ByVal _sOutputFileName As String, ByVal _objDataTable As DataTable, Optional ByVal _sImeTabQery As String = "", Optional ByVal _nFontFaktor As Single = 0.76)
+        Dim _objApp As Excel.Application
+        Dim _objWrkBook As Excel.Workbook
+        Dim _objWrkSheet As Excel.Worksheet
+        Try
+            ' Under Mono a Windows drive path (the code-list lookup's c:\ixdero\ixdero\) is no folder of
+            ' this system: the workbook then goes, under its own name, to the folder of the exports.
+            If Path.DirectorySeparatorChar = "/"c And Mid(_sOutputFileName, 2, 1) = ":" Then _sOutputFileName = Path.Combine(_gsPotDoIzpisov, Path.GetFileName(Replace(_sOutputFileName, "\", "/")))
+            If SplosneFinP._Right(_sOutputFileName, 4).ToUpper <> ".XLS" And SplosneFinP._Right(_sOutputFileName, 5).ToUpper <> ".XLSX" Then
+                _sOutputFileName &= IIf(CBool(_VARGLOB("OFFICE2007", "L", Nothing, False, Nothing)), ".xlsx", ".xls")
+            End If
+
+            _objApp = CreateObject("Excel.Application")
+            _objApp.Visible = False
+            _objApp.ScreenUpdating = False
+            _objApp.DisplayAlerts = False
+            _objWrkBook = _objApp.Workbooks.Add()
+            _objWrkSheet = _objWrkBook.ActiveSheet
+
+            For _iCol As Integer = 0 To _objDataTable.Columns.Count - 1
+                _objWrkSheet.Cells(1, _iCol + 1).NumberFormat = "@"
+                _objWrkSheet.Cells(1, _iCol + 1).Value = _objDataTable.Columns(_iCol).ColumnName
+                _objWrkSheet.Cells(1, _iCol + 1).Font.Bold = True
+            Next
+            ' Text is put into cells formatted as text, so that codes such as 007 keep their zeros.
+            For _iVrstica As Integer = 0 To _objDataTable.Rows.Count - 1
+                For _iCol As Integer = 0 To _objDataTable.Columns.Count - 1
+                    If Not IsDBNull(_objDataTable.Rows(_iVrstica).Item(_iCol)) Then
+                        If _objDataTable.Columns(_iCol).DataType Is GetType(String) Then _objWrkSheet.Cells(_iVrstica + 2, _iCol + 1).NumberFormat = "@"
+                        _objWrkSheet.Cells(_iVrstica + 2, _iCol + 1).Value = _objDataTable.Rows(_iVrstica).Item(_iCol)
+                    End If
+                Next
+            Next
+
+            _objWrkBook.SaveAs(_sOutputFileName, AccessMode:=Excel.XlSaveAsAccessMode.xlNoChange)
+            _sOutputFileName = _objWrkBook.FullName
+            _objWrkBook.Close()
+
+            ' As in _IzvozExcel: OPENOFFICE 1 opens the file in OpenOffice, otherwise the system
+            ' opens it with the program of its extension.
+            Dim _objNastavitevDT As New DataTable
+            Using _objHDA As New HDABase("P", 120)
+                _objHDA._sSQL = "SELECT VREDNOST FROM NASTAVITVE WHERE SPREMENLJIVKA='OPENOFFICE' AND UPORABNIK=@UPORABNIK"
+                _objHDA._OpenConnection()
+                _objHDA._InitializeCommand()
+                _objHDA._AddParameter("@UPORABNIK", "VARCHAR", 20, _gsUporabnik)
+                _objHDA._InitializeDataAdapter()
+                _objHDA._objDataAdap.Fill(_objNastavitevDT)
+            End Using
+            If _objNastavitevDT.Rows.Count > 0 AndAlso _objNastavitevDT.Rows(0)("VREDNOST").ToString = "1" Then
+                _OdpriOpenOffice(_sOutputFileName)
+            Else
+                Process.Start(_sOutputFileName)
+            End If
+        Catch ex As Exception
+            HLovilecNapak._HisLog(ex.Message & " / " & ex.ToString, False)
+        End Try
+    End Sub
+
     'PDF
     ''' <summary>
     ''' Writes one cell of a report row into the PDF. The cell starts at x ("L"), ends at x ("D") or

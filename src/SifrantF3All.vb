@@ -727,7 +727,7 @@ Public Class SifrantF3All
     Private Sub _objButtonExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _objButtonExcel.Click
         ' The loaded DataTable is passed as it is. Grid sorting goes through the binding source
         ' and does not reorder that table's rows.
-        _CreateExcelFile(_gsPotDoIzpisov & "\" & _sSifrant & _gsUporabnik, Nothing, _objF3DT)
+        _IzvozExcelDT("c:\ixdero\ixdero\" & _sSifrant & _gsUporabnik & ".xls", _objF3DT, "", 0.76)
     End Sub
 
     Private Sub ToolStripTextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripTextBox1.Click

@@ -440,8 +440,13 @@ Public Class ExportiTests
         Assert.Contains("Čevlji", File.ReadAllText(_sDatoteka))
     End Sub
 
+    ''' <summary>
+    ''' The code-list lookup's Excel button writes the loaded table to a workbook: the column names in
+    ''' bold, then the rows, text as text. Its Windows folder c:\ixdero\ixdero\ is none here, so the
+    ''' workbook goes to the folder of the exports.
+    ''' </summary>
     <Fact>
-    Public Sub SifrantF3All_ExcelGreVMapoIzpisov()
+    Public Sub SifrantF3All_ExcelJeDelovniZvezekTabele()
         Dim _aSporocila As New List(Of String)
         Using Odgovarjaj(_aSporocila)
             Using _objSifrant As New SifrantF3All
@@ -449,15 +454,56 @@ Public Class ExportiTests
                 _objSifrant._objF3DT.Columns.Add("SIFRA")
                 _objSifrant._objF3DT.Columns.Add("NAZIV")
                 _objSifrant._objF3DT.Rows.Add("CHF", "Švicarski frank")
-                _objSifrant._objF3DT.Rows.Add("EUR", "Evro")
+                _objSifrant._objF3DT.Rows.Add("007", "Evro")
                 _objSifrant._objButtonExcel.PerformClick()
             End Using
         End Using
         Assert.Empty(_aSporocila)
-        Dim _sHtml As String = File.ReadAllText(Datoteka("VALUTETEST.xls"))
-        Assert.Contains("<TD><B>SIFRA</B></TD><TD><B>NAZIV</B></TD>", _sHtml)
-        Assert.Contains("<TR><TD align='left' NOWRAP>CHF</TD><TD align='left' NOWRAP>Švicarski frank</TD></TR>", _sHtml)
+        Assert.Equal({"String:SIFRA|String:NAZIV", "String:CHF|String:Švicarski frank", "String:007|String:Evro"}, Vrstice(Datoteka("VALUTETEST.xls")))
+        Assert.Contains("ss:Bold=""1""", File.ReadAllText(Datoteka("VALUTETEST.xls")))
     End Sub
+
+    ''' <summary>
+    ''' The documents' list exports to a workbook from its Excel button, a row for each document
+    ''' (the list is a plain table, not a report table).
+    ''' </summary>
+    <Fact>
+    Public Sub Dokumenti_ExcelSeznamaJeDelovniZvezekSeznama()
+        Dim _sLeto As String = AppVars._gsLetoKnjizenja
+        Dim _sZakleniDo As String = AppVars._gsZakleniObdDo
+        Dim _aSporocila As New List(Of String)
+        AppVars._gsLetoKnjizenja = "2024"
+        AppVars._gsZakleniObdDo = ""
+        Try
+            Using _objGlavno As New GlavnoOkno(True), _objOdgovori As Timer = Odgovarjaj(_aSporocila)
+                AppVars._gsUporabnik = "TEST"
+                DokumentiModul._Nalozi_Dokument(0, "dodaja", "X", "Potni nalog", "PROMET", "PROMET_STROSKI")
+                Application.DoEvents()
+                Dim _objDok As Dokumenti = AppVars._MDIParent.MdiChildren.OfType(Of Dokumenti).Last()
+                _objDok._MojHiText_KeyDown(mDic._VrniHitext("STEVILKA1", _objDok), New KeyEventArgs(Keys.F3))
+                Application.DoEvents()
+                _objDok.ExcelSeznam.PerformClick()
+                _objDok.Close()
+            End Using
+        Finally
+            AppVars._gsLetoKnjizenja = _sLeto
+            AppVars._gsZakleniObdDo = _sZakleniDo
+            AppVars._gsUporabnik = "TEST"
+        End Try
+        Assert.Empty(_aSporocila)
+        Dim _aVrstice As List(Of String) = Vrstice(Datoteka("PROMETTEST.xls"))
+        Assert.StartsWith("String:STEVILKA|", _aVrstice(0))
+        Assert.Contains(_aVrstice, Function(v) v.StartsWith("String:2024X00000001|"))
+    End Sub
+
+    ''' <summary>The rows of a workbook's sheet, each its cells' "type:value" joined by "|".</summary>
+    Private Shared Function Vrstice(ByVal _sDatoteka As String) As List(Of String)
+        Dim _objXml As New Xml.XmlDocument
+        _objXml.Load(_sDatoteka)
+        Dim _objNs As New Xml.XmlNamespaceManager(_objXml.NameTable)
+        _objNs.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
+        Return _objXml.SelectNodes("//ss:Row", _objNs).Cast(Of Xml.XmlElement).Select(Function(r) String.Join("|", r.SelectNodes("ss:Cell/ss:Data", _objNs).Cast(Of Xml.XmlElement).Select(Function(d) d.GetAttribute("Type", "urn:schemas-microsoft-com:office:spreadsheet") & ":" & d.InnerText))).ToList
+    End Function
 #End Region
 
 End Class
