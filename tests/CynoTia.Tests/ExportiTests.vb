@@ -422,13 +422,14 @@ Public Class ExportiTests
 
         ' Abort leaves it as it is; Retry after it is closed writes the export.
         Dim _aOdgovori As New Queue(Of String)({"_AbortButton", "_RetryButton"})
-        Using Dialogi.Odgovori(Function(f)
-                                   If TypeOf f IsNot MojMsgBox Then Return False
-                                   Assert.Equal("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!", CType(f, MojMsgBox).RichTextBox1.Text)
-                                   If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
-                                   CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
-                                   Return True
-                               End Function)
+        Dim _aSporocila As New List(Of String)
+        Using New Odgovor(Function(f)
+                              If TypeOf f IsNot MojMsgBox Then Return False
+                              _aSporocila.Add(CType(f, MojMsgBox).RichTextBox1.Text)
+                              If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
+                              CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
+                              Return True
+                          End Function, 60)
             Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
             _objOdprta.Close()
             File.SetLastWriteTime(_sDatoteka, #1/1/2020#)
@@ -436,6 +437,7 @@ Public Class ExportiTests
             _objOdprta = New FileStream(_sDatoteka, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
         End Using
+        Assert.Equal(Enumerable.Repeat("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!", 2), _aSporocila)
         Assert.Empty(_aOdgovori)
         Assert.Contains("Čevlji", File.ReadAllText(_sDatoteka))
     End Sub
