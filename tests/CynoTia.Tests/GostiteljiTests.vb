@@ -473,12 +473,15 @@ End Class
 
 ''' <summary>
 ''' The stand-in servers of the two web services (stubs/WebServices), built and started for the web
-''' service tests and stopped after them.
+''' service tests on two free ports, where the proxies' URL settings point while the tests run; the
+''' settings are put back and the servers stopped after them.
 ''' </summary>
 Public Class SpletneStoritve
     Implements IDisposable
 
     Private ReadOnly _objStreznik As Process
+    Private ReadOnly _aNastavitve As String() = {"POTNI_NET_WebReference_TempConvert", "POTNI_NET_com_lorrodex_webservices_unit_get_xml"}
+    Private ReadOnly _aStare As New List(Of Object)
 
     Public Sub New()
         Dim _sKoren As String = AppDomain.CurrentDomain.BaseDirectory
@@ -489,16 +492,33 @@ Public Class SpletneStoritve
         Using _objGradnja As Process = Process.Start(New ProcessStartInfo("dotnet", "build """ & _sProjekt & """ -nologo -v q") With {.UseShellExecute = False})
             _objGradnja.WaitForExit()
         End Using
+        Dim _aVrata As Integer() = {ProstaVrata(), ProstaVrata()}
+        For _i As Integer = 0 To 1
+            _aStare.Add(Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)))
+            Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)) = Regex.Replace(CStr(_aStare(_i)), ":\d+/", ":" & _aVrata(_i) & "/")
+        Next
         ' Its first line says it listens (or, when it can't, its end comes first).
         Dim _objPoslusa As New Threading.ManualResetEvent(False)
-        _objStreznik = New Process With {.StartInfo = New ProcessStartInfo("dotnet", """" & Path.Combine(_sProjekt, "bin", "Debug", "net10.0", "WebServices.dll") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        _objStreznik = New Process With {.StartInfo = New ProcessStartInfo("dotnet", """" & Path.Combine(_sProjekt, "bin", "Debug", "net10.0", "WebServices.dll") & """ --port " & _aVrata(0) & " --port " & _aVrata(1)) With {.UseShellExecute = False, .RedirectStandardOutput = True}}
         AddHandler _objStreznik.OutputDataReceived, Sub(s, e) _objPoslusa.Set()
         _objStreznik.Start()
         _objStreznik.BeginOutputReadLine()
         _objPoslusa.WaitOne(60000)
     End Sub
 
+    ''' <summary>A port of 127.0.0.1 that nothing listens on.</summary>
+    Private Shared Function ProstaVrata() As Integer
+        Dim _objPoslusalec As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        _objPoslusalec.Start()
+        Dim _nVrata As Integer = CType(_objPoslusalec.LocalEndpoint, Net.IPEndPoint).Port
+        _objPoslusalec.Stop()
+        Return _nVrata
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        For _i As Integer = 0 To 1
+            Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)) = _aStare(_i)
+        Next
         If Not _objStreznik.HasExited Then _objStreznik.Kill()
         _objStreznik.Dispose()
     End Sub
