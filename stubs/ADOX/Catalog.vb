@@ -1,6 +1,6 @@
 ' Stand-in for ADOX (Microsoft ADO Ext. for DDL and Security), which is COM and absent here.
-' Catalog.Create makes the empty database file named by "Data Source=" in the connection string;
-' the Jet engine that would fill it does not run under Mono.
+' Catalog.Create writes a zero-byte file under the name "Data Source=" gives in the connection
+' string, not an Access database: the Jet engine that would make one does not run under Mono.
 Namespace ADOX
     Public Class Catalog
         Public Function Create(ByVal ConnectString As String) As Object
