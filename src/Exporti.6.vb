@@ -28,7 +28,7 @@ Partial Module Exporti
         Dim _Range As Excel.Range
         Dim _objPocakaj As New Pocakaj
         ' The user's culture is saved here. It is used briefly for date detection and restored
-        ' once the workbook is saved.
+        ' once the workbook is saved, and in Finally when the export ends early or fails.
         Dim _objCultureInfo As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Dim _Rezultat As DialogResult = Windows.Forms.DialogResult.No
         Dim _bXls97IliJutri As Boolean = True
@@ -186,11 +186,11 @@ Partial Module Exporti
                                 End If
                                 Dim _imgUp As System.Drawing.Image
                                 _imgUp = _VrniSlikoFromLogotipi(Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1), False)
-                                _imgUp.Save(CurDir().ToString & "\" & Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1))
+                                _imgUp.Save(Path.Combine(CurDir(), Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1)))
 
                                 Dim imgFromFile As Bitmap
                                 Dim img As Bitmap
-                                imgFromFile = System.Drawing.Image.FromFile(CurDir().ToString & "\" & Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1))
+                                imgFromFile = System.Drawing.Image.FromFile(Path.Combine(CurDir(), Split(_objDataTable.Rows(_i).Item(_iCol).ToString, ";")(1)))
                                 ' Paste puts the picture at the active cell, so the target cell
                                 ' must be selected first.
                                 _objWrkSheet.Cells(_i + 1, _iRow).select()
@@ -244,10 +244,11 @@ Partial Module Exporti
                                     If ((Mid(_sTest, 3, 1) = "." And Mid(_sTest, 6, 1) = ".") Or (Mid(_sTest, 3, 1) = "/" And Mid(_sTest, 6, 1) = "/")) And _bDate = True Then
                                         _objWrkSheet.Cells(_i + 1, _iRow).Value = Trim(_objWrkSheet.Cells(_i + 1, _iRow).Value)
                                         ' Day and month are swapped for the month-first en-US
-                                        ' reading, and the year is taken from characters 7 and 8.
-                                        ' For example, "31.12.24" becomes "12.31.24". It is then
-                                        ' written as "12/31/24" and shown as dd/mm/yy.
-                                        _sDatuma = {Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 4, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 1, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 7, 2)}
+                                        ' reading, and the year is the whole rest from character 7
+                                        ' up to a time after it. For example, "31.12.2024" becomes
+                                        ' "12.31.2024". It is then written as "12/31/2024" and shown
+                                        ' as dd/mm/yy.
+                                        _sDatuma = {Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 4, 2), ".", Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 1, 2), ".", Split(Mid(_objWrkSheet.Cells(_i + 1, _iRow).Value, 7), " ")(0)}
 
                                         _sDatum = String.Concat(_sDatuma)
                                         _objWrkSheet.Cells(_i + 1, _iRow).Value = _sDatum
@@ -262,6 +263,7 @@ Partial Module Exporti
                                         If IsNumeric(Replace(_objDataTable.Rows(_i).Item(_iCol).ToString, ".", "")) And (InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ".") > 0 Or InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ",") > 0) Then
 
                                             If InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ",") < InStr(_objDataTable.Rows(_i).Item(_iCol).ToString, ".") Then
+                                                _objWrkSheet.Cells(_i + 1, _iRow).Value = Replace(_objWrkSheet.Cells(_i + 1, _iRow).Value, ".", ",")
                                                 ' Example: for "1,234.56" the count is 8 - 6 = 2,
                                                 ' giving "###,###,##0.00". At most 9 decimal zeros
                                                 ' are available.
@@ -413,6 +415,7 @@ Partial Module Exporti
             _objWrkBook = Nothing
             _Range = Nothing
             _objWrkSheet = Nothing
+            System.Threading.Thread.CurrentThread.CurrentCulture = _objCultureInfo
             _objPocakaj.Close()
             _objPocakaj.Dispose()
             _objPocakaj = Nothing

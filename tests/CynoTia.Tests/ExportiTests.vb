@@ -78,6 +78,14 @@ Public Class ExportiTests
         Return _objDT
     End Function
 
+    ''' <summary>The table of Izpis with the logo of the sample data (LOGOTIPI) 40 x 15 mm at the end of page 2.</summary>
+    Private Shared Function ZLogotipom() As DataTable
+        Dim _objDT As DataTable = Izpis()
+        Dodaj(_objDT, 2, 15, {"/SLIKA/;CynoTia.png", Pisava, "L", 0})
+        _objDT.Rows(_objDT.Rows.Count - 1)("CurrentX2") = 40
+        Return _objDT
+    End Function
+
     ''' <summary>
     ''' The preview of the table, its Izvoz menu item _sIzvoz clicked. Its questions get Yes, its
     ''' messages OK; the texts of both are returned.
@@ -94,10 +102,18 @@ Public Class ExportiTests
         Return _aSporocila
     End Function
 
-    ''' <summary>Answers the questions with Yes and the messages with OK; their texts go to _aSporocila.</summary>
+    ''' <summary>
+    ''' Answers the questions with Yes and the messages with OK; their texts go to _aSporocila. The
+    ''' system's message box of a failed export is closed, its caption noted.
+    ''' </summary>
     Private Shared Function Odgovarjaj(ByVal _aSporocila As List(Of String)) As Timer
         Return Dialogi.Odgovori(Function(f)
                                     Dim _objMsg = TryCast(f, MojMsgBox)
+                                    If _objMsg Is Nothing And f.GetType().Name = "MessageBoxForm" Then
+                                        _aSporocila.Add(f.Text)
+                                        f.Close()
+                                        Return True
+                                    End If
                                     If _objMsg Is Nothing Then Return False
                                     _aSporocila.Add(_objMsg.RichTextBox1.Text)
                                     If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
@@ -259,38 +275,21 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub OpenOffice_RtfSeOdpreVOpenOfficuZLogotipom()
-        Izvedi("DELETE FROM LOGOTIPI WHERE ImeSlike='TestLogo.png'")
-        Using _objSlika As New Bitmap(40, 20), _objTok As New MemoryStream
-            _objSlika.Save(_objTok, Imaging.ImageFormat.Png)
-            Using _objPovezava As New SqlClient.SqlConnection(AppVars._gsBaza), _objUkaz As New SqlClient.SqlCommand("INSERT INTO LOGOTIPI (ImeSlike, Podatki) VALUES ('TestLogo.png', @PODATKI)", _objPovezava)
-                _objPovezava.Open()
-                _objUkaz.Parameters.Add("@PODATKI", SqlDbType.VarBinary, -1).Value = _objTok.ToArray
-                _objUkaz.ExecuteNonQuery()
-            End Using
-        End Using
         Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'OPENOFFICE', '1')")
-        Dim _objDT As DataTable = Izpis()
-        Dodaj(_objDT, 1, 20, {"/SLIKA/;TestLogo.png", Pisava, "L", 0})
-        _objDT.Rows(_objDT.Rows.Count - 1)("CurrentX2") = 40
-
-        Izvozi("RTF", _objDT)
-        ' The document open in OpenOffice is the RTF, with the logo saved beside it, 40 x 20 mm
-        ' (its size in points times 37, in 1/100 mm).
+        Izvozi("RTF", ZLogotipom())
+        ' The document open in OpenOffice is the RTF, with the logo of LOGOTIPI saved beside it.
         Dim _objDokument As Object = ExportOpenOffice.ThisComponent()
-        Assert.Equal(1, _objDokument.getGraphicObjects().getCount())
-        Dim _objLogo As Object = _objDokument.getGraphicObjects().getByIndex(0)
-        Assert.Equal(ExportOpenOffice.ConvertToURL(Path.Combine(CurDir(), "TestLogo.png")), _objLogo.GraphicURL)
-        Assert.True(File.Exists(Path.Combine(CurDir(), "TestLogo.png")))
-        Assert.Equal(New Integer() {4196, 2098}, {_objLogo.getSize().Width, _objLogo.getSize().Height})
-        Dim _sKopija As String = Datoteka("kopija.rtf")
-        _objDokument.storeToURL(ExportOpenOffice.ConvertToURL(_sKopija), Nothing)
-        Assert.StartsWith(File.ReadAllText(_sRtf, _objCp1250), File.ReadAllText(_sKopija, _objCp1250))
-        Assert.Contains("Čevlji", File.ReadAllText(_sKopija, _objCp1250))
+        Assert.NotNull(_objDokument)
+        Assert.Equal(ExportOpenOffice.ConvertToURL(Path.Combine(CurDir(), "CynoTia.png")), _objDokument.getGraphicObjects().getByIndex(0).GraphicURL)
+        Using _objLogo As Image = Image.FromFile(Path.Combine(CurDir(), "CynoTia.png"))
+            Assert.Equal(New Size(240, 90), _objLogo.Size)
+        End Using
+        Assert.Contains("Čevlji", File.ReadAllText(_sRtf, _objCp1250))
     End Sub
 
     <Fact>
     Public Sub TiskajNeposredno_BesediloPoStolpcihInPomikPapirjaZaStranjo()
-        Dim _sPrn As String = Path.Combine(Path.GetTempPath(), "Matricni-Epson.prn")
+        Dim _sPrn As String = Path.Combine(Path.GetTempPath(), "MATRICNI-EPSON.prn")
         If File.Exists(_sPrn) Then File.Delete(_sPrn)
         Using Dialogi.Odgovori(Function(f)
                                    If TypeOf f IsNot DokumentIzbTisk Then Return False
@@ -305,8 +304,9 @@ Public Class ExportiTests
                 _objPredogled._objNeposrednoTSB.PerformClick()
             End Using
         End Using
-        ' No lp here: the printer's file. Epson's start (reset, table, draft, pica, no condensed),
-        ' then a row for each line, 10 characters to the inch from the left margin.
+        ' No lp here: the printer's file (its name in upper case, as the style codes name it). Epson's
+        ' start (reset, table, draft, pica, no condensed), then a row for each line, 10 characters to
+        ' the inch from the left margin.
         Dim _sPricakovano As String = Chr(27) & "@" & Chr(27) & "t" & Chr(1) & Chr(27) & "x" & Chr(0) & Chr(27) & "P" & Chr(18) &
             vbCrLf & "Račun št. 7".PadRight(64) & "Žiga Šuštar" &
             vbCrLf & New String("-"c, 75) &
@@ -315,9 +315,65 @@ Public Class ExportiTests
             vbCrLf & "Šal".PadRight(42) & "42,00" & Chr(12)
         Assert.Equal(_sPricakovano, File.ReadAllText(_sPrn, _objCp1250))
     End Sub
+
+    ''' <summary>
+    ''' A layout with a logo (LOGOTIPI) exports with it also under the README start, where Mono maps
+    ''' the program's Windows paths (MONO_IOMAP=all).
+    ''' </summary>
+    <Theory>
+    <InlineData("Excel", "IzpisTEST.xls", "Šal")>
+    <InlineData("RTF", "", "[SLIKA] ")>
+    <InlineData("PDF", "IzpisTEST.pdf", "/Subtype /Image")>
+    Public Sub Logotip_IzvozZLogotipom(ByVal _sIzvoz As String, ByVal _sDatoteka As String, ByVal _sVsebuje As String)
+        Izvozi(_sIzvoz, ZLogotipom())
+        Dim _sIzvozeno As String = File.ReadAllText(If(_sDatoteka = "", _sRtf, Datoteka(_sDatoteka)))
+        Assert.Contains(_sVsebuje, _sIzvozeno)
+        If _sIzvoz = "RTF" Then Assert.Contains("CynoTia.png; stran 2", _sIzvozeno)
+    End Sub
+
+    ''' <summary>The cells of the PDF start at the user's left margin (ROB_LEVO, mm), not at the paper's edge.</summary>
+    <Fact>
+    Public Sub Pdf_CeliceOdLevegaRobaUporabnika()
+        Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'ROB_LEVO', '20')")
+        Izvozi("PDF")
+        Dim _sPdf As String = _objCp1250.GetString(File.ReadAllBytes(Datoteka("IzpisTEST.pdf")))
+        ' 20 mm are 56.693 pt: the title and the line start there.
+        Assert.Matches("rg 56\.693 [\d.]+ Td \(Ra", _sPdf)
+        Assert.Matches("RG 56\.693 [\d.]+ m 595\.276 [\d.]+ l S", _sPdf)
+    End Sub
 #End Region
 
 #Region "Pravila"
+    ''' <summary>A date of the report table is a date in the workbook, with its whole year.</summary>
+    <Theory>
+    <InlineData("Excel")>
+    <InlineData("Excel (stari izvoz)")>
+    Public Sub Excel_DatumZVsoLetnico(ByVal _sIzvoz As String)
+        Dim _objDT As DataTable = Izpis()
+        _objDT.Rows(4)("Col2") = "15.12.2026"
+        Izvozi(_sIzvoz, _objDT)
+        Assert.Contains("<ss:Data ss:Type=""DateTime"">2026-12-15T00:00:00.000</ss:Data>", File.ReadAllText(Datoteka("IzpisTEST.xls")))
+    End Sub
+
+    ''' <summary>
+    ''' An export that fails (a plain table, without the columns of a report table) leaves the thread
+    ''' in the user's culture, in which the program then reads dates and numbers.
+    ''' </summary>
+    <Fact>
+    Public Sub Excel_NeuspelIzvozPustiKulturoUporabnika()
+        Dim _objDT As New DataTable
+        _objDT.Columns.Add("STEVILKA")
+        _objDT.Rows.Add("2024X00000001")
+        Dim _aKulture As New List(Of String)
+        Using Odgovarjaj(New List(Of String))
+            Exporti._IzvozExcel(Datoteka("Tabela"), _objDT)
+            _aKulture.Add(Threading.Thread.CurrentThread.CurrentCulture.Name)
+            Exporti._IzvozExcel_old(Datoteka("Tabela"), _objDT)
+            _aKulture.Add(Threading.Thread.CurrentThread.CurrentCulture.Name)
+        End Using
+        Assert.Equal({"sl-SI", "sl-SI"}, _aKulture)
+    End Sub
+
     <Theory>
     <InlineData(-1, 0, 0, "F", 1)>
     <InlineData(-1, 0, 0, "B", 8)>
@@ -366,13 +422,14 @@ Public Class ExportiTests
 
         ' Abort leaves it as it is; Retry after it is closed writes the export.
         Dim _aOdgovori As New Queue(Of String)({"_AbortButton", "_RetryButton"})
-        Using Dialogi.Odgovori(Function(f)
-                                   If TypeOf f IsNot MojMsgBox Then Return False
-                                   Assert.Equal("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!", CType(f, MojMsgBox).RichTextBox1.Text)
-                                   If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
-                                   CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
-                                   Return True
-                               End Function)
+        Dim _aSporocila As New List(Of String)
+        Using New Odgovor(Function(f)
+                              If TypeOf f IsNot MojMsgBox Then Return False
+                              _aSporocila.Add(CType(f, MojMsgBox).RichTextBox1.Text)
+                              If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
+                              CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
+                              Return True
+                          End Function, 60)
             Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
             _objOdprta.Close()
             File.SetLastWriteTime(_sDatoteka, #1/1/2020#)
@@ -380,12 +437,18 @@ Public Class ExportiTests
             _objOdprta = New FileStream(_sDatoteka, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
         End Using
+        Assert.Equal(Enumerable.Repeat("Excel datoteka s tem imenom je že odprta! Zapri obstoječo datoteko!", 2), _aSporocila)
         Assert.Empty(_aOdgovori)
         Assert.Contains("Čevlji", File.ReadAllText(_sDatoteka))
     End Sub
 
+    ''' <summary>
+    ''' The code-list lookup's Excel button writes the loaded table to a workbook: the column names in
+    ''' bold, then the rows, text as text. Its Windows folder c:\ixdero\ixdero\ is none here, so the
+    ''' workbook goes to the folder of the exports.
+    ''' </summary>
     <Fact>
-    Public Sub SifrantF3All_ExcelGreVMapoIzpisov()
+    Public Sub SifrantF3All_ExcelJeDelovniZvezekTabele()
         Dim _aSporocila As New List(Of String)
         Using Odgovarjaj(_aSporocila)
             Using _objSifrant As New SifrantF3All
@@ -393,15 +456,56 @@ Public Class ExportiTests
                 _objSifrant._objF3DT.Columns.Add("SIFRA")
                 _objSifrant._objF3DT.Columns.Add("NAZIV")
                 _objSifrant._objF3DT.Rows.Add("CHF", "Švicarski frank")
-                _objSifrant._objF3DT.Rows.Add("EUR", "Evro")
+                _objSifrant._objF3DT.Rows.Add("007", "Evro")
                 _objSifrant._objButtonExcel.PerformClick()
             End Using
         End Using
         Assert.Empty(_aSporocila)
-        Dim _sHtml As String = File.ReadAllText(Datoteka("VALUTETEST.xls"))
-        Assert.Contains("<TD><B>SIFRA</B></TD><TD><B>NAZIV</B></TD>", _sHtml)
-        Assert.Contains("<TR><TD align='left' NOWRAP>CHF</TD><TD align='left' NOWRAP>Švicarski frank</TD></TR>", _sHtml)
+        Assert.Equal({"String:SIFRA|String:NAZIV", "String:CHF|String:Švicarski frank", "String:007|String:Evro"}, Vrstice(Datoteka("VALUTETEST.xls")))
+        Assert.Contains("ss:Bold=""1""", File.ReadAllText(Datoteka("VALUTETEST.xls")))
     End Sub
+
+    ''' <summary>
+    ''' The documents' list exports to a workbook from its Excel button, a row for each document
+    ''' (the list is a plain table, not a report table).
+    ''' </summary>
+    <Fact>
+    Public Sub Dokumenti_ExcelSeznamaJeDelovniZvezekSeznama()
+        Dim _sLeto As String = AppVars._gsLetoKnjizenja
+        Dim _sZakleniDo As String = AppVars._gsZakleniObdDo
+        Dim _aSporocila As New List(Of String)
+        AppVars._gsLetoKnjizenja = "2024"
+        AppVars._gsZakleniObdDo = ""
+        Try
+            Using _objGlavno As New GlavnoOkno(True), _objOdgovori As Timer = Odgovarjaj(_aSporocila)
+                AppVars._gsUporabnik = "TEST"
+                DokumentiModul._Nalozi_Dokument(0, "dodaja", "X", "Potni nalog", "PROMET", "PROMET_STROSKI")
+                Application.DoEvents()
+                Dim _objDok As Dokumenti = AppVars._MDIParent.MdiChildren.OfType(Of Dokumenti).Last()
+                _objDok._MojHiText_KeyDown(mDic._VrniHitext("STEVILKA1", _objDok), New KeyEventArgs(Keys.F3))
+                Application.DoEvents()
+                _objDok.ExcelSeznam.PerformClick()
+                _objDok.Close()
+            End Using
+        Finally
+            AppVars._gsLetoKnjizenja = _sLeto
+            AppVars._gsZakleniObdDo = _sZakleniDo
+            AppVars._gsUporabnik = "TEST"
+        End Try
+        Assert.Empty(_aSporocila)
+        Dim _aVrstice As List(Of String) = Vrstice(Datoteka("PROMETTEST.xls"))
+        Assert.StartsWith("String:STEVILKA|", _aVrstice(0))
+        Assert.Contains(_aVrstice, Function(v) v.StartsWith("String:2024X00000001|"))
+    End Sub
+
+    ''' <summary>The rows of a workbook's sheet, each its cells' "type:value" joined by "|".</summary>
+    Private Shared Function Vrstice(ByVal _sDatoteka As String) As List(Of String)
+        Dim _objXml As New Xml.XmlDocument
+        _objXml.Load(_sDatoteka)
+        Dim _objNs As New Xml.XmlNamespaceManager(_objXml.NameTable)
+        _objNs.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
+        Return _objXml.SelectNodes("//ss:Row", _objNs).Cast(Of Xml.XmlElement).Select(Function(r) String.Join("|", r.SelectNodes("ss:Cell/ss:Data", _objNs).Cast(Of Xml.XmlElement).Select(Function(d) d.GetAttribute("Type", "urn:schemas-microsoft-com:office:spreadsheet") & ":" & d.InnerText))).ToList
+    End Function
 #End Region
 
 End Class

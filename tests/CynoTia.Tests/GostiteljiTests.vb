@@ -76,8 +76,8 @@ Public Class GostiteljiTests
 #Region "Posta"
 
     ''' <summary>
-    ''' The inbox lists the mails of the documents' folder beside the orders of the unit and year;
-    ''' "Prenesi v bazo" keeps the chosen mail with the chosen order.
+    ''' The inbox lists the mails of the documents' folder beside the orders of the unit and year, and
+    ''' shows the text of the mail clicked; "Prenesi v bazo" keeps the chosen mail with the chosen order.
     ''' </summary>
     <Fact>
     Public Sub PrejetaNarocila_PrikazePostoInPrenesePostoKNarocilu()
@@ -85,7 +85,7 @@ Public Class GostiteljiTests
                   Posta("Gradnje Kos <narocila@kos.si>", "Naročilo N-118/24", "Mon, 06 May 2024 08:15:00 +0200", "Prosimo za 200 vijakov M8x40."),
                   Posta("Mizarstvo Vidmar <info@vidmar.si>", "Dopolnitev naročila MV-0042", "Thu, 16 May 2024 10:30:00 +0200", "Dodajte še 12 plošč."))
         Dim _sLeto As String = AppVars._gsLetoKnjizenja
-        Dim _aPosta As New List(Of String), _sDokumenti As String = "", _sTelo As String = ""
+        Dim _aPosta As New List(Of String), _sDokumenti As String = "", _sTelo As String = "", _bTeloVidno As Boolean
         AppVars._gsLetoKnjizenja = "2024"
         Try
             Using Dialogi.Odgovori(Function(f)
@@ -99,6 +99,7 @@ Public Class GostiteljiTests
                                        _objInbox._objBodyRTB.Text = ""
                                        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(_objInbox._objInBoxDGV, New Object() {New DataGridViewCellEventArgs(1, 1)})
                                        _sTelo = _objInbox._objBodyRTB.Text
+                                       _bTeloVidno = Not _objInbox._objBodyRTB.Bounds.IntersectsWith(_objInbox._objInBoxDGV.Bounds) And _objInbox._objBodyRTB.Height > 0
                                        _objInbox._objDokumentBS.Position = _objInbox._objDokumentBS.Find("STEVILKA", "2024K10000002")
                                        _objInbox._GumbShrani.PerformClick()
                                        Return True
@@ -112,6 +113,8 @@ Public Class GostiteljiTests
         Assert.Equal({"Gradnje Kos <narocila@kos.si>|Naročilo N-118/24|m1", "Mizarstvo Vidmar <info@vidmar.si>|Dopolnitev naročila MV-0042|m2"}, _aPosta)
         Assert.Equal("2024K10000003,2024K10000002,2024K10000001", _sDokumenti)
         Assert.Equal("Dodajte še 12 plošč.", _sTelo)
+        ' The text lies below the list of mails, not under it.
+        Assert.True(_bTeloVidno)
         Assert.Equal("2024K10000002_m2.txt", Baza.Vrstice("select Picture1Path from NAROCILOK where STEVILKA='2024K10000002'").Rows(0)(0))
         Dim _sPriloga As String = Encoding.UTF8.GetString(Baza.Vrstice("select [BINARY] from DATOTEKE_BINARY where POT='2024K10000002_m2.txt'").Rows(0)(0))
         Assert.Contains("Od: Mizarstvo Vidmar <info@vidmar.si>", _sPriloga)
@@ -219,7 +222,7 @@ Public Class GostiteljiTests
 
     ''' <summary>
     ''' The map of the customers asks for a phone and a start date and draws one marker per logged
-    ''' position from that date on, in time order, centred on them.
+    ''' position from that date on, in time order, centred on Ljubljana.
     ''' </summary>
     <Fact>
     Public Sub RisiZemljevidStrank_NarisePolozajeIzGpsLoga()
@@ -251,7 +254,45 @@ Public Class GostiteljiTests
         Assert.StartsWith("46.1512/14.3312 ", _aOznake(0))
         Assert.StartsWith("46.5547/15.6459 ", _aOznake(2))
         Assert.Contains("2024", _aOznake(0))
-        Assert.Equal("{Lat=46.352950, Lng=14.988550}", _sSredina)
+        Assert.Equal("{Lat=46.056900, Lng=14.505800}", _sSredina)
+    End Sub
+
+    ''' <summary>
+    ''' Orodja → "Naslov na zemljevidu" marks the place typed at the "Kraj:" prompt where it lies;
+    ''' Prekini opens no map.
+    ''' </summary>
+    <Fact>
+    Public Sub NaslovNaZemljevidu_KrajNaSvojemMestuPrekiniNeOdpreZemljevida()
+        Dim _aOdgovori As New Queue(Of String)({"Maribor", ""})
+        Dim _aOdprto As New List(Of String)
+        Dim _objOrodja As ToolStripMenuItem = AppVars._MDIParent.MenuStrip1.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "O&rodja")
+        Dim _objMeni As ToolStripItem = _objOrodja.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Naslov na zemljevidu")
+        Using New Odgovor(Function(f)
+                              If TypeOf f Is MojInputBox Then
+                                  Dim _sKraj As String = _aOdgovori.Dequeue()
+                                  CType(f, MojInputBox)._objTextBox.Text = _sKraj
+                                  If _sKraj = "" Then CType(f, MojInputBox)._CancelButton.PerformClick() Else CType(f, MojInputBox)._OKButton.PerformClick()
+                                  Return True
+                              End If
+                              Dim _objZemljevid = TryCast(f, Zemljevid)
+                              If _objZemljevid IsNot Nothing Then
+                                  _aOdprto.Add(_objZemljevid.GMapControl1.Position.ToString & " " & String.Join(",", _objZemljevid.GMapControl1.Overlays.SelectMany(Function(o) o.Markers).Select(Function(m) m.Position.ToString).Distinct()))
+                                  _objZemljevid.Close()
+                                  Return True
+                              End If
+                              ' The GPS viewer's questions, had it opened instead.
+                              If f.GetType() Is GetType(Form) AndAlso f.CancelButton IsNot Nothing Then
+                                  _aOdprto.Add(f.Text)
+                                  CType(f.CancelButton, Button).PerformClick()
+                                  Return True
+                              End If
+                              Return False
+                          End Function, 60)
+            _objMeni.PerformClick()
+            _objMeni.PerformClick()
+        End Using
+        Assert.Empty(_aOdgovori)
+        Assert.Equal({"{Lat=46.554700, Lng=15.645900} {Lat=46.554700, Lng=15.645900}"}, _aOdprto)
     End Sub
 
 #End Region
@@ -306,6 +347,33 @@ Public Class GostiteljiTests
         Assert.Equal(2, Regex.Matches(_sPdf, "/Type\s*/Page\b").Count)
     End Sub
 
+    ''' <summary>
+    ''' The default frame of a scan, 0 to 6 inches each way, is 6 inches at any culture: at 100 dpi a
+    ''' page of 600 x 600 pixels, also in Slovenian, where "6.0" reads as 60.
+    ''' </summary>
+    <Fact>
+    Public Sub Skeniranje_PrivzetiOkvirJeSestPalcev()
+        Dim _objKultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("sl-SI")
+        Try
+            Using _objForma As New Form1
+                Using New Odgovor(Function(f)
+                                      If f IsNot _objForma Then Return False
+                                      _objForma.CheckBox1.Checked = True
+                                      _objForma.chkUseInt.Checked = False
+                                      _objForma.cmdAcquire.PerformClick()
+                                      _objForma.Hide()
+                                      Return True
+                                  End Function, 60)
+                    _objForma.ShowDialog()
+                End Using
+                Assert.Equal(New Size(600, 600), _objForma.PictureBox1.Image.Size)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = _objKultura
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Spletne storitve"
@@ -342,7 +410,7 @@ Public Class GostiteljiTests
 
 #Region "Zip"
 
-    ''' <summary>The files of a folder zipped into one archive and unzipped into another folder.</summary>
+    ''' <summary>The files of a folder, an empty one among them, zipped into one archive and unzipped into another folder.</summary>
     <Fact>
     Public Sub ZipIxdero_StisneMapoInJoRazpakira()
         Dim _sVir As String = NovaMapa(), _sCilj As String = NovaMapa()
@@ -351,14 +419,21 @@ Public Class GostiteljiTests
         _objNakljucno.NextBytes(_aPodatki)
         File.WriteAllText(Path.Combine(_sVir, "opis.txt"), "Potni nalog 2024X00000001" & vbCrLf, Encoding.UTF8)
         File.WriteAllBytes(Path.Combine(_sVir, "priloga.bin"), _aPodatki)
+        File.WriteAllBytes(Path.Combine(_sVir, "prazna.txt"), {})
         Dim _sArhiv As String = Path.Combine(NovaMapa(), "arhiv.zip")
 
         Assert.True(ZipIxdero.Compress(Directory.GetFiles(_sVir), _sArhiv))
         Assert.True(ZipIxdero.Uncompress(_sArhiv, _sCilj & Path.DirectorySeparatorChar))
 
-        Assert.Equal({"opis.txt", "priloga.bin"}, Directory.GetFiles(_sCilj).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal({"opis.txt", "prazna.txt", "priloga.bin"}, Directory.GetFiles(_sCilj).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
         Assert.Equal("Potni nalog 2024X00000001" & vbCrLf, File.ReadAllText(Path.Combine(_sCilj, "opis.txt"), Encoding.UTF8))
         Assert.Equal(_aPodatki, File.ReadAllBytes(Path.Combine(_sCilj, "priloga.bin")))
+        Assert.Empty(File.ReadAllBytes(Path.Combine(_sCilj, "prazna.txt")))
+        ' As zip tools check it: the empty file's entry in the archive's directory is stored, or
+        ' deflated to at least the two bytes of an empty block.
+        Dim _aArhiv As Byte() = File.ReadAllBytes(_sArhiv)
+        Dim _nMesto As Integer = Enumerable.Range(0, _aArhiv.Length - 46).First(Function(p) BitConverter.ToUInt32(_aArhiv, p) = &H2014B50UI AndAlso Encoding.UTF8.GetString(_aArhiv, p + 46, BitConverter.ToUInt16(_aArhiv, p + 28)) = "prazna.txt")
+        Assert.True(BitConverter.ToUInt16(_aArhiv, _nMesto + 10) = 0 Or BitConverter.ToUInt32(_aArhiv, _nMesto + 20) >= 2)
     End Sub
 
     ''' <summary>
@@ -398,12 +473,15 @@ End Class
 
 ''' <summary>
 ''' The stand-in servers of the two web services (stubs/WebServices), built and started for the web
-''' service tests and stopped after them.
+''' service tests on two free ports, where the proxies' URL settings point while the tests run; the
+''' settings are put back and the servers stopped after them.
 ''' </summary>
 Public Class SpletneStoritve
     Implements IDisposable
 
     Private ReadOnly _objStreznik As Process
+    Private ReadOnly _aNastavitve As String() = {"POTNI_NET_WebReference_TempConvert", "POTNI_NET_com_lorrodex_webservices_unit_get_xml"}
+    Private ReadOnly _aStare As New List(Of Object)
 
     Public Sub New()
         Dim _sKoren As String = AppDomain.CurrentDomain.BaseDirectory
@@ -414,16 +492,33 @@ Public Class SpletneStoritve
         Using _objGradnja As Process = Process.Start(New ProcessStartInfo("dotnet", "build """ & _sProjekt & """ -nologo -v q") With {.UseShellExecute = False})
             _objGradnja.WaitForExit()
         End Using
+        Dim _aVrata As Integer() = {ProstaVrata(), ProstaVrata()}
+        For _i As Integer = 0 To 1
+            _aStare.Add(Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)))
+            Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)) = Regex.Replace(CStr(_aStare(_i)), ":\d+/", ":" & _aVrata(_i) & "/")
+        Next
         ' Its first line says it listens (or, when it can't, its end comes first).
         Dim _objPoslusa As New Threading.ManualResetEvent(False)
-        _objStreznik = New Process With {.StartInfo = New ProcessStartInfo("dotnet", """" & Path.Combine(_sProjekt, "bin", "Debug", "net10.0", "WebServices.dll") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        _objStreznik = New Process With {.StartInfo = New ProcessStartInfo("dotnet", """" & Path.Combine(_sProjekt, "bin", "Debug", "net10.0", "WebServices.dll") & """ --port " & _aVrata(0) & " --port " & _aVrata(1)) With {.UseShellExecute = False, .RedirectStandardOutput = True}}
         AddHandler _objStreznik.OutputDataReceived, Sub(s, e) _objPoslusa.Set()
         _objStreznik.Start()
         _objStreznik.BeginOutputReadLine()
         _objPoslusa.WaitOne(60000)
     End Sub
 
+    ''' <summary>A port of 127.0.0.1 that nothing listens on.</summary>
+    Private Shared Function ProstaVrata() As Integer
+        Dim _objPoslusalec As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        _objPoslusalec.Start()
+        Dim _nVrata As Integer = CType(_objPoslusalec.LocalEndpoint, Net.IPEndPoint).Port
+        _objPoslusalec.Stop()
+        Return _nVrata
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        For _i As Integer = 0 To 1
+            Global.CynoTia.My.MySettings.Default(_aNastavitve(_i)) = _aStare(_i)
+        Next
         If Not _objStreznik.HasExited Then _objStreznik.Kill()
         _objStreznik.Dispose()
     End Sub
