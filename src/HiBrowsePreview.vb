@@ -1,9 +1,10 @@
 Imports System.Drawing.Printing
 
 ''' <summary>
-''' Predogled izpisa: tabela _objMojDT ima vrstico za vrstico izpisa (Col n, FontC n, PorC n, CXC n do
-''' MaxCol, Page, MaxHeight v mm, pri črtah in slikah CurrentX2). Okno jo kaže po straneh; dvoklik na
-''' vrstico jo odpre v HiBrowsePreviewVrstica (pisava, barve, besedilo), Tiskaj natisne vse strani.
+''' The report preview: table _objMojDT holds one row per printed row (Col n, FontC n, PorC n, CXC n up
+''' to MaxCol, Page, MaxHeight in mm, CurrentX2 for lines and pictures). The form shows it page by page;
+''' a double-click on a row opens it in HiBrowsePreviewVrstica (font, colours, text), Tiskaj prints every
+''' page.
 ''' </summary>
 Public Class HiBrowsePreview
     Public _objMojDT As DataTable
@@ -45,7 +46,7 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Slika strani _nIndeks pri ločljivosti _nDpi; _aVrstice dobi vrstice strani in njihov prostor.
+    ''' The picture of page _nIndeks at _nDpi dots per inch; _aVrstice gets the page's rows and their places.
     ''' </summary>
     Private Function _SlikaStrani(ByVal _nIndeks As Integer, ByVal _nDpi As Single, ByVal _aVrstice As List(Of KeyValuePair(Of DataRow, RectangleF))) As Bitmap
         Dim _objSlika As New Bitmap(CInt(_nSirinaLista / 25.4 * _nDpi), CInt(_nVisinaLista / 25.4 * _nDpi))
@@ -58,8 +59,8 @@ Public Class HiBrowsePreview
     End Function
 
     ''' <summary>
-    ''' Nariše vrstice strani _nIndeks eno pod drugo, vsako visoko MaxHeight mm. Riše v pikah naprave (mm krat
-    ''' pik na mm), ker Mono besedila ne postavi prav v enoti mm.
+    ''' Draws the rows of page _nIndeks one under another, each MaxHeight mm high. It draws in device pixels
+    ''' (mm times pixels per mm), because Mono does not place text right in millimetre units.
     ''' </summary>
     Private Sub _NarisiStran(ByVal _objG As Graphics, ByVal _nIndeks As Integer, ByVal _aVrstice As List(Of KeyValuePair(Of DataRow, RectangleF)))
         _objG.PageUnit = GraphicsUnit.Pixel
@@ -77,10 +78,10 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' /LINE/ in /DLINE/ sta črti od CXC1 do CurrentX2, /SLIKA/;ime je logotip na CXC1 širine CurrentX2.
-    ''' Celica n je besedilo Col n s pisavo FontC n (ime;velikost;krepko;ležeče;podčrtano;ozadje;barva;
-    ''' širina;okvir), poravnano po PorC n (L od CXC n desno, D do CXC n, C okoli CXC n); števke okvira
-    ''' so črte 1 levo, 2 zgoraj, 3 desno, 4 spodaj. Mere so v mm, _nPik je pik na mm.
+    ''' /LINE/ and /DLINE/ are lines from CXC1 to CurrentX2, /SLIKA/;name is a logo at CXC1, CurrentX2 wide.
+    ''' Cell n is the text Col n in font FontC n (name;size;bold;italic;underline;back colour;colour;
+    ''' width;frame), aligned by PorC n (L rightwards from CXC n, D ending at CXC n, C centred on CXC n); the
+    ''' frame's digits are lines 1 left, 2 top, 3 right, 4 bottom. Sizes are in mm, _nPik is pixels per mm.
     ''' </summary>
     Private Sub _NarisiVrstico(ByVal _objG As Graphics, ByVal _nPik As Single, ByVal _objVrstica As DataRow, ByVal _nY As Single, ByVal _nVisina As Single)
         Dim _sPrva As String = _objVrstica("Col1").ToString
@@ -105,13 +106,20 @@ Public Class HiBrowsePreview
                 If _aFont(2) = "True" Then _objStil = _objStil Or FontStyle.Bold
                 If _aFont(3) = "True" Then _objStil = _objStil Or FontStyle.Italic
                 If _aFont(4) = "True" Then _objStil = _objStil Or FontStyle.Underline
-                Dim _objOzadje As Color = If(_aFont(5) = "", Color.White, ColorTranslator.FromWin32(CInt(_aFont(5))))
-                Dim _objBarva As Color = If(_aFont(6) = "", Color.Black, ColorTranslator.FromWin32(CInt(_aFont(6))))
-                Dim _nSirina As Single = If(_aFont(7) = "", 0, CSng(_aFont(7)))
+                Dim _objOzadje As Color = Color.White
+                If _aFont(5) <> "" Then _objOzadje = ColorTranslator.FromWin32(CInt(_aFont(5)))
+                Dim _objBarva As Color = Color.Black
+                If _aFont(6) <> "" Then _objBarva = ColorTranslator.FromWin32(CInt(_aFont(6)))
+                Dim _nSirina As Single = 0
+                If _aFont(7) <> "" Then _nSirina = CSng(_aFont(7))
+                Dim _sPisava As String = "Arial"
+                If _aFont(0) <> "" Then _sPisava = _aFont(0)
+                Dim _nVelikost As Single = 9
+                If _aFont(1) <> "" Then _nVelikost = CSng(_aFont(1))
                 Dim _sPor As String = UCase(_objVrstica("PorC" & n).ToString)
                 Dim _nX As Single = _nRobLevo + CSng(JeNul(_objVrstica("CXC" & n), 0))
 
-                Using _objPisava As New Font(If(_aFont(0) = "", "Arial", _aFont(0)), If(_aFont(1) = "", 9, CSng(_aFont(1))), _objStil, GraphicsUnit.Point)
+                Using _objPisava As New Font(_sPisava, _nVelikost, _objStil, GraphicsUnit.Point)
                     If _nSirina = 0 Then _nSirina = _objG.MeasureString(_sBesedilo, _objPisava).Width / _nPik
                     Dim _nLevo As Single = _nX
                     If _sPor = "D" Then _nLevo = _nX - _nSirina
@@ -124,7 +132,9 @@ Public Class HiBrowsePreview
                         End Using
                     End If
                     Using _objOblika As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip), _objCopic As New SolidBrush(_objBarva)
-                        _objOblika.Alignment = If(_sPor = "D", StringAlignment.Far, If(_sPor = "C", StringAlignment.Center, StringAlignment.Near))
+                        _objOblika.Alignment = StringAlignment.Near
+                        If _sPor = "D" Then _objOblika.Alignment = StringAlignment.Far
+                        If _sPor = "C" Then _objOblika.Alignment = StringAlignment.Center
                         _objOblika.LineAlignment = StringAlignment.Center
                         _objG.DrawString(_sBesedilo, _objPisava, _objCopic, _objCelica, _objOblika)
                     End Using
@@ -138,8 +148,9 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Natisne vse strani na tiskalnik _sTiskalnik (prazno: privzeti) v _nKopij izvodih. Brez nameščenega
-    ''' tiskalnika gre vsaka stran v sliko PNG v mapi CynoTia začasne mape (ime okna in številka strani).
+    ''' Prints every page on printer _sTiskalnik (empty: the default one) in _nKopij copies. With no printer
+    ''' installed each page goes to a PNG picture in the CynoTia folder of the temp folder (the form's title
+    ''' and the page number).
     ''' </summary>
     Public Sub _Tiskaj(ByVal _sTiskalnik As String, ByVal _nKopij As Integer)
         Try
@@ -176,9 +187,10 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Pošlje vse strani tiskalniku _sTiskalnik kot besedilo v _nKopij izvodih (matrični tiskalnik, 10 znakov
-    ''' na palec): celica n se začne na znaku CXC n / 2,54 (pri D se tam konča, pri C je okoli njega), črta je
-    ''' vrsta znakov - (/DLINE/ =) od CXC1 do CurrentX2, logotipov ni; vsaka stran se konča s pomikom papirja.
+    ''' Sends every page to printer _sTiskalnik as text in _nKopij copies (a dot-matrix printer, 10 characters
+    ''' per inch): cell n starts at character CXC n / 2.54 (with D it ends there, with C it is centred on it), a
+    ''' line is a row of - (= for /DLINE/) from CXC1 to CurrentX2, logos are left out; each page ends with a
+    ''' form feed.
     ''' </summary>
     Public Sub _TiskajNeposredno(ByVal _sTiskalnik As String, ByVal _nKopij As Integer)
         For _nKopija As Integer = 1 To _nKopij
@@ -190,7 +202,7 @@ Public Class HiBrowsePreview
                 Dim _sVrsta As String = ""
                 If _sPrva = "/LINE/" Or _sPrva = "/DLINE/" Then
                     Dim _nOd As Integer = CInt(JeNul(_objVrstica("CXC1"), 0) / 2.54)
-                    _sVrsta = Space(_nOd) & StrDup(Math.Max(CInt(JeNul(_objVrstica("CurrentX2"), 0) / 2.54) - _nOd, 0), If(_sPrva = "/LINE/", "-", "="))
+                    _sVrsta = Space(_nOd) & StrDup(Math.Max(CInt(JeNul(_objVrstica("CurrentX2"), 0) / 2.54) - _nOd, 0), IIf(_sPrva = "/LINE/", "-", "="))
                 ElseIf Microsoft.VisualBasic.Left(_sPrva, 7) <> "/SLIKA/" Then
                     For n As Integer = 1 To CInt(JeNul(_objVrstica("MaxCol"), 0))
                         Dim _sBesedilo As String = Replace(_objVrstica("Col" & n).ToString, vbCrLf, " ")
@@ -218,9 +230,9 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Izvozi prikazano tabelo z izbranim izvozom v datoteko Izpis&lt;uporabnik&gt; s končnico izvoza v mapi
-    ''' _gsPotDoIzpisov. RTF izvoza pišeta v svojo T_HRTF&lt;uporabnik&gt;.rtf v tekoči mapi in jo odpreta v Wordu
-    ''' ali, z nastavitvijo OPENOFFICE, v OpenOfficu.
+    ''' Exports the table shown, with the export chosen, to the file Izpis&lt;user&gt; with the export's extension
+    ''' in folder _gsPotDoIzpisov. The two RTF exports write their own T_HRTF&lt;user&gt;.rtf in the current folder
+    ''' and open it in Word or, with the setting OPENOFFICE, in OpenOffice.
     ''' </summary>
     Private Sub _objIzvozTSDDB_DropDownItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles _objIzvozTSDDB.DropDownItemClicked
         Dim _sIme As String = IO.Path.Combine(_gsPotDoIzpisov, "Izpis" & _gsUporabnik)
@@ -251,7 +263,7 @@ Public Class HiBrowsePreview
     End Sub
 
     ''' <summary>
-    ''' Dvoklik na vrstico strani jo odpre v HiBrowsePreviewVrstica; po shranjevanju se stran nariše znova.
+    ''' A double-click on a row of the page opens it in HiBrowsePreviewVrstica; once saved, the page is drawn again.
     ''' </summary>
     Private Sub _objStranPB_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _objStranPB.MouseDoubleClick
         Dim _nY As Single = e.Y * 25.4F / _nDpiZaslon

@@ -156,7 +156,7 @@ Public Class HiText
             Return _sF3DetaljiUserSP
         End Get
         Set(ByVal value As String)
-            _sF3DetaljiUserSP = If(value, "")
+            _sF3DetaljiUserSP = value & ""
         End Set
     End Property
 
@@ -165,7 +165,7 @@ Public Class HiText
             Return _sF3Orderby
         End Get
         Set(ByVal value As String)
-            _sF3Orderby = If(value, "")
+            _sF3Orderby = value & ""
         End Set
     End Property
 
@@ -274,7 +274,7 @@ Public Class HiText
             Return _sSelect
         End Get
         Set(ByVal value As String)
-            _sSelect = If(value, "")
+            _sSelect = value & ""
         End Set
     End Property
 
@@ -284,7 +284,7 @@ Public Class HiText
         End Get
         Set(ByVal value As String)
             ' The lookup button shows only on a field with a code list.
-            _sSifrant = If(value, "")
+            _sSifrant = value & ""
             _uGumb.Visible = (_sSifrant <> "")
         End Set
     End Property
@@ -342,7 +342,7 @@ Public Class HiText
             Return _sVrniOpis
         End Get
         Set(ByVal value As String)
-            _sVrniOpis = If(value, "")
+            _sVrniOpis = value & ""
         End Set
     End Property
 
@@ -351,7 +351,7 @@ Public Class HiText
             Return _sVrniPolje
         End Get
         Set(ByVal value As String)
-            _sVrniPolje = If(value, "")
+            _sVrniPolje = value & ""
         End Set
     End Property
 

@@ -17,55 +17,67 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' One menu entry per job that no other form opens.
+    ''' One menu entry per job that no other form opens; _Meni_Click starts each by its text.
     ''' </summary>
     Private Sub _NaloziMeni()
-        Dim _objDokumenti As ToolStripMenuItem = _DodajMeni("&Dokumenti")
-        _DodajVnos(_objDokumenti, "Potni nalogi", Sub() DokumentiModul._Nalozi_Dokument(0, "dodaja", "X", "Potni nalog", "PROMET", "PROMET_STROSKI"))
-        _DodajVnos(_objDokumenti, "Dobavnice", Sub() DokumentiModul._Nalozi_Dokument(0, "dodaja", "D", "Dobavnica", "DOBAVNICA", "SKUPAJDOB"))
-        _DodajVnos(_objDokumenti, "Preštevilčenje potnih nalogov", Sub() DokumentiModul._Prestevilcenje())
-
-        Dim _objSifranti As ToolStripMenuItem = _DodajMeni("&Šifranti")
-        _DodajVnos(_objSifranti, "Obračunske enote", Sub() mDic._Sifget("OBRENOTA", "SIFRA", Nothing, Nothing, False, False, "", ""))
-        _DodajVnos(_objSifranti, "Grupe blaga", Sub() mDic._Sifget("GRUPEB", "SIFRA", Nothing, Nothing, False, False, "", ""))
-        _DodajVnos(_objSifranti, "Izbira obračunske enote (F3)", Sub() mDic._MojInputBox("Obračunska enota:", "Šifrant", "", "OBRENOTA", "SIFRA"))
-        _DodajVnos(_objSifranti, "Normativi", Sub() mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST", mDic._MojInputBox("Zap. št. sestavine:", "Normativi", "", "NORMATIV", "ZAPST")))
-        _DodajVnos(_objSifranti, "Cenik kupcev", Sub() mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", mDic._MojInputBox("Šifra blaga:", "Cenik kupcev", "", "CENIKKUP", "SIFRABLAGA")))
-
-        Dim _objTecaji As ToolStripMenuItem = _DodajMeni("&Tečajnice")
-        _DodajVnos(_objTecaji, "Dnevni tečaji", Sub() mDic._Tecaj("TECAJ", New KeyEventArgs(Keys.F3)))
-        _DodajVnos(_objTecaji, "Carinski tečaji", Sub() mDic._Tecaj("CS_TECAJCARINSKI", New KeyEventArgs(Keys.F3)))
-        _DodajVnos(_objTecaji, "Izbira tečaja", Sub() mDic._MojInputBox("Tečaj:", "Tečajnica", "", "TECAJ", "SREDNJI"))
-
-        Dim _objOrodja As ToolStripMenuItem = _DodajMeni("O&rodja")
-        _DodajVnos(_objOrodja, "Prejeta naročila (e-pošta)", Sub() ePosta._PrejetaNarocila("10"))
-        _DodajVnos(_objOrodja, "Zemljevid strank", Sub() Zemljevid_Funkcije._ZemljevidStrank())
-        _DodajVnos(_objOrodja, "Naslov na zemljevidu", AddressOf _NaslovNaZemljevidu)
-        _DodajVnos(_objOrodja, "Skeniranje", Sub() _OdpriObrazec(New Form1, Nothing))
-        _DodajVnos(_objOrodja, "Brskalnik", Sub() _OdpriObrazec(New WebBrowser11, Nothing))
-
-        Dim _objObrazci As ToolStripMenuItem = _DodajMeni("&Obrazci")
-        _DodajVnos(_objObrazci, "Blagajniško poročilo", Sub() _OdpriObrazec(New ProdajaSplosna, "BPOROCI"))
-        _DodajVnos(_objObrazci, "Glava dokumenta", Sub() _OdpriObrazec(New SplosnaRTF, "GLAVA"))
-        _DodajVnos(_objObrazci, "Knjižbe", Sub() KnjModul._NaloziKnjSplosna("KNJIZBE"))
+        _DodajMeni("&Dokumenti", New String() {"Potni nalogi", "Dobavnice", "Preštevilčenje potnih nalogov"})
+        _DodajMeni("&Šifranti", New String() {"Obračunske enote", "Grupe blaga", "Izbira obračunske enote (F3)", "Normativi", "Cenik kupcev"})
+        _DodajMeni("&Tečajnice", New String() {"Dnevni tečaji", "Carinski tečaji", "Izbira tečaja"})
+        _DodajMeni("O&rodja", New String() {"Prejeta naročila (e-pošta)", "Zemljevid strank", "Naslov na zemljevidu", "Skeniranje", "Brskalnik"})
+        _DodajMeni("&Obrazci", New String() {"Blagajniško poročilo", "Glava dokumenta", "Knjižbe"})
     End Sub
 
-    ''' <summary>
-    ''' The map of the place typed at the "Kraj:" prompt; Prekini (or no place) opens nothing.
-    ''' </summary>
-    Private Sub _NaslovNaZemljevidu()
-        Dim _sKraj As String = mDic._MojInputBox("Kraj:", "Zemljevid")
-        If _sKraj <> "" Then Zemljevid_Funkcije._OdpriZemljevid("SI", _sKraj, "", "")
-    End Sub
-
-    Private Function _DodajMeni(ByVal _sNaziv As String) As ToolStripMenuItem
+    Private Sub _DodajMeni(ByVal _sNaziv As String, ByVal _aVnosi() As String)
         Dim _objMeni As New ToolStripMenuItem(_sNaziv)
         Me.MenuStrip1.Items.Insert(Me.MenuStrip1.Items.IndexOf(Me._PomocMenu), _objMeni)
-        Return _objMeni
-    End Function
+        For Each _sVnos As String In _aVnosi
+            _objMeni.DropDownItems.Add(_sVnos, Nothing, AddressOf _Meni_Click)
+        Next
+    End Sub
 
-    Private Sub _DodajVnos(ByVal _objMeni As ToolStripMenuItem, ByVal _sNaziv As String, ByVal _objAkcija As Action)
-        _objMeni.DropDownItems.Add(_sNaziv, Nothing, Sub() _objAkcija())
+    Private Sub _Meni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Select Case Replace(sender.text, "&", "")
+            Case "Potni nalogi"
+                DokumentiModul._Nalozi_Dokument(0, "dodaja", "X", "Potni nalog", "PROMET", "PROMET_STROSKI")
+            Case "Dobavnice"
+                DokumentiModul._Nalozi_Dokument(0, "dodaja", "D", "Dobavnica", "DOBAVNICA", "SKUPAJDOB")
+            Case "Preštevilčenje potnih nalogov"
+                DokumentiModul._Prestevilcenje()
+            Case "Obračunske enote"
+                mDic._Sifget("OBRENOTA", "SIFRA", Nothing, Nothing, False, False, "", "")
+            Case "Grupe blaga"
+                mDic._Sifget("GRUPEB", "SIFRA", Nothing, Nothing, False, False, "", "")
+            Case "Izbira obračunske enote (F3)"
+                mDic._MojInputBox("Obračunska enota:", "Šifrant", "", "OBRENOTA", "SIFRA")
+            Case "Normativi"
+                mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST", mDic._MojInputBox("Zap. št. sestavine:", "Normativi", "", "NORMATIV", "ZAPST"))
+            Case "Cenik kupcev"
+                mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", mDic._MojInputBox("Šifra blaga:", "Cenik kupcev", "", "CENIKKUP", "SIFRABLAGA"))
+            Case "Dnevni tečaji"
+                mDic._Tecaj("TECAJ", New KeyEventArgs(Keys.F3))
+            Case "Carinski tečaji"
+                mDic._Tecaj("CS_TECAJCARINSKI", New KeyEventArgs(Keys.F3))
+            Case "Izbira tečaja"
+                mDic._MojInputBox("Tečaj:", "Tečajnica", "", "TECAJ", "SREDNJI")
+            Case "Prejeta naročila (e-pošta)"
+                ePosta._PrejetaNarocila("10")
+            Case "Zemljevid strank"
+                Zemljevid_Funkcije._ZemljevidStrank()
+            Case "Naslov na zemljevidu"
+                ' Prekini (or no place) opens nothing.
+                Dim _sKraj As String = mDic._MojInputBox("Kraj:", "Zemljevid")
+                If _sKraj <> "" Then Zemljevid_Funkcije._OdpriZemljevid("SI", _sKraj, "", "")
+            Case "Skeniranje"
+                _OdpriObrazec(New Form1, Nothing)
+            Case "Brskalnik"
+                _OdpriObrazec(New WebBrowser11, Nothing)
+            Case "Blagajniško poročilo"
+                _OdpriObrazec(New ProdajaSplosna, "BPOROCI")
+            Case "Glava dokumenta"
+                _OdpriObrazec(New SplosnaRTF, "GLAVA")
+            Case "Knjižbe"
+                KnjModul._NaloziKnjSplosna("KNJIZBE")
+        End Select
     End Sub
 
     ''' <summary>
@@ -88,7 +100,10 @@ Public Class MDIParent
     ''' above it.
     ''' </summary>
     Private Sub _OmogociZadnjoModalno(ByVal sender As Object, ByVal e As EventArgs)
-        Dim _aForme As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+        Dim _aForme As New List(Of Form)
+        For Each _objForma As Form In Application.OpenForms
+            _aForme.Add(_objForma)
+        Next
         Dim _nZadnja As Integer = -1
         For i As Integer = 0 To _aForme.Count - 1
             If _aForme(i).Visible AndAlso _aForme(i).Modal Then _nZadnja = i
@@ -108,8 +123,10 @@ Public Class MDIParent
     Private Shared Sub _SirinaPoljOrodnihVrstic(ByVal _objKontrola As Control)
         For Each _objPodrejena As Control In _objKontrola.Controls
             If TypeOf _objPodrejena Is ToolStrip Then
-                For Each _objPolje As ToolStripTextBox In CType(_objPodrejena, ToolStrip).Items.OfType(Of ToolStripTextBox)()
-                    If _objPolje.TextBox.Width < 2 Then _objPolje.TextBox.MinimumSize = New Size(If(_objPolje.Width > 1, _objPolje.Width, 100), 0)
+                For Each _objPostavka As ToolStripItem In CType(_objPodrejena, ToolStrip).Items
+                    If TypeOf _objPostavka Is ToolStripTextBox AndAlso CType(_objPostavka, ToolStripTextBox).TextBox.Width < 2 Then
+                        CType(_objPostavka, ToolStripTextBox).TextBox.MinimumSize = New Size(IIf(_objPostavka.Width > 1, _objPostavka.Width, 100), 0)
+                    End If
                 Next
             End If
             _SirinaPoljOrodnihVrstic(_objPodrejena)

@@ -41,7 +41,7 @@ Public Class PrinterRaw
 
     ''' <summary>The full path of a command on the PATH, or "".</summary>
     Private Shared Function _PotDoUkaza(ByVal _sUkaz As String) As String
-        For Each _sMapa As String In If(Environment.GetEnvironmentVariable("PATH"), "").Split(Path.PathSeparator)
+        For Each _sMapa As String In Split(Environment.GetEnvironmentVariable("PATH") & "", Path.PathSeparator)
             If _sMapa <> "" AndAlso File.Exists(Path.Combine(_sMapa, _sUkaz)) Then Return Path.Combine(_sMapa, _sUkaz)
         Next
         Return ""

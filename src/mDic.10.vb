@@ -63,11 +63,22 @@ Partial Module mDic
             _objForma.ShowDialog()
 
             If _objForma.Tag = "Shrani" And _aPolja.Count > 0 Then
+                Dim _sStolpci As String = "", _sVrednosti As String = "", _sNastavi As String = ""
+                For _nPolje As Integer = 0 To _aPolja.Count - 1
+                    If _nPolje > 0 Then
+                        _sStolpci &= ", "
+                        _sVrednosti &= ", "
+                        _sNastavi &= ", "
+                    End If
+                    _sStolpci &= "[" & _aPolja(_nPolje)._sDataField & "]"
+                    _sVrednosti &= "@p" & _nPolje
+                    _sNastavi &= "[" & _aPolja(_nPolje)._sDataField & "]=@p" & _nPolje
+                Next
                 Using _objHD As New HDABase("P", 120)
                     If _objVrsticaDT.Rows.Count > 0 Then
-                        _objHD._sSQL = "update " & _sTabela & " set " & String.Join(", ", _aPolja.Select(Function(_objPolje, _nPolje) "[" & _objPolje._sDataField & "]=@p" & _nPolje)) & " where " & _sPoljeKljuca & "=@kljuc"
+                        _objHD._sSQL = "update " & _sTabela & " set " & _sNastavi & " where " & _sPoljeKljuca & "=@kljuc"
                     Else
-                        _objHD._sSQL = "insert into " & _sTabela & " (" & String.Join(", ", _aPolja.Select(Function(_objPolje) "[" & _objPolje._sDataField & "]")) & ") values (" & String.Join(", ", _aPolja.Select(Function(_objPolje, _nPolje) "@p" & _nPolje)) & ")"
+                        _objHD._sSQL = "insert into " & _sTabela & " (" & _sStolpci & ") values (" & _sVrednosti & ")"
                     End If
                     _objHD._OpenConnection()
                     _objHD._InitializeCommand()
@@ -96,13 +107,19 @@ Partial Module mDic
     Private Sub _DodajParameterPolja(ByVal _objHD As HDABase, ByVal _sIme As String, ByVal _objTip As Type, ByVal _sVsebina As String)
         Select Case _objTip.Name
             Case "DateTime"
-                _objHD._AddParameter(_sIme, "SMALLDATE", -1, If(Trim(_sVsebina) = "", DBNull.Value, CObj(CDate(_sVsebina))))
+                If Trim(_sVsebina) = "" Then
+                    _objHD._AddParameter(_sIme, "SMALLDATE", -1, DBNull.Value)
+                Else
+                    _objHD._AddParameter(_sIme, "SMALLDATE", -1, CDate(_sVsebina))
+                End If
             Case "Boolean"
                 _objHD._AddParameter(_sIme, "LOGICAL", -1, CBool(_sVsebina))
             Case "Byte", "Int16", "Int32", "Int64"
-                _objHD._AddParameter(_sIme, "BIGINT", -1, If(Trim(_sVsebina) = "", 0, CLng(CDbl(_sVsebina))))
+                If Trim(_sVsebina) = "" Then _sVsebina = "0"
+                _objHD._AddParameter(_sIme, "BIGINT", -1, CLng(CDbl(_sVsebina)))
             Case "Single", "Double", "Decimal"
-                _objHD._AddParameter(_sIme, "DOUBLE", -1, If(Trim(_sVsebina) = "", 0, CDbl(_sVsebina)))
+                If Trim(_sVsebina) = "" Then _sVsebina = "0"
+                _objHD._AddParameter(_sIme, "DOUBLE", -1, CDbl(_sVsebina))
             Case Else
                 _objHD._AddParameter(_sIme, "NVARCHAR", -1, _sVsebina)
         End Select

@@ -82,10 +82,12 @@ Partial Module mDic
             Next
 
             ' Higher numbers first, so "</HiText;1" does not take the start of "</HiText;12".
+            Dim _aPoIndeksu As New List(Of HiText)(_aPolja)
+            _aPoIndeksu.Sort(AddressOf _PrimerjajIndeks)
             For Each _objPolje As HiText In _aSklici
                 Dim _sVrednost As String = _objPolje._Init
-                For Each _objVir As HiText In _aPolja.OrderByDescending(Function(_objP) _objP._Index)
-                    _sVrednost = Replace(_sVrednost, "</HiText;" & _objVir._Index, _objVir._Vsebina)
+                For _i As Integer = _aPoIndeksu.Count - 1 To 0 Step -1
+                    _sVrednost = Replace(_sVrednost, "</HiText;" & _aPoIndeksu(_i)._Index, _aPoIndeksu(_i)._Vsebina)
                 Next
                 _objPolje._Vsebina = _sVrednost
             Next
@@ -93,6 +95,11 @@ Partial Module mDic
             HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
         End Try
     End Sub
+
+    ''' <summary>Orders fields by their _Index (the order of their dictionary rows).</summary>
+    Public Function _PrimerjajIndeks(ByVal _objPrvo As HiText, ByVal _objDrugo As HiText) As Integer
+        Return _objPrvo._Index.CompareTo(_objDrugo._Index)
+    End Function
 
     ''' <summary>
     ''' Whether the _nIndex-th check box named _sIme (as _Nalozi_Check names them) is ticked; False

@@ -21,9 +21,9 @@ Partial Module mDic
     End Function
 
     ''' <summary>
-    ''' Odpre vzdrževanje šifranta _sTabela (SifrantF4) s ključnim stolpcem _sPolje, postavljeno na vrstico
-    ''' s ključem _objKljuc. Z _bVrni se ključ izbrane vrstice vrne v _objCilj: v HiText ali, na formi, v
-    ''' polje _sCiljnoPolje (prazno je _sPolje).
+    ''' Opens the maintenance of code list _sTabela (SifrantF4) with key column _sPolje, on the row with key
+    ''' _objKljuc. With _bVrni the key of the row chosen goes back to _objCilj: into a HiText or, on a form,
+    ''' into field _sCiljnoPolje (empty: _sPolje).
     ''' </summary>
     Public Sub _Sifget(ByVal _sTabela As String, ByVal _sPolje As String, ByVal _objCilj As Object, ByVal _objKljuc As Object, _
                        ByVal _bUporTab As Boolean, ByVal _bVrni As Boolean, ByVal _sNadrejenaSifra As String, ByVal _sCiljnoPolje As String)

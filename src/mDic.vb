@@ -41,7 +41,8 @@ Partial Module mDic
             Dim _nRoc As IntPtr = _objMsg.RichTextBox1.Handle
             _objMsg.RichTextBox1.Text = _sBesedilo
             For Each _sPoud As String In New String() {_sPoudarek, _sPoudarek2}
-                Dim _nZac As Integer = If(_sPoud = "" Or _sBesedilo Is Nothing, -1, _sBesedilo.IndexOf(_sPoud))
+                Dim _nZac As Integer = -1
+                If _sPoud <> "" And _sBesedilo IsNot Nothing Then _nZac = _sBesedilo.IndexOf(_sPoud)
                 If _nZac >= 0 Then
                     _objMsg.RichTextBox1.Select(_nZac, _sPoud.Length)
                     _objMsg.RichTextBox1.SelectionFont = New Font(_objMsg.RichTextBox1.Font, FontStyle.Bold Or FontStyle.Underline)
