@@ -34,6 +34,8 @@ Partial Public Class Dokumenti
         End Using
         _objPostavkeBindingSource.DataSource = _objPostavkeDT
         _objPostavkeDGV.DataSource = _objPostavkeBindingSource
+        ' The lines' navigator (moves, Excel) shows beside the lines grid; the designer hides it.
+        _objPostavkeBindingNav.Visible = True
 
         _objFormaVrstica._objFormaDok = Me
         _objFormaVrstica._sDicTabela = _sDicTabela

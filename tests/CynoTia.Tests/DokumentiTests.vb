@@ -322,6 +322,15 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Postavke_NavigatorObMreziPremikaPoVrsticah()
+        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+        OdpriIzSeznama(_objDok, "2024D00000001")
+        Assert.True(_objDok._objPostavkeBindingNav.Visible)
+        _objDok.BindingNavigatorMoveNextItem1.PerformClick()
+        Assert.Equal(1, _objDok._objPostavkeBindingSource.Position)
+    End Sub
+
+    <Fact>
     Public Sub Zaklep_OdprtDokumentJeZaklenjenDoPrekinitve_TujegaNeOdpre()
         Dim _objDok As Dokumenti = Odpri("PROMET")
         OdpriIzSeznama(_objDok, "2024X10000001")
