@@ -196,8 +196,18 @@ Partial Module DokumentiModul
         Dim _sStolpci As String = "", _sVrednosti As String = "", _sSet As String = ""
         Dim _sVrednost As String
         Dim _nZapSt As Integer
+        Dim _bPrazna As Boolean
         Try
             With _objDok
+                ' A line that holds nothing is none: Mono's grid puts one into the table when its row for a
+                ' new line becomes current.
+                For Each _objVrstica As DataRow In ._objPostavkeDT.Select("", "", DataViewRowState.Added)
+                    _bPrazna = True
+                    For Each _objVrednost As Object In _objVrstica.ItemArray
+                        If Not IsDBNull(_objVrednost) Then _bPrazna = False
+                    Next
+                    If _bPrazna Then _objVrstica.Delete()
+                Next
                 _bNov = _VAR("STARNOV", _objDok) <> "STAR"
 
                 Using _objBaza As New HDABase("P", 120)

@@ -381,6 +381,23 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Shrani_VrsticaBrezVsebineNiPostavka()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000002', 2024, 2, '', '2024-05-07', 'Test prazne')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000002', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000002")
+            ' The row that Mono's grid puts into the table when its row for a new line becomes current.
+            _objDok._objPostavkeDT.Rows.Add()
+            Assert.True(DokumentiModul._Shrani_dokPaketno(_objDok))
+            Assert.Equal({"1|VIJAK-M8"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D70000002'").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000002'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000002'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KontrolaPolj_ObveznoPoljeInNapacenDatumUstavitaShranjevanje()
         Dim _objDok As Dokumenti = Odpri("PROMET")
         Dim _nNalogov As Integer = CInt(Vrednost("SELECT COUNT(*) FROM PROMET"))
