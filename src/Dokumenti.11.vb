@@ -160,8 +160,10 @@ Partial Public Class Dokumenti
     ''' Fills the lines (in ZAP_ST order) and the advances of the document _sStevilka.
     ''' </summary>
     Private Sub _NaloziPostavke(ByVal _sStevilka As String)
-        ' The grid lets go of the lines (and of a line it has begun) while they are read again.
-        _objPostavkeBindingSource.CancelEdit()
+        ' The grid lets go of the lines while they are read again (bound, Mono's grid moves onto its row
+        ' for a new line as the first line arrives, and begins a line there), after it has dropped a line
+        ' it began.
+        _OpustiZacetoPostavko()
         _objPostavkeDGV.DataSource = Nothing
         _objPostavkeDT.Clear()
         Using _objBaza As New HDABase("P", 120)
@@ -183,6 +185,25 @@ Partial Public Class Dokumenti
                 _objAkontacBindingSource.DataSource = _objAkontacDT
             End If
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Drops a line the grid has begun with nothing entered, so that the grid shows again the lines of
+    ''' the table and its row for a new line. Mono's grid begins such a line as soon as its row for a new
+    ''' line becomes current and ends it only through its own CancelEdit, which begins the next one at
+    ''' once unless the grid is being bound; a line dropped by a change of the table leaves the grid
+    ''' drawing its last line as the row for a new line. So the grid is put on its last row and bound
+    ''' anew (a binding context of its own), which drops the line and begins none.
+    ''' </summary>
+    Friend Sub _OpustiZacetoPostavko()
+        If _objPostavkeDGV.Rows.Count = _objPostavkeBindingSource.Count + 1 And _objPostavkeBindingSource.Count = _objPostavkeDT.Select().Length Then Exit Sub
+        For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
+            If _objStolpec.Visible Then
+                _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
+                _objPostavkeDGV.BindingContext = New BindingContext
+                Exit For
+            End If
+        Next
     End Sub
 
     ''' <summary>

@@ -199,8 +199,9 @@ Partial Module DokumentiModul
         Dim _bPrazna As Boolean
         Try
             With _objDok
-                ' A line that holds nothing is none: Mono's grid puts one into the table when its row for a
-                ' new line becomes current.
+                ' A line that holds nothing is none (Mono's grid puts one into the table when its row for a
+                ' new line becomes current), and neither is a line the grid has begun. The empty ones go
+                ' first: taking them out can move the grid onto its row for a new line.
                 For Each _objVrstica As DataRow In ._objPostavkeDT.Select("", "", DataViewRowState.Added)
                     _bPrazna = True
                     For Each _objVrednost As Object In _objVrstica.ItemArray
@@ -208,6 +209,7 @@ Partial Module DokumentiModul
                     Next
                     If _bPrazna Then _objVrstica.Delete()
                 Next
+                ._OpustiZacetoPostavko()
                 _bNov = _VAR("STARNOV", _objDok) <> "STAR"
 
                 Using _objBaza As New HDABase("P", 120)

@@ -284,6 +284,34 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Promet_PoShranjevanjuZnovaOdprtNalogKazeSvojeVrstice()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X80000001', 2024, 1, '', '2024-06-10', 'P01', 'Ponovno odprt', 'R01')")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000001', 1, '2024-06-10', '      2', 'Parkirnina', 1, 5, 'EUR', 5)")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000001', 2, '2024-06-10', '      4', 'Hotel', 1, 80, 'EUR', 80)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            OdpriIzSeznama(_objDok, "2024X80000001")
+            ' A click on the row for a new line, then the save; the order is opened again.
+            Vrstica(_objDok, -1)
+            Using Odgovarjaj()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            OdpriIzSeznama(_objDok, "2024X80000001")
+
+            ' Its two lines and the row for a new line; the last line is edited, not added to.
+            Assert.Equal({"Parkirnina", "Hotel", ""}, _objDok._objPostavkeDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("OPIS").FormattedValue.ToString))
+            Using Odgovarjaj({"KOLICINA", 2})
+                Vrstica(_objDok, 1)
+                _objDok._objBTNUredi.PerformClick()
+            End Using
+            Assert.Equal({"5", "160"}, _objDok._objPostavkeDT.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("VREDNOST")).ToString("0.##", CultureInfo.InvariantCulture)))
+        Finally
+            Izvedi("DELETE FROM PROMET_STROSKI WHERE STEVILKA='2024X80000001'")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X80000001'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Dobavnica_IzbrisanaVrsticaSeShrani_BrisiVseInObnovi()
         ' A delivery note of its own, as the sample 2024D00000001 is: the layout tests print that one.
         Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA, NASLOV, OPOMBA, Picture1Path) VALUES ('2024D70000001', 2024, 1, '', '2024-05-06', 'Gradnje Kos d.o.o.', N'Celovška 10, Ljubljana', N'Dostava na gradbišče', '')")
