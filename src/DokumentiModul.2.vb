@@ -144,6 +144,8 @@ Partial Module DokumentiModul
             If fbesedilo.Tag = "Shrani" Then
                 cBesedilo = _VAR("BESEDILO", fbesedilo, Nothing)
                 cBesedilo = Replace(cBesedilo, vbTab, " ")
+                ' Mono's text box ends a typed line with LF alone; the split below breaks at CR LF.
+                cBesedilo = Replace(Replace(cBesedilo, vbCrLf, vbLf), vbLf, vbCrLf)
 
                 Dim dolzina As Integer
                 ' This is the width of one stored row. Longer lines are cut into pieces of this

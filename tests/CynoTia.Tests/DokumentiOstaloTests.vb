@@ -592,8 +592,8 @@ Public Class DokumentiOstaloTests
         ' The editor centres itself in the main window.
         AppVars._MDIParent = New MDIParent
         Try
-            ' On a new document the text becomes its first lines.
-            Assert.Equal("", UrediBesedilo(_objDok, 0, "Prva vrstica" & vbCrLf & "Druga vrstica"))
+            ' On a new document the text becomes its first lines (typed: Mono's text box ends a line with LF).
+            Assert.Equal("", UrediBesedilo(_objDok, 0, "Prva vrstica" & vbLf & "Druga vrstica"))
             Assert.Equal({"Prva vrstica", "Druga vrstica"}, Stolpec(_objDok._objPostavkeDT, "OPIS"))
 
             _objDok._objPostavkeDT.Clear()
