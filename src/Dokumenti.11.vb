@@ -76,6 +76,8 @@ Partial Public Class Dokumenti
         Try
             If _sObrEnotaDok <> "" Then _sObrEnota = _sObrEnotaDok
             _sStevilkaDok = _sStevilka
+            ' The crossings read by "Prehodi" belong to the document open before; a settlement reads its own.
+            _objPrehodiDT = Nothing
             _VAR("STEVILKA1", Me, _sStevilka)
             _VAR("STARNOV", Me, IIf(_sStevilka = "", "NOV", "STAR"))
             If _VrniHitext("OBRENOTAOP", Me) IsNot Nothing Then

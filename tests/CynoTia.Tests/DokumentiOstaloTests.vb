@@ -340,6 +340,31 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
+    Public Sub Obracun_PoPrehodihDrugegaNalogaZNjegovimiPrehodi()
+        For Each _sSQL As String In {
+                "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ, DATUM_PRIHODA, TRANSPORT, KM, OBR_VALUTA) VALUES ('2024X90000002', 2024, 2, '', '2024-03-05', 'P01', 'Sejem', 'R02', '2024-03-07', 'VLAK', 0, 'EUR')",
+                "INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9201, '2024X90000002', '2024-03-06 06:00', 'AT')"}
+            Izvedi(_sSQL)
+        Next
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
+        Try
+            ' "Prehodi" on an order without crossings, then the settlement of another order.
+            Assert.True(_objDok._OdpriDokument("2024X00000002"))
+            Using VnesiVSifrant()
+                Gumb(_objDok, "Prehodi").PerformClick()
+            End Using
+            Assert.True(_objDok._OdpriDokument("2024X90000002"))
+            Gumb(_objDok, "Obračun").PerformClick()
+            ' AT from 6.3. 6:00 to the arrival day: 18 hours, one per diem of 45 EUR.
+            Assert.Equal({"DNEVNICA AT|45"}, _objDok._objPostavkeDT.Rows.Cast(Of DataRow).Select(Function(r) r("OPIS") & "|" & Besedilo(CDbl(r("VREDNOST")))))
+        Finally
+            _objDok.Close()
+            Izvedi("DELETE FROM PREHODI WHERE ZAP=9201")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X90000002'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ZberiPodatke_ObracunVsehNalogovSeznama()
         For Each _sSQL As String In {
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ, DATUM_PRIHODA, TRANSPORT, KM, OBR_VALUTA) VALUES ('2021X00000001', 2021, 1, '', '2021-06-01', 'P01', 'Sejem', 'R02', '2021-06-03', 'LASTNO', 100, 'EUR')",
