@@ -105,6 +105,7 @@ Izpis:
                     ' After printing, the form is reset for the next document. Discounts,
                     ' currency, rate and line defaults return to empty or zero.
                     _objPostavkeDT.Clear()
+                    _objAkontacDT.Clear()
 
                     _Pocisti_Hitext(Me)
                     _Vrni_IndexHItext(0, Me)._StaraVred = 0
@@ -228,7 +229,7 @@ Izpis:
                     Dim objSifForm As New SifrantF4
 
                     Dim sTab As String = "PLACILA"
-                    Dim sNadSif As String = ""
+                    Dim sNadSif As String = _sStevilkaDok
                     Dim bUporTab As Boolean = False
 
                     With objSifForm

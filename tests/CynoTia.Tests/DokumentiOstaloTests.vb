@@ -447,6 +447,52 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
+    Public Sub Akontacije_NovaJeNalogaVSeznamuSamoNjegove_PoShranjevanjuNiPrejsnjih()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X90000003', 2024, 3, '', '2024-03-05', 'P01', 'Akontacija', 'R02')")
+        Dim _sAplik As String = AppVars._gsAplik, _sSkupina As String = AppVars._gsUporSkup
+        AppVars._gsAplik = "PN"
+        AppVars._gsUporSkup = "ADM"
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
+        Try
+            Assert.True(_objDok._OdpriDokument("2024X90000003"))
+            ' The dialog lists this order's advances (none); a new one, its fields cleared with Nov.
+            Dim _nVrstic As Integer = -1
+            Using Dialogi.Odgovori(Function(f)
+                                       If TypeOf f IsNot SifrantF4 Then Return False
+                                       _nVrstic = CType(f, SifrantF4)._objBindingSource.Count
+                                       Gumb(f, "Nov").PerformClick()
+                                       mDic._VAR("ZNESEK", f, "70")
+                                       mDic._VAR("VALUTA", f, "EUR")
+                                       Gumb(f, "Shrani").PerformClick()
+                                       Gumb(f, "Prekini").PerformClick()
+                                       Return True
+                                   End Function)
+                Gumb(_objDok, "Akont.").PerformClick()
+            End Using
+            Assert.Equal(0, _nVrstic)
+            Assert.Equal({"2024X90000003"}, Stolpec(Baza.Vrstice("SELECT STEVILKA FROM PLACILA WHERE ZNESEK=70"), "STEVILKA"))
+            Assert.Equal(1, _objDok._objAkontacBindingSource.Count)
+
+            ' Saved (without lines), the form is ready for the next order, without this one's advances.
+            Using Dialogi.Odgovori(Function(f)
+                                       If TypeOf f Is MojMsgBox Then CType(f, MojMsgBox)._YesButton.PerformClick()
+                                       If TypeOf f IsNot DokumentIzbTisk Then Return False
+                                       CType(f, DokumentIzbTisk)._objPrekini.PerformClick()
+                                       Return True
+                                   End Function)
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            Assert.Equal(0, _objDok._objAkontacBindingSource.Count)
+        Finally
+            _objDok.Close()
+            AppVars._gsAplik = _sAplik
+            AppVars._gsUporSkup = _sSkupina
+            Izvedi("DELETE FROM PLACILA WHERE ZNESEK=70")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X90000003'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DelovniNalogi_VnosZaNalog()
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
