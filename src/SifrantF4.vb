@@ -253,7 +253,11 @@ Public Class SifrantF4
     End Sub
 
     Private Sub _objDGV1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles _objDGV1.KeyUp
-        If _objBindingSource.Current IsNot Nothing Then Postavi(_objBindingSource.Current(_sVrniKey))
+        ' Only a key that moves in the grid loads its row: Tab from the last field also ends here.
+        Select Case e.KeyCode
+            Case Keys.Up, Keys.Down, Keys.PageUp, Keys.PageDown, Keys.Home, Keys.End
+                If _objBindingSource.Current IsNot Nothing Then Postavi(_objBindingSource.Current(_sVrniKey))
+        End Select
     End Sub
 
     Private Sub _objDGV1_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _objDGV1.CellDoubleClick

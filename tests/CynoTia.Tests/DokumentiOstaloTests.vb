@@ -493,6 +493,26 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
+    Public Sub SifrantF4_TabIzZadnjegaPoljaVMrezoNePrepiseVnosa()
+        Izvedi("INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9301, '2024X90000004', '2024-03-06 06:00', 'AT')")
+        Dim _objF4 As New SifrantF4 With {._sTabeladic = "PREHODI", ._sVrniKey = "ZAP", ._sNadrejenaSifra = "2024X90000004"}
+        Try
+            _objF4._Azuriraj()
+            _objF4.Show()
+            ' A new crossing is typed in; Tab from its last field goes into the grid, then Shrani.
+            mDic._VAR("ZAP", _objF4, "")
+            mDic._VAR("DATUM", _objF4, "2024-03-07 18:00")
+            mDic._VAR("DRZAVA", _objF4, "SI")
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(_objF4._objDGV1, {New KeyEventArgs(Keys.Tab)})
+            Gumb(_objF4, "Shrani").PerformClick()
+            Assert.Equal({"AT", "SI"}, Stolpec(Baza.Vrstice("SELECT DRZAVA FROM PREHODI WHERE STEVILKA='2024X90000004' ORDER BY DATUM"), "DRZAVA"))
+        Finally
+            _objF4.Dispose()
+            Izvedi("DELETE FROM PREHODI WHERE STEVILKA='2024X90000004'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DelovniNalogi_VnosZaNalog()
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
