@@ -386,7 +386,7 @@ Public Class DokumentiOstaloTests
                                        If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
                                        Return False
                                    End Function)
-                _objDok._MojButton_Click(New Button With {.Text = "&Zberi podatke"}, EventArgs.Empty)
+                Gumb(_objDok, "Zberi podatke").PerformClick()
             End Using
             Assert.Equal({"Obračunam dnevnice in kilometrino 2 nalogov iz seznama?"}, _aSporocila)
             ' HR from 1.6. 8:00 to 2.6. 20:00 is 36 hours: one and a half of 35 EUR; 100 km at 0.37 EUR.
@@ -725,16 +725,15 @@ Public Class DokumentiOstaloTests
 
     <Fact>
     Public Sub CvsForm1_UvoziVrsticeCsvVPostavke()
-        Dim _objDok As New Dokumenti
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Dim _sCsv As String = Path.Combine(Path.GetTempPath(), "stroski_" & Guid.NewGuid.ToString("N") & ".csv")
         File.WriteAllText(_sCsv, "DATUM;OPIS;KOLICINA;SIF_VALUTE;VREDNOST;NEZNANO" & vbCrLf & "2024-03-05;Gorivo Shell;1;EUR;62.5;x" & vbCrLf & vbCrLf & "2024-03-06;Parkirnina;2;EUR;6;y" & vbCrLf, System.Text.Encoding.UTF8)
         Try
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "SELECT * FROM PROMET_STROSKI WHERE STEVILKA='2024X00000001' ORDER BY ZAP_ST"
-                _objBaza._FillDataTable(_objDok._objPostavkeDT)
-            End Using
-            Dim _objUvoz As New cvsForm1 With {.frmDok = _objDok, ._sStevilkaDok = "2024X00000001"}
-            _objUvoz.Show()
+            Assert.True(_objDok._OdpriDokument("2024X00000001"))
+            ' "CVS" of the order opens the import for it.
+            Gumb(_objDok, "CVS").PerformClick()
+            Dim _objUvoz As cvsForm1 = Application.OpenForms.OfType(Of cvsForm1).Single
+            Assert.Same(_objDok, _objUvoz.frmDok)
             _objUvoz._objDatotekaTB.Text = _sCsv
             GetType(cvsForm1).GetMethod("_NaloziDatoteko", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(_objUvoz, Nothing)
             Assert.Equal(2, CType(_objUvoz._objVrsticeDGV.DataSource, DataTable).Rows.Count)
@@ -752,7 +751,7 @@ Public Class DokumentiOstaloTests
             Assert.True(_objDT.Rows.Cast(Of DataRow).All(Function(r) r.RowState = DataRowState.Unchanged))
         Finally
             File.Delete(_sCsv)
-            _objDok.Dispose()
+            _objDok.Close()
         End Try
     End Sub
 #End Region

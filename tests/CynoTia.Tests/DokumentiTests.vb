@@ -248,6 +248,8 @@ Public Class DokumentiTests
         Assert.Equal(1, _objGlava.Rows.Count)
         Assert.Equal("2024|" & (_nZadnji + 1) & "||P03|Obisk sejma|R04", String.Join("|", _objGlava.Rows(0).ItemArray.Take(6)))
         Assert.Equal(#6/3/2024#, CDate(_objGlava.Rows(0)("DATUM")))
+        ' Issued today.
+        Assert.Equal(Today, CDate(Vrednost("SELECT DANES FROM PROMET WHERE STEVILKA='" & _sStevilka & "'")))
         Assert.Equal({"1|      2|Cestnina|2|3.5|7", "2|      4|Hotel Gradec|1|95|95"},
                      Baza.Vrstice("SELECT ZAP_ST, STROSEK, OPIS, KOLICINA, CENA, VREDNOST FROM PROMET_STROSKI WHERE STEVILKA='" & _sStevilka & "' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
 
