@@ -227,6 +227,32 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
+    ''' "Briši": after the user confirms, deletes the open document, its header row and its lines, and
+    ''' the form is on a new document.
+    ''' </summary>
+    Friend Sub _BrisiDokument()
+        Try
+            If _MojMsg("ALI RES ŽELIŠ IZBRISATI DOKUMENT " & _sStevilkaDok & "?", "Briši", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, _sStevilkaDok, "") <> Windows.Forms.DialogResult.Yes Then Exit Sub
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._OpenConnection()
+                For Each _sTabela As String In New String() {_sTabelaPostavke, _sTabelaGlava}
+                    _objBaza._sSQL = "DELETE FROM " & _sTabela & " WHERE STEVILKA=@sStevilka"
+                    _objBaza._InitializeCommand()
+                    _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilkaDok)
+                    _objBaza._cobjComm.ExecuteNonQuery()
+                Next
+            End Using
+            _OpustiZacetoPostavko()
+            _objPostavkeDT.Clear()
+            _objAkontacDT.Clear()
+            _Pocisti_Hitext(Me)
+            _Init_PoljaDokument("", "")
+        Catch ex As Exception
+            _HisLog(ex.Message & "/" & ex.ToString, False)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Releases this user's lock on the open document.
     ''' </summary>
     Private Sub _SprostiDokument()

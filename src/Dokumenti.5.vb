@@ -151,7 +151,7 @@ Izpis:
                 Next
 
             ElseIf Replace(sender.text, "&", "") = "Briši" Then
-
+                _BrisiDokument()
 
             ElseIf Replace(sender.text, "&", "") = "Obračun" Or Replace(sender.text, "&", "") = "Vnos servisa" Then
                 Obracun(_objPrehodiDT) '  obračun potnega naloga ZA vnos servisa

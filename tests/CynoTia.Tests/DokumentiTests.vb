@@ -361,6 +361,27 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Brisi_DokumentZVrsticamiIzBazeInFormaNaNovem()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000003', 2024, 3, '', '2024-05-08', 'Test brisanja')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000003")
+            Using Odgovarjaj()
+                Gumb(_objDok, "Briši").PerformClick()
+            End Using
+            Assert.Equal("ALI RES ŽELIŠ IZBRISATI DOKUMENT 2024D70000003?", _aSporocila.Last())
+            Assert.Equal(0, Baza.Vrstice("SELECT * FROM DOBAVNICA WHERE STEVILKA='2024D70000003'").Rows.Count)
+            Assert.Equal(0, Baza.Vrstice("SELECT * FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'").Rows.Count)
+            Assert.Equal("NOV|", mDic._VAR("STARNOV", _objDok) & "|" & mDic._VAR("STRANKA", _objDok))
+            Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000003'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Zaklep_OdprtDokumentJeZaklenjenDoPrekinitve_TujegaNeOdpre()
         Dim _objDok As Dokumenti = Odpri("PROMET")
         OdpriIzSeznama(_objDok, "2024X10000001")
