@@ -5,9 +5,8 @@ Partial Public Class Dokumenti
     Private Sub Dokumenti_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If _VAR("STARNOV", Me, Nothing) <> "NOV" Then
             'Zeni torej nastavim če uporablja kdo drug kot pa jaz
-            ' Only this user's lock is cleared; a lock someone else holds stays.
             Using odb As New hdb.HDABase("P", 120)
-                odb._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "' AND UPORABNIK='" & Replace(_gsUporabnik, "'", "''") & "'"
+                odb._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "'"
                 odb._ExecuteStoredProcedure()
             End Using
         End If

@@ -13,6 +13,14 @@ Partial Public Class Dokumenti
             ' "Shrani+Tiskaj" take the same branch.
             If Replace(sender.text, "&", "") = "Shrani+Tiskaj" Or Replace(sender.text, "&", "") = "Shr.+Tisk." Then
 
+
+                Using _obja As New HDABase("P")
+                    ' Clears UPORABNIK on this document's header row. Doubling single quotes keeps
+                    ' the number inside the SQL literal.
+                    _obja._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "'"
+                    _obja._ExecuteStoredProcedure()
+                End Using
+
                 ' The check runs only when a lock period is set. Marks found in ";GYOP" are
                 ' exempt, and so is an empty mark, because InStr returns 1 for an empty search
                 ' string.
@@ -26,7 +34,7 @@ Partial Public Class Dokumenti
                         _MojMsg("Obdobje je zaprto za knjiženje dokumentov! Dokument ne bo shranjen. Odkleni obodbje za knjiženje!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "Odkleni obdobje za knjiženje!")
 
                         Using _objad As New HDABase("P")
-                            _objad._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "' AND UPORABNIK='" & Replace(_gsUporabnik, "'", "''") & "'"
+                            _objad._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "'"
                             _objad._ExecuteStoredProcedure()
                         End Using
                         ' In a locked period nothing is saved, but the print choice and the form
@@ -85,14 +93,6 @@ Partial Public Class Dokumenti
                         ' document still goes on to print and reset.
                         If _VAR("STARNOV", Me) <> "STAR" Then Exit Sub
                     End If
-
-                    Using _obja As New HDABase("P")
-                        ' Clears this user's UPORABNIK on the header row once the save has run, so
-                        ' a check that stops the save keeps the lock. Doubling single quotes keeps
-                        ' the values inside the SQL literals.
-                        _obja._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "' AND UPORABNIK='" & Replace(_gsUporabnik, "'", "''") & "'"
-                        _obja._ExecuteStoredProcedure()
-                    End Using
 
 ' Also reached from the locked-period check, so this block must not assume a save happened.
 Izpis:
@@ -165,7 +165,7 @@ Izpis:
             ElseIf Replace(sender.text, "&", "") = "Prekini" Or Replace(sender.text, "&", "") = "Konec" Then
 
                 ' If a new document has lines, Yes cancels closing so the user can save. No closes
-                ' without saving. An existing document has this user's UPORABNIK cleared first.
+                ' without saving. An existing document has its UPORABNIK cleared first.
                 If _VAR("STARNOV", Me) = "NOV" Then
                     If _objPostavkeDT.Rows.Count > 0 Then
                         Dim dgn As DialogResult = _MojMsg("Dokument ni shranjen. Ali želiš  shranit dokument?", "Shranim dokument", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, "")
@@ -177,7 +177,7 @@ Izpis:
                     End If
                 Else
                     Using _obja As New HDABase("P")
-                        _obja._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "' AND UPORABNIK='" & Replace(_gsUporabnik, "'", "''") & "'"
+                        _obja._sSQL = "UPDATE " & Trim(_sTabelaGlava) & " SET UPORABNIK='' WHERE STEVILKA='" & Replace(_sStevilkaDok, "'", "''") & "'"
                         _obja._ExecuteStoredProcedure()
                     End Using
                 End If
