@@ -4,7 +4,7 @@ Option Explicit On
 ''' <summary>
 ''' The document editor's own routines: building the form of a document type, the accounting unit,
 ''' the header check, the save of header and lines in one transaction with the numbering of a new
-''' document, the right-click menus, and the list of a document's lines shared with SifrantF3All.
+''' document, the right-click menus, and the list of the lines of a listed document.
 ''' </summary>
 Partial Module DokumentiModul
 
@@ -158,26 +158,49 @@ Partial Module DokumentiModul
     End Function
 
     ''' <summary>
-    ''' A value as an SQL literal for a column of the given type: text quoted, dates, numbers and
-    ''' logicals through the program's converters, an empty date or a missing value as NULL.
+    ''' Adds _objVrednost as the parameter _sIme for a column of the given type: text as text, a date,
+    ''' a number or a logical as such (not a date: NULL; not a number: 0), a missing value as NULL ("" in
+    ''' a text column).
     ''' </summary>
-    Public Function _VrniSqlVrednost(ByVal _objTip As Type, ByVal _objVrednost As Object) As String
-        If _objVrednost Is Nothing OrElse IsDBNull(_objVrednost) Then
-            Return IIf(_objTip Is GetType(String), "''", "NULL")
-        End If
+    Private Sub _DodajSqlVrednost(ByVal _objBaza As HDABase, ByVal _sIme As String, ByVal _objTip As Type, ByVal _objVrednost As Object)
+        Dim _bNi As Boolean = _objVrednost Is Nothing OrElse IsDBNull(_objVrednost)
         Select Case Type.GetTypeCode(_objTip)
             Case TypeCode.String, TypeCode.Char
-                Return "'" & _SqlNiz(_objVrednost) & "'"
+                If _bNi Then _objVrednost = ""
+                _objBaza._AddParameter(_sIme, "NVARCHAR", -1, _objVrednost.ToString)
             Case TypeCode.DateTime
-                If Not IsDate(_objVrednost) Then Return "NULL"
-                Return _PretvoriV_SQLDatum(CDate(_objVrednost))
+                If _bNi OrElse Not IsDate(_objVrednost) Then
+                    _objBaza._AddParameter(_sIme, "SMALLDATE", -1, DBNull.Value)
+                Else
+                    _objBaza._AddParameter(_sIme, "SMALLDATE", -1, CDate(_objVrednost))
+                End If
             Case TypeCode.Boolean
-                Return _PretvoriV_SQLBool(UCase(_objVrednost.ToString) = "TRUE" Or _objVrednost.ToString = "1")
+                If _bNi Then
+                    _objBaza._AddParameter(_sIme, "LOGICAL", -1, DBNull.Value)
+                Else
+                    _objBaza._AddParameter(_sIme, "LOGICAL", -1, UCase(_objVrednost.ToString) = "TRUE" Or _objVrednost.ToString = "1")
+                End If
             Case Else
-                If Not IsNumeric(_objVrednost) Then Return _PretvoriV_SQLDbl(0)
-                Return _PretvoriV_SQLDbl(CDbl(_objVrednost))
+                If _bNi Then
+                    _objBaza._AddParameter(_sIme, "DOUBLE", -1, DBNull.Value)
+                ElseIf IsNumeric(_objVrednost) Then
+                    _objBaza._AddParameter(_sIme, "DOUBLE", -1, CDbl(_objVrednost))
+                Else
+                    _objBaza._AddParameter(_sIme, "DOUBLE", -1, 0.0)
+                End If
         End Select
-    End Function
+    End Sub
+
+    ''' <summary>
+    ''' Makes _sSQL the command of _objBaza on the transaction _objTrans, with the document's number as
+    ''' @sStevilka.
+    ''' </summary>
+    Private Sub _UkazVTransakciji(ByVal _objBaza As HDABase, ByVal _objTrans As SqlClient.SqlTransaction, ByVal _sSQL As String, ByVal _sStevilka As String)
+        _objBaza._sSQL = _sSQL
+        _objBaza._InitializeCommand()
+        _objBaza._cobjComm.Transaction = _objTrans
+        _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
+    End Sub
 
     ''' <summary>
     ''' Saves the document in one transaction. A new document (STARNOV not "STAR") gets its number
@@ -187,16 +210,17 @@ Partial Module DokumentiModul
     ''' is in _sStevilkaDok and in STEVILKA1.
     ''' </summary>
     Public Function _Shrani_dokPaketno(ByVal _objDok As Dokumenti) As Boolean
-        Dim _aSQL As New List(Of String)
         Dim _objGlavaDT As New DataTable
         Dim _objPostavkeDB As New DataTable
+        Dim _aPolja As New List(Of HiText)
+        Dim _aStolpci As New List(Of DataColumn)
         Dim _sStevilka As String
         Dim _nZapobre As Integer
         Dim _bNov As Boolean
         Dim _sStolpci As String = "", _sVrednosti As String = "", _sSet As String = ""
-        Dim _sVrednost As String
         Dim _nZapSt As Integer
         Dim _bPrazna As Boolean
+        Dim _objTrans As SqlClient.SqlTransaction
         Try
             With _objDok
                 ' A line that holds nothing is none (Mono's grid puts one into the table when its row for a
@@ -225,42 +249,67 @@ Partial Module DokumentiModul
                     _sStevilka = ._sStevilkaDok
                 End If
 
+                ' The header columns take the parameters @p0, @p1 ... in the order of _aPolja, the line
+                ' columns in the order of _aStolpci.
                 For Each _objPolje As HiText In _objDok.Controls.Find("HiText", True)
                     ' The number, year, counter and lock are the program's, not the user's.
                     If _objGlavaDT.Columns.Contains(_objPolje._sDataField) And
                        InStr(";STEVILKA;LETO;ZAPOBRE;UPORABNIK;", ";" & UCase(_objPolje._sDataField) & ";") = 0 Then
-                        _sVrednost = _VrniSqlVrednost(_objGlavaDT.Columns(_objPolje._sDataField).DataType, _objPolje._Vsebina)
                         _sStolpci &= ", " & _objPolje._sDataField
-                        _sVrednosti &= ", " & _sVrednost
-                        _sSet &= IIf(_sSet = "", "", ", ") & _objPolje._sDataField & "=" & _sVrednost
+                        _sVrednosti &= ", @p" & _aPolja.Count
+                        _sSet &= IIf(_sSet = "", "", ", ") & _objPolje._sDataField & "=@p" & _aPolja.Count
+                        _aPolja.Add(_objPolje)
                     End If
                 Next
-
-                If _bNov Then
-                    _aSQL.Add("INSERT INTO " & ._sTabelaGlava & " (STEVILKA, LETO, ZAPOBRE, UPORABNIK" & _sStolpci & ") VALUES ('" &
-                              _SqlNiz(_sStevilka) & "', " & CLng(Val(_gsLetoKnjizenja)) & ", " & _nZapobre & ", ''" & _sVrednosti & ")")
-                Else
-                    If _sSet <> "" Then _aSQL.Add("UPDATE " & ._sTabelaGlava & " SET " & _sSet & " WHERE STEVILKA='" & _SqlNiz(_sStevilka) & "'")
-                    _aSQL.Add("DELETE FROM " & ._sTabelaPostavke & " WHERE STEVILKA='" & _SqlNiz(_sStevilka) & "'")
-                End If
-
-                _nZapSt = 0
-                For Each _objVrstica As DataRow In ._objPostavkeDT.Rows
-                    If _objVrstica.RowState = DataRowState.Deleted Or _objVrstica.RowState = DataRowState.Detached Then Continue For
-                    _nZapSt += 1
-                    _sStolpci = "STEVILKA, ZAP_ST"
-                    _sVrednosti = "'" & _SqlNiz(_sStevilka) & "', " & _nZapSt
-                    For Each _objStolpec As DataColumn In _objPostavkeDB.Columns
-                        If InStr(";STEVILKA;ZAP_ST;", ";" & UCase(_objStolpec.ColumnName) & ";") = 0 And ._objPostavkeDT.Columns.Contains(_objStolpec.ColumnName) Then
-                            _sStolpci &= ", " & _objStolpec.ColumnName
-                            _sVrednosti &= ", " & _VrniSqlVrednost(_objStolpec.DataType, _objVrstica(_objStolpec.ColumnName))
-                        End If
-                    Next
-                    _aSQL.Add("INSERT INTO " & ._sTabelaPostavke & " (" & _sStolpci & ") VALUES (" & _sVrednosti & ")")
+                For Each _objStolpec As DataColumn In _objPostavkeDB.Columns
+                    If InStr(";STEVILKA;ZAP_ST;", ";" & UCase(_objStolpec.ColumnName) & ";") = 0 And ._objPostavkeDT.Columns.Contains(_objStolpec.ColumnName) Then _aStolpci.Add(_objStolpec)
                 Next
 
                 Using _objBaza As New HDABase("P", 120)
-                    If Not _objBaza._ExecuteSqlTransaction(_aSQL.ToArray()) Then Return False
+                    _objBaza._OpenConnection()
+                    _objTrans = AppVars._objConnBazaSQL.BeginTransaction(IsolationLevel.ReadCommitted)
+                    Try
+                        If _bNov Then
+                            _UkazVTransakciji(_objBaza, _objTrans, "INSERT INTO " & ._sTabelaGlava & " (STEVILKA, LETO, ZAPOBRE, UPORABNIK" & _sStolpci & ") VALUES (@sStevilka, @nLeto, @nZapobre, ''" & _sVrednosti & ")", _sStevilka)
+                            _objBaza._AddParameter("@nLeto", "BIGINT", -1, CLng(Val(_gsLetoKnjizenja)))
+                            _objBaza._AddParameter("@nZapobre", "BIGINT", -1, CLng(_nZapobre))
+                        ElseIf _sSet <> "" Then
+                            _UkazVTransakciji(_objBaza, _objTrans, "UPDATE " & ._sTabelaGlava & " SET " & _sSet & " WHERE STEVILKA=@sStevilka", _sStevilka)
+                        End If
+                        If _bNov Or _sSet <> "" Then
+                            For _i As Integer = 0 To _aPolja.Count - 1
+                                _DodajSqlVrednost(_objBaza, "@p" & _i, _objGlavaDT.Columns(_aPolja(_i)._sDataField).DataType, _aPolja(_i)._Vsebina)
+                            Next
+                            _objBaza._cobjComm.ExecuteNonQuery()
+                        End If
+                        If Not _bNov Then
+                            _UkazVTransakciji(_objBaza, _objTrans, "DELETE FROM " & ._sTabelaPostavke & " WHERE STEVILKA=@sStevilka", _sStevilka)
+                            _objBaza._cobjComm.ExecuteNonQuery()
+                        End If
+
+                        _sStolpci = "STEVILKA, ZAP_ST"
+                        _sVrednosti = "@sStevilka, @nZapSt"
+                        For _i As Integer = 0 To _aStolpci.Count - 1
+                            _sStolpci &= ", " & _aStolpci(_i).ColumnName
+                            _sVrednosti &= ", @p" & _i
+                        Next
+                        _nZapSt = 0
+                        For Each _objVrstica As DataRow In ._objPostavkeDT.Rows
+                            If _objVrstica.RowState = DataRowState.Deleted Or _objVrstica.RowState = DataRowState.Detached Then Continue For
+                            _nZapSt += 1
+                            _UkazVTransakciji(_objBaza, _objTrans, "INSERT INTO " & ._sTabelaPostavke & " (" & _sStolpci & ") VALUES (" & _sVrednosti & ")", _sStevilka)
+                            _objBaza._AddParameter("@nZapSt", "BIGINT", -1, CLng(_nZapSt))
+                            For _i As Integer = 0 To _aStolpci.Count - 1
+                                _DodajSqlVrednost(_objBaza, "@p" & _i, _aStolpci(_i).DataType, _objVrstica(_aStolpci(_i).ColumnName))
+                            Next
+                            _objBaza._cobjComm.ExecuteNonQuery()
+                        Next
+                        _objTrans.Commit()
+                    Catch ex As Exception
+                        _objTrans.Rollback()
+                        HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
+                        Return False
+                    End Try
                 End Using
 
                 ._sStevilkaDok = _sStevilka
