@@ -120,7 +120,7 @@ Partial Class DokumentIzbTisk
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(68, 16)
         Me.Label2.TabIndex = 5
-        Me.Label2.Text = "Tiskalnik:"
+        Me.Label2.Text = "Tisklanik:"
         '
         'NumericUpDown1
         '

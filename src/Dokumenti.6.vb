@@ -62,9 +62,8 @@ Partial Public Class Dokumenti
                         ' The search conditions are added with a leading " and", so _sWhereSeznam
                         ' must already hold a WHERE clause with at least one condition.
                         sWhereFind = _sWhereSeznam
-                        ' An empty year box adds no year filter for F, I and J either.
                         If _sDokOznaka = "F" Or _sDokOznaka = "I" Or _sDokOznaka = "J" Then
-                            If _objLetoKnjTextBox.Text <> "" Then sWhereFind &= " and A.leto =" & Val(_objLetoKnjTextBox.Text)
+                            sWhereFind &= " and A.leto =" & Val(_objLetoKnjTextBox.Text)
                         Else
                             ' L never gets a year filter. Other types get one only when the year
                             ' box has text.

@@ -19,7 +19,7 @@ Partial Module DokumentiModul
         ' it was.
         If _gsUporabnik = "" Then
             _MojMsg("Kot uporabnik nimaš pravic za VNOS DOKUMENTOV!",
-                    "Opozorilo", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
+                    "Opozorilo", MessageBoxButtons.OK, MessageBoxIcon.Information, CType(16, MessageBoxDefaultButton), "", "")
             Exit Sub
         End If
 
