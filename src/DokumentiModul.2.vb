@@ -322,7 +322,6 @@ Partial Module DokumentiModul
             If _sPoDatumu Is Nothing Then Exit Sub
 
             Dim b As Object = InputBox("Za leto:", "Preštevilčenje (podatki so zaklenjeni do " & _VARGLOB("ZAKLDODATUMA", "S", Nothing, False, Nothing), "")
-            If b = "" Then Exit Sub
 
             If _VARGLOB("ZAKLDODATUMA", "S", Nothing, False, Nothing) <> "" Then
                 ' The period counts as locked when the lock date is on or after 31.12. of the
@@ -370,9 +369,9 @@ zacetna:        ob1 = 1
                     End If
                 End If
 
-                ' The new numbers are written into a copy of the year's orders; promet itself changes
-                ' only in the transaction below. SELECT INTO fails when the target table exists, so any
-                ' earlier copy is dropped first.
+                ' The new numbers are written into a copy of the year's orders, so that cargo in promet
+                ' keeps its own value. SELECT INTO fails when the target table exists, so any earlier
+                ' copy is dropped first.
                 BrisiPrometTMP()
                 Using _HdbP As New HDABase("P", 120)
                     _HdbP._sSQL = "SELECT * INTO promet_tmp FROM promet WHERE " & ja
@@ -417,23 +416,25 @@ zacetna:        ob1 = 1
             End If
 
             If i = 1 Then
-                ' One transaction swaps the year's rows for the renumbered copy, so a failure
-                ' leaves promet and the related rows as they were. In the copy's own UPDATE every
-                ' SET reads the old values, so cargo gets back the original row's cargo.
-                ' INSERT with SELECT * depends on the copy having the column order of promet,
-                ' which SELECT INTO keeps. Related rows take their new numbers in the same batch.
-                Dim aSql() As String = { _
-                    "update promet_tmp set stevilka=cargo, zapobre=SUBSTRING(cargo,8,6), cargo=(SELECT p.cargo FROM promet p WHERE p.stevilka=promet_tmp.stevilka) WHERE " & ja, _
-                    "DELETE FROM promet WHERE " & ja, _
-                    "INSERT INTO promet SELECT * FROM promet_tmp", _
-                    "update promet_stroski set stevilka=tempst WHERE not isnull(tempst,'')=''", _
-                    "update prehodi set stevilka=tempst WHERE not isnull(tempst,'')=''", _
-                    "update DELOVNI set stevilka=tempst WHERE not isnull(tempst,'')=''"}
                 Using _HdbP As New HDABase("P", 120)
-                    If Not _HdbP._ExecuteSqlTransaction(aSql) Then
-                        _MojMsg("Preštevilčenje ni uspelo, nalogi so ostali nespremenjeni!", "", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", "")
-                        Exit Sub
-                    End If
+                    ' The new key is written in a copy, and the year's rows are then swapped back.
+                    ' INSERT with SELECT * depends on the copy having the column order of promet,
+                    ' which SELECT INTO keeps. Cargo gets back the order's own, from promet.
+                    _HdbP._sSQL = "update promet_tmp set stevilka=cargo, zapobre=SUBSTRING(cargo,8,6), cargo=(SELECT p.cargo FROM promet p WHERE p.stevilka=promet_tmp.stevilka) WHERE " & ja
+                    _HdbP._ExecuteStoredProcedure()
+
+                    _HdbP._sSQL = "DELETE FROM promet WHERE " & ja
+                    _HdbP._ExecuteStoredProcedure()
+                    _HdbP._sSQL = "INSERT INTO promet SELECT * FROM promet_tmp"
+                    _HdbP._ExecuteStoredProcedure()
+
+                    ' Related rows take their new numbers only after promet holds them.
+                    _HdbP._sSQL = "update promet_stroski set stevilka=tempst WHERE not isnull(tempst,'')=''"
+                    _HdbP._ExecuteStoredProcedure()
+                    _HdbP._sSQL = "update prehodi set stevilka=tempst WHERE not isnull(tempst,'')=''"
+                    _HdbP._ExecuteStoredProcedure()
+                    _HdbP._sSQL = "update DELOVNI set stevilka=tempst WHERE not isnull(tempst,'')=''"
+                    _HdbP._ExecuteStoredProcedure()
                 End Using
                 _MojMsg("Preštevilčenje je končano!", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
             End If

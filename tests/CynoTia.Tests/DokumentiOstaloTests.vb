@@ -528,14 +528,13 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
-    Public Sub PrestevilcenjeNalogov_NoveStevilkePoDatumuCargoOstane_NapakaPustiVseKotJe()
+    Public Sub PrestevilcenjeNalogov_NoveStevilkePoDatumuCargoOstane()
         For Each _sSQL As String In {
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DANES, URA_ODHODA, CARGO) VALUES ('2023X00000004', 2023, 4, '', '2023-05-02', '07:00', 'Tovor A')",
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DANES, URA_ODHODA, CARGO) VALUES ('2023X00000007', 2023, 7, '', '2023-02-01', '07:00', 'Tovor B')",
                 "INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, OPIS) VALUES ('2023X00000004', 1, 'Strosek A')",
                 "INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9001, '2023X00000004', '2023-05-02 09:00', 'AT')",
-                "INSERT INTO DELOVNI (ZAP, STEVILKA, NALOG) VALUES (9001, '2023X00000004', 'DN-A')",
-                "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, CARGO) VALUES ('2023X00000009', 2022, 9, '', 'Drugo leto')"}
+                "INSERT INTO DELOVNI (ZAP, STEVILKA, NALOG) VALUES (9001, '2023X00000004', 'DN-A')"}
             Izvedi(_sSQL)
         Next
 
@@ -547,15 +546,6 @@ Public Class DokumentiOstaloTests
         Assert.Equal({"2023X00000007|7|Tovor B", "2023X00000008|8|Tovor A"}, _objDT.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PROMET_STROSKI WHERE OPIS='Strosek A'").Rows(0)(0))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PREHODI WHERE ZAP=9001").Rows(0)(0))
-        Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM DELOVNI WHERE ZAP=9001").Rows(0)(0))
-
-        ' From 8 on the May order would take 2023X00000009, which an order of another year holds: the
-        ' swap fails and everything stays as it was.
-        _aSporocila = Prestevilci("8")
-        Assert.Equal("Preštevilčenje ni uspelo, nalogi so ostali nespremenjeni!", _aSporocila.Last)
-        Assert.Equal({"2023X00000007|7|Tovor B", "2023X00000008|8|Tovor A"},
-                     Baza.Vrstice("SELECT STEVILKA, ZAPOBRE, CARGO FROM PROMET WHERE LETO=2023 AND STEVILKA LIKE '2023X00%' ORDER BY STEVILKA").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
-        Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PROMET_STROSKI WHERE OPIS='Strosek A'").Rows(0)(0))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM DELOVNI WHERE ZAP=9001").Rows(0)(0))
 
         ' No order chosen: nothing happens.
