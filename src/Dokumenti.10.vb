@@ -164,10 +164,6 @@ Partial Public Class Dokumenti
     End Sub
 
 #Region "Akontacije"
-    Private Sub Dokumenti_Load_Akontacije(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        _objAkontacDGV.DataSource = _objAkontacBindingSource
-    End Sub
-
     ''' <summary>
     ''' Vsota akontacij po valutah v _objSumAKONTACIJE, ob vsaki spremembi seznama akontacij.
     ''' </summary>

@@ -65,6 +65,8 @@ Partial Public Class Dokumenti
         PictureBox2.Image = My.Resources.OpenSelectedItemHS
         PictureBox2.Visible = False
         Label11.Text = ""
+        ' The advances grid (shown by Plačila) shows the advances of the open order.
+        _objAkontacDGV.DataSource = _objAkontacBindingSource
     End Sub
 
     ''' <summary>
