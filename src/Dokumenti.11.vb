@@ -34,6 +34,8 @@ Partial Public Class Dokumenti
         End Using
         _objPostavkeBindingSource.DataSource = _objPostavkeDT
         _objPostavkeDGV.DataSource = _objPostavkeBindingSource
+        ' The lines' navigator (moves, Excel) shows beside the lines grid; the designer hides it.
+        _objPostavkeBindingNav.Visible = True
 
         _objFormaVrstica._objFormaDok = Me
         _objFormaVrstica._sDicTabela = _sDicTabela
@@ -63,6 +65,8 @@ Partial Public Class Dokumenti
         PictureBox2.Image = My.Resources.OpenSelectedItemHS
         PictureBox2.Visible = False
         Label11.Text = ""
+        ' The advances grid (shown by Plačila) shows the advances of the open order.
+        _objAkontacDGV.DataSource = _objAkontacBindingSource
     End Sub
 
     ''' <summary>
@@ -74,6 +78,8 @@ Partial Public Class Dokumenti
         Try
             If _sObrEnotaDok <> "" Then _sObrEnota = _sObrEnotaDok
             _sStevilkaDok = _sStevilka
+            ' The crossings read by "Prehodi" belong to the document open before; a settlement reads its own.
+            _objPrehodiDT = Nothing
             _VAR("STEVILKA1", Me, _sStevilka)
             _VAR("STARNOV", Me, IIf(_sStevilka = "", "NOV", "STAR"))
             If _VrniHitext("OBRENOTAOP", Me) IsNot Nothing Then
@@ -158,8 +164,10 @@ Partial Public Class Dokumenti
     ''' Fills the lines (in ZAP_ST order) and the advances of the document _sStevilka.
     ''' </summary>
     Private Sub _NaloziPostavke(ByVal _sStevilka As String)
-        ' The grid lets go of the lines (and of a line it has begun) while they are read again.
-        _objPostavkeBindingSource.CancelEdit()
+        ' The grid lets go of the lines while they are read again (bound, Mono's grid moves onto its row
+        ' for a new line as the first line arrives, and begins a line there), after it has dropped a line
+        ' it began.
+        _OpustiZacetoPostavko()
         _objPostavkeDGV.DataSource = Nothing
         _objPostavkeDT.Clear()
         Using _objBaza As New HDABase("P", 120)
@@ -184,6 +192,25 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
+    ''' Drops a line the grid has begun with nothing entered, so that the grid shows again the lines of
+    ''' the table and its row for a new line. Mono's grid begins such a line as soon as its row for a new
+    ''' line becomes current and ends it only through its own CancelEdit, which begins the next one at
+    ''' once unless the grid is being bound; a line dropped by a change of the table leaves the grid
+    ''' drawing its last line as the row for a new line. So the grid is put on its last row and bound
+    ''' anew (a binding context of its own), which drops the line and begins none.
+    ''' </summary>
+    Friend Sub _OpustiZacetoPostavko()
+        If _objPostavkeDGV.Rows.Count = _objPostavkeBindingSource.Count + 1 And _objPostavkeBindingSource.Count = _objPostavkeDT.Select().Length Then Exit Sub
+        For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
+            If _objStolpec.Visible Then
+                _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
+                _objPostavkeDGV.BindingContext = New BindingContext
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The code descriptions of the header fields with a code list, for a document read from the
     ''' database: a field fills its description itself only when a code is typed or picked.
     ''' </summary>
@@ -199,6 +226,32 @@ Partial Public Class Dokumenti
                 _objPolje._OpisSifre = JeNul(_objBaza._cobjComm.ExecuteScalar(), "").ToString
             End Using
         Next
+    End Sub
+
+    ''' <summary>
+    ''' "Briši": after the user confirms, deletes the open document, its header row and its lines, and
+    ''' the form is on a new document.
+    ''' </summary>
+    Friend Sub _BrisiDokument()
+        Try
+            If _MojMsg("ALI RES ŽELIŠ IZBRISATI DOKUMENT " & _sStevilkaDok & "?", "Briši", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, _sStevilkaDok, "") <> Windows.Forms.DialogResult.Yes Then Exit Sub
+            Using _objBaza As New HDABase("P", 120)
+                _objBaza._OpenConnection()
+                For Each _sTabela As String In New String() {_sTabelaPostavke, _sTabelaGlava}
+                    _objBaza._sSQL = "DELETE FROM " & _sTabela & " WHERE STEVILKA=@sStevilka"
+                    _objBaza._InitializeCommand()
+                    _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilkaDok)
+                    _objBaza._cobjComm.ExecuteNonQuery()
+                Next
+            End Using
+            _OpustiZacetoPostavko()
+            _objPostavkeDT.Clear()
+            _objAkontacDT.Clear()
+            _Pocisti_Hitext(Me)
+            _Init_PoljaDokument("", "")
+        Catch ex As Exception
+            _HisLog(ex.Message & "/" & ex.ToString, False)
+        End Try
     End Sub
 
     ''' <summary>

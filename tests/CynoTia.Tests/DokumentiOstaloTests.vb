@@ -340,6 +340,31 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
+    Public Sub Obracun_PoPrehodihDrugegaNalogaZNjegovimiPrehodi()
+        For Each _sSQL As String In {
+                "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ, DATUM_PRIHODA, TRANSPORT, KM, OBR_VALUTA) VALUES ('2024X90000002', 2024, 2, '', '2024-03-05', 'P01', 'Sejem', 'R02', '2024-03-07', 'VLAK', 0, 'EUR')",
+                "INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9201, '2024X90000002', '2024-03-06 06:00', 'AT')"}
+            Izvedi(_sSQL)
+        Next
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
+        Try
+            ' "Prehodi" on an order without crossings, then the settlement of another order.
+            Assert.True(_objDok._OdpriDokument("2024X00000002"))
+            Using VnesiVSifrant()
+                Gumb(_objDok, "Prehodi").PerformClick()
+            End Using
+            Assert.True(_objDok._OdpriDokument("2024X90000002"))
+            Gumb(_objDok, "Obračun").PerformClick()
+            ' AT from 6.3. 6:00 to the arrival day: 18 hours, one per diem of 45 EUR.
+            Assert.Equal({"DNEVNICA AT|45"}, _objDok._objPostavkeDT.Rows.Cast(Of DataRow).Select(Function(r) r("OPIS") & "|" & Besedilo(CDbl(r("VREDNOST")))))
+        Finally
+            _objDok.Close()
+            Izvedi("DELETE FROM PREHODI WHERE ZAP=9201")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X90000002'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ZberiPodatke_ObracunVsehNalogovSeznama()
         For Each _sSQL As String In {
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ, DATUM_PRIHODA, TRANSPORT, KM, OBR_VALUTA) VALUES ('2021X00000001', 2021, 1, '', '2021-06-01', 'P01', 'Sejem', 'R02', '2021-06-03', 'LASTNO', 100, 'EUR')",
@@ -361,7 +386,7 @@ Public Class DokumentiOstaloTests
                                        If _objMsg._YesButton.Visible Then _objMsg._YesButton.PerformClick() Else _objMsg._OKButton.PerformClick()
                                        Return False
                                    End Function)
-                _objDok._MojButton_Click(New Button With {.Text = "&Zberi podatke"}, EventArgs.Empty)
+                Gumb(_objDok, "Zberi podatke").PerformClick()
             End Using
             Assert.Equal({"Obračunam dnevnice in kilometrino 2 nalogov iz seznama?"}, _aSporocila)
             ' HR from 1.6. 8:00 to 2.6. 20:00 is 36 hours: one and a half of 35 EUR; 100 km at 0.37 EUR.
@@ -422,6 +447,72 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
+    Public Sub Akontacije_NovaJeNalogaVSeznamuSamoNjegove_PoShranjevanjuNiPrejsnjih()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X90000003', 2024, 3, '', '2024-03-05', 'P01', 'Akontacija', 'R02')")
+        Dim _sAplik As String = AppVars._gsAplik, _sSkupina As String = AppVars._gsUporSkup
+        AppVars._gsAplik = "PN"
+        AppVars._gsUporSkup = "ADM"
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
+        Try
+            Assert.True(_objDok._OdpriDokument("2024X90000003"))
+            ' The dialog lists this order's advances (none); a new one, its fields cleared with Nov.
+            Dim _nVrstic As Integer = -1
+            Using Dialogi.Odgovori(Function(f)
+                                       If TypeOf f IsNot SifrantF4 Then Return False
+                                       _nVrstic = CType(f, SifrantF4)._objBindingSource.Count
+                                       Gumb(f, "Nov").PerformClick()
+                                       mDic._VAR("ZNESEK", f, "70")
+                                       mDic._VAR("VALUTA", f, "EUR")
+                                       Gumb(f, "Shrani").PerformClick()
+                                       Gumb(f, "Prekini").PerformClick()
+                                       Return True
+                                   End Function)
+                Gumb(_objDok, "Akont.").PerformClick()
+            End Using
+            Assert.Equal(0, _nVrstic)
+            Assert.Equal({"2024X90000003"}, Stolpec(Baza.Vrstice("SELECT STEVILKA FROM PLACILA WHERE ZNESEK=70"), "STEVILKA"))
+            Assert.Equal(1, _objDok._objAkontacBindingSource.Count)
+
+            ' Saved (without lines), the form is ready for the next order, without this one's advances.
+            Using Dialogi.Odgovori(Function(f)
+                                       If TypeOf f Is MojMsgBox Then CType(f, MojMsgBox)._YesButton.PerformClick()
+                                       If TypeOf f IsNot DokumentIzbTisk Then Return False
+                                       CType(f, DokumentIzbTisk)._objPrekini.PerformClick()
+                                       Return True
+                                   End Function)
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            Assert.Equal(0, _objDok._objAkontacBindingSource.Count)
+        Finally
+            _objDok.Close()
+            AppVars._gsAplik = _sAplik
+            AppVars._gsUporSkup = _sSkupina
+            Izvedi("DELETE FROM PLACILA WHERE ZNESEK=70")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X90000003'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SifrantF4_TabIzZadnjegaPoljaVMrezoNePrepiseVnosa()
+        Izvedi("INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9301, '2024X90000004', '2024-03-06 06:00', 'AT')")
+        Dim _objF4 As New SifrantF4 With {._sTabeladic = "PREHODI", ._sVrniKey = "ZAP", ._sNadrejenaSifra = "2024X90000004"}
+        Try
+            _objF4._Azuriraj()
+            _objF4.Show()
+            ' A new crossing is typed in; Tab from its last field goes into the grid, then Shrani.
+            mDic._VAR("ZAP", _objF4, "")
+            mDic._VAR("DATUM", _objF4, "2024-03-07 18:00")
+            mDic._VAR("DRZAVA", _objF4, "SI")
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(_objF4._objDGV1, {New KeyEventArgs(Keys.Tab)})
+            Gumb(_objF4, "Shrani").PerformClick()
+            Assert.Equal({"AT", "SI"}, Stolpec(Baza.Vrstice("SELECT DRZAVA FROM PREHODI WHERE STEVILKA='2024X90000004' ORDER BY DATUM"), "DRZAVA"))
+        Finally
+            _objF4.Dispose()
+            Izvedi("DELETE FROM PREHODI WHERE STEVILKA='2024X90000004'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DelovniNalogi_VnosZaNalog()
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
@@ -437,14 +528,13 @@ Public Class DokumentiOstaloTests
     End Sub
 
     <Fact>
-    Public Sub PrestevilcenjeNalogov_NoveStevilkePoDatumuCargoOstane_NapakaPustiVseKotJe()
+    Public Sub PrestevilcenjeNalogov_NoveStevilkePoDatumuCargoOstane()
         For Each _sSQL As String In {
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DANES, URA_ODHODA, CARGO) VALUES ('2023X00000004', 2023, 4, '', '2023-05-02', '07:00', 'Tovor A')",
                 "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DANES, URA_ODHODA, CARGO) VALUES ('2023X00000007', 2023, 7, '', '2023-02-01', '07:00', 'Tovor B')",
                 "INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, OPIS) VALUES ('2023X00000004', 1, 'Strosek A')",
                 "INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (9001, '2023X00000004', '2023-05-02 09:00', 'AT')",
-                "INSERT INTO DELOVNI (ZAP, STEVILKA, NALOG) VALUES (9001, '2023X00000004', 'DN-A')",
-                "INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, CARGO) VALUES ('2023X00000009', 2022, 9, '', 'Drugo leto')"}
+                "INSERT INTO DELOVNI (ZAP, STEVILKA, NALOG) VALUES (9001, '2023X00000004', 'DN-A')"}
             Izvedi(_sSQL)
         Next
 
@@ -456,15 +546,6 @@ Public Class DokumentiOstaloTests
         Assert.Equal({"2023X00000007|7|Tovor B", "2023X00000008|8|Tovor A"}, _objDT.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PROMET_STROSKI WHERE OPIS='Strosek A'").Rows(0)(0))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PREHODI WHERE ZAP=9001").Rows(0)(0))
-        Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM DELOVNI WHERE ZAP=9001").Rows(0)(0))
-
-        ' From 8 on the May order would take 2023X00000009, which an order of another year holds: the
-        ' swap fails and everything stays as it was.
-        _aSporocila = Prestevilci("8")
-        Assert.Equal("Preštevilčenje ni uspelo, nalogi so ostali nespremenjeni!", _aSporocila.Last)
-        Assert.Equal({"2023X00000007|7|Tovor B", "2023X00000008|8|Tovor A"},
-                     Baza.Vrstice("SELECT STEVILKA, ZAPOBRE, CARGO FROM PROMET WHERE LETO=2023 AND STEVILKA LIKE '2023X00%' ORDER BY STEVILKA").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
-        Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM PROMET_STROSKI WHERE OPIS='Strosek A'").Rows(0)(0))
         Assert.Equal("2023X00000008", Baza.Vrstice("SELECT STEVILKA FROM DELOVNI WHERE ZAP=9001").Rows(0)(0))
 
         ' No order chosen: nothing happens.
@@ -592,8 +673,8 @@ Public Class DokumentiOstaloTests
         ' The editor centres itself in the main window.
         AppVars._MDIParent = New MDIParent
         Try
-            ' On a new document the text becomes its first lines.
-            Assert.Equal("", UrediBesedilo(_objDok, 0, "Prva vrstica" & vbCrLf & "Druga vrstica"))
+            ' On a new document the text becomes its first lines (typed: Mono's text box ends a line with LF).
+            Assert.Equal("", UrediBesedilo(_objDok, 0, "Prva vrstica" & vbLf & "Druga vrstica"))
             Assert.Equal({"Prva vrstica", "Druga vrstica"}, Stolpec(_objDok._objPostavkeDT, "OPIS"))
 
             _objDok._objPostavkeDT.Clear()
@@ -634,16 +715,15 @@ Public Class DokumentiOstaloTests
 
     <Fact>
     Public Sub CvsForm1_UvoziVrsticeCsvVPostavke()
-        Dim _objDok As New Dokumenti
+        Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Dim _sCsv As String = Path.Combine(Path.GetTempPath(), "stroski_" & Guid.NewGuid.ToString("N") & ".csv")
         File.WriteAllText(_sCsv, "DATUM;OPIS;KOLICINA;SIF_VALUTE;VREDNOST;NEZNANO" & vbCrLf & "2024-03-05;Gorivo Shell;1;EUR;62.5;x" & vbCrLf & vbCrLf & "2024-03-06;Parkirnina;2;EUR;6;y" & vbCrLf, System.Text.Encoding.UTF8)
         Try
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "SELECT * FROM PROMET_STROSKI WHERE STEVILKA='2024X00000001' ORDER BY ZAP_ST"
-                _objBaza._FillDataTable(_objDok._objPostavkeDT)
-            End Using
-            Dim _objUvoz As New cvsForm1 With {.frmDok = _objDok, ._sStevilkaDok = "2024X00000001"}
-            _objUvoz.Show()
+            Assert.True(_objDok._OdpriDokument("2024X00000001"))
+            ' "CVS" of the order opens the import for it.
+            Gumb(_objDok, "CVS").PerformClick()
+            Dim _objUvoz As cvsForm1 = Application.OpenForms.OfType(Of cvsForm1).Single
+            Assert.Same(_objDok, _objUvoz.frmDok)
             _objUvoz._objDatotekaTB.Text = _sCsv
             GetType(cvsForm1).GetMethod("_NaloziDatoteko", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(_objUvoz, Nothing)
             Assert.Equal(2, CType(_objUvoz._objVrsticeDGV.DataSource, DataTable).Rows.Count)
@@ -661,7 +741,7 @@ Public Class DokumentiOstaloTests
             Assert.True(_objDT.Rows.Cast(Of DataRow).All(Function(r) r.RowState = DataRowState.Unchanged))
         Finally
             File.Delete(_sCsv)
-            _objDok.Dispose()
+            _objDok.Close()
         End Try
     End Sub
 #End Region

@@ -248,6 +248,8 @@ Public Class DokumentiTests
         Assert.Equal(1, _objGlava.Rows.Count)
         Assert.Equal("2024|" & (_nZadnji + 1) & "||P03|Obisk sejma|R04", String.Join("|", _objGlava.Rows(0).ItemArray.Take(6)))
         Assert.Equal(#6/3/2024#, CDate(_objGlava.Rows(0)("DATUM")))
+        ' Issued today.
+        Assert.Equal(Today, CDate(Vrednost("SELECT DANES FROM PROMET WHERE STEVILKA='" & _sStevilka & "'")))
         Assert.Equal({"1|      2|Cestnina|2|3.5|7", "2|      4|Hotel Gradec|1|95|95"},
                      Baza.Vrstice("SELECT ZAP_ST, STROSEK, OPIS, KOLICINA, CENA, VREDNOST FROM PROMET_STROSKI WHERE STEVILKA='" & _sStevilka & "' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
 
@@ -281,6 +283,34 @@ Public Class DokumentiTests
 
         Assert.Equal("Servis in meritve||2", Besedilo(Baza.Vrstice("SELECT NALOGA, UPORABNIK, ZAPOBRE FROM PROMET WHERE STEVILKA='2024X00000002'").Rows(0)))
         Assert.Equal("1|3|9", Besedilo(Baza.Vrstice("SELECT COUNT(*), MAX(KOLICINA), MAX(VREDNOST) FROM PROMET_STROSKI WHERE STEVILKA='2024X00000002'").Rows(0)))
+    End Sub
+
+    <Fact>
+    Public Sub Promet_PoShranjevanjuZnovaOdprtNalogKazeSvojeVrstice()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X80000001', 2024, 1, '', '2024-06-10', 'P01', 'Ponovno odprt', 'R01')")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000001', 1, '2024-06-10', '      2', 'Parkirnina', 1, 5, 'EUR', 5)")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000001', 2, '2024-06-10', '      4', 'Hotel', 1, 80, 'EUR', 80)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            OdpriIzSeznama(_objDok, "2024X80000001")
+            ' A click on the row for a new line, then the save; the order is opened again.
+            Vrstica(_objDok, -1)
+            Using Odgovarjaj()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            OdpriIzSeznama(_objDok, "2024X80000001")
+
+            ' Its two lines and the row for a new line; the last line is edited, not added to.
+            Assert.Equal({"Parkirnina", "Hotel", ""}, _objDok._objPostavkeDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("OPIS").FormattedValue.ToString))
+            Using Odgovarjaj({"KOLICINA", 2})
+                Vrstica(_objDok, 1)
+                _objDok._objBTNUredi.PerformClick()
+            End Using
+            Assert.Equal({"5", "160"}, _objDok._objPostavkeDT.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("VREDNOST")).ToString("0.##", CultureInfo.InvariantCulture)))
+        Finally
+            Izvedi("DELETE FROM PROMET_STROSKI WHERE STEVILKA='2024X80000001'")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X80000001'")
+        End Try
     End Sub
 
     <Fact>
@@ -318,6 +348,36 @@ Public Class DokumentiTests
         Finally
             Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000001'")
             Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000001'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Postavke_NavigatorObMreziPremikaPoVrsticah()
+        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+        OdpriIzSeznama(_objDok, "2024D00000001")
+        Assert.True(_objDok._objPostavkeBindingNav.Visible)
+        _objDok.BindingNavigatorMoveNextItem1.PerformClick()
+        Assert.Equal(1, _objDok._objPostavkeBindingSource.Position)
+    End Sub
+
+    <Fact>
+    Public Sub Brisi_DokumentZVrsticamiIzBazeInFormaNaNovem()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000003', 2024, 3, '', '2024-05-08', 'Test brisanja')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000003")
+            Using Odgovarjaj()
+                Gumb(_objDok, "Briši").PerformClick()
+            End Using
+            Assert.Equal("ALI RES ŽELIŠ IZBRISATI DOKUMENT 2024D70000003?", _aSporocila.Last())
+            Assert.Equal(0, Baza.Vrstice("SELECT * FROM DOBAVNICA WHERE STEVILKA='2024D70000003'").Rows.Count)
+            Assert.Equal(0, Baza.Vrstice("SELECT * FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'").Rows.Count)
+            Assert.Equal("NOV|", mDic._VAR("STARNOV", _objDok) & "|" & mDic._VAR("STRANKA", _objDok))
+            Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000003'")
         End Try
     End Sub
 
@@ -368,6 +428,23 @@ Public Class DokumentiTests
             For Each _sStevilka As String In _aObstojece
                 Izvedi("DELETE FROM " & _sGlava & " WHERE STEVILKA='" & _sStevilka & "'")
             Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Shrani_VrsticaBrezVsebineNiPostavka()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000002', 2024, 2, '', '2024-05-07', 'Test prazne')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000002', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000002")
+            ' The row that Mono's grid puts into the table when its row for a new line becomes current.
+            _objDok._objPostavkeDT.Rows.Add()
+            Assert.True(DokumentiModul._Shrani_dokPaketno(_objDok))
+            Assert.Equal({"1|VIJAK-M8"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D70000002'").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000002'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000002'")
         End Try
     End Sub
 
