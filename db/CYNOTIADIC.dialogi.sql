@@ -81,7 +81,7 @@ INSERT INTO CS_TECAJCARINSKI (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [T
 ('F4_Button', 1, NULL, '&Shrani', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('F4_Button', 2, NULL, '&Prekini', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 GO
--- Document header settings (SplosnaRTF, ProdajaSplosna): a new SIFRA takes KONEC from glava; an advance invoice (its total looked up in NRACUN) gives the amount still to link; N_PREDPLACILO sums the prepayments (setting MIT).
+-- Document header settings (SplosnaRTF, ProdajaSplosna): a new SIFRA takes KONEC from glava; an advance invoice (its total looked up in NRACUN) gives the amount still to link; N_PREDPLACILO sums the prepayments (setting MIT); DOBAVNICA looks up a delivery note with its lines.
 CREATE TABLE GLAVA (
     [TIP] VARCHAR(40) NOT NULL, [ZAPST] INT NOT NULL DEFAULT 0,
     [OPIS] NVARCHAR(200) NULL, [DATAFIELD] NVARCHAR(400) NULL, [FORMULA] NVARCHAR(1000) NULL,
@@ -98,7 +98,7 @@ CREATE TABLE GLAVA (
 )
 GO
 INSERT INTO GLAVA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP], WIDTH, HEIGHT, SIRINAOPISA, MAXDOLZINA, NUMBERFORMAT, STEVDEC, DEFAULTVREDNOST, SIFRANT, VRNIPOLJE, VRNIOPIS, SIRINAOPISAPOLJA) VALUES
-('P_Forma', 0, NULL, 'Glava dokumenta', 0, 0, 0, 620, 360, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+('P_Forma', 0, NULL, 'Glava dokumenta', 0, 0, 0, 620, 390, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_HiText', 1, 'SIFRA', N'Šifra:', 0, 10, 2, 0, 0, 150, 10, '>', NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_HiText', 2, 'KONEC', 'Konec:', 0, 10, 3, 0, 0, 150, 10, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_HiText', 3, 'STAVANSA', N'Avansni račun:', 0, 10, 4, 0, 0, 150, 13, NULL, NULL, NULL, 'NRACUN', 'STEVILKA', 'ZNESEK', 100),
@@ -108,6 +108,7 @@ INSERT INTO GLAVA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, [LEFT], [TOP], WIDTH,
 ('P_HiText', 7, 'STAVANSA3', N'Avansni račun 3:', 0, 10, 8, 0, 0, 150, 13, NULL, NULL, NULL, 'NRACUN', 'STEVILKA', 'ZNESEK', 100),
 ('P_HiText', 8, 'ZNESEKPREDPL3', 'Znesek avansa 3:', 1, 10, 9, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),
 ('P_HiText', 9, 'N_PREDPLACILO', N'Predplačila:', 1, 10, 10, 0, 0, 150, 12, '#,##0.00', 2, NULL, NULL, NULL, NULL, NULL),
+('P_HiText', 10, 'DOBAVNICA', 'Dobavnica:', 0, 10, 11, 0, 0, 150, 13, NULL, NULL, NULL, 'DOBAVNICA', 'STEVILKA', 'STRANKA', 250),
 ('P_Button', 1, NULL, '&Shrani', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL),
 ('P_Button', 2, NULL, '&Prekini', 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 GO

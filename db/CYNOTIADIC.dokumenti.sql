@@ -202,6 +202,16 @@ INSERT INTO DOBAVNICA (TIP, ZAPST, OPIS, [LEFT], [TOP]) VALUES ('Dok_ButtonSez',
 GO
 INSERT INTO DOBAVNICA (TIP, ZAPST, OPIS, [LEFT], [TOP]) VALUES ('Dok_ButtonSez', 4, 'Tisk. &Skup.', 355, 9)
 GO
+-- The delivery notes as a code list (the Dobavnica field of GLAVA): the lookup lists them and shows the
+-- lines of the one chosen (SifrantF3All.NaloziListView) in the Dok_Stolpec columns below.
+INSERT INTO DOBAVNICA (TIP, ZAPST, OPIS, WIDTH, HEIGHT) VALUES ('F3_Forma', 0, 'Dobavnice', 560, 450)
+GO
+INSERT INTO DOBAVNICA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, WIDTH) VALUES ('F3_Stolpec', 1, 'STEVILKA', N'Številka', 0, 110)
+GO
+INSERT INTO DOBAVNICA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, WIDTH, NUMBERFORMAT) VALUES ('F3_Stolpec', 2, 'DATUM', 'Datum', 0, 80, 'dd.MM.yyyy')
+GO
+INSERT INTO DOBAVNICA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, WIDTH) VALUES ('F3_Stolpec', 3, 'STRANKA', 'Stranka', 0, 250)
+GO
 INSERT INTO DOBAVNICA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, WIDTH) VALUES ('Dok_Seznam', 1, 'STEVILKA', N'Številka', 0, 110)
 GO
 INSERT INTO DOBAVNICA (TIP, ZAPST, DATAFIELD, OPIS, ALIGNMENT, WIDTH) VALUES ('Dok_Seznam', 2, 'ZAPOBRE', N'Zap. št.', 1, 60)

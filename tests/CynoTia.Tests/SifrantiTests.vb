@@ -335,21 +335,28 @@ Public Class SifrantiTests
     ''' </summary>
     <Fact>
     Public Sub SifrantF3All_DobavnicaPokazeSvojeVrstice()
-        Using _objOdgovori = Odgovori(AddressOf Nepricakovano), _objF3 As New SifrantF3All
-            ' The dictionary of the invoices gives the grid its three columns.
-            _objF3._sSifrant = "DOBAVNICA"
-            _objF3._sSifrantDIC = "NRACUN"
-            _objF3._sSql = "SELECT STEVILKA, DATUM, 0 AS ZNESEK FROM DOBAVNICA ORDER BY STEVILKA"
-            _objF3.Show()
-            Sprozi(_objF3._objDGV1, "OnCellClick", New DataGridViewCellEventArgs(0, 0))
-            Dim _objSeznam As ListView = _objF3.ListView1
-            Assert.Equal("Zap.|Šifra|Naziv|EM|Količina|Cena|Vrednost", String.Join("|", _objSeznam.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text)))
-            Assert.Equal({"1|VIJAK-M8|Vijak M8x40|KOS|" & Format(200, "#,##0.00") & "|" & Format(0.12, "#,##0.0000") & "|" & Format(24, "#,##0.00"),
-                          "2|MATICA-M8|Matica M8|KOS|" & Format(200, "#,##0.00") & "|" & Format(0.05, "#,##0.0000") & "|" & Format(10, "#,##0.00"),
-                          "3||Dostava do 10. ure||" & Format(0, "#,##0.00") & "|" & Format(0, "#,##0.0000") & "|" & Format(0, "#,##0.00")},
-                         _objSeznam.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray())
-            _objF3.Close()
+        Dim _sStolpci As String = Nothing, _aVrstice() As String = Nothing
+        Using _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("GLAVA")
+            ' The Dobavnica field of the document header looks up the delivery notes.
+            Using Odgovori(Function(f)
+                               Dim _objF3 As SifrantF3All = TryCast(f, SifrantF3All)
+                               If _objF3 Is Nothing Then Return Nepricakovano(f)
+                               Sprozi(_objF3._objDGV1, "OnCellClick", New DataGridViewCellEventArgs(0, 0))
+                               Dim _objSeznam As ListView = _objF3.ListView1
+                               _sStolpci = String.Join("|", _objSeznam.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+                               _aVrstice = _objSeznam.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()
+                               Tipka(_objF3, Keys.Enter)
+                               Return True
+                           End Function)
+                Tipka(mDic._VrniHitext("DOBAVNICA", _objForma)._uTextBox, Keys.F3)
+            End Using
+            Assert.Equal("2024D00000001|Gradnje Kos d.o.o.", mDic._VAR("DOBAVNICA", _objForma) & "|" & mDic._VrniHitext("DOBAVNICA", _objForma)._OpisSifre)
         End Using
+        Assert.Equal("Zap.|Šifra|Naziv|EM|Količina|Cena|Vrednost", _sStolpci)
+        Assert.Equal({"1|VIJAK-M8|Vijak M8x40|KOS|" & Format(200, "#,##0.00") & "|" & Format(0.12, "#,##0.0000") & "|" & Format(24, "#,##0.00"),
+                      "2|MATICA-M8|Matica M8|KOS|" & Format(200, "#,##0.00") & "|" & Format(0.05, "#,##0.0000") & "|" & Format(10, "#,##0.00"),
+                      "3||Dostava do 10. ure||" & Format(0, "#,##0.00") & "|" & Format(0, "#,##0.0000") & "|" & Format(0, "#,##0.00")},
+                     _aVrstice)
     End Sub
 
 #End Region
