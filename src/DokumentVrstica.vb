@@ -178,14 +178,7 @@ Public Class DokumentVrstica
             Select Case UCase(_objPolje._sDataField)
                 Case "SIFRABLAGA"
                     If Trim(JeNul(_objPolje._Vsebina, "").ToString) = "" Or JeNul(_objPolje._Vsebina, "").ToString = JeNul(_objPolje._StaraVred, "").ToString Then Exit Sub
-                    Using _objBaza As New HDABase("P", 120)
-                        _objBaza._sSQL = "SELECT * FROM BLAGO WHERE SIFRABLAGA=@sSifra"
-                        _objBaza._OpenConnection()
-                        _objBaza._InitializeCommand()
-                        _objBaza._AddParameter("@sSifra", "VARCHAR", 30, _objPolje._Vsebina.ToString)
-                        _objBaza._InitializeDataAdapter()
-                        _objBaza._objDataAdap.Fill(_objBlagoDT)
-                    End Using
+                    _NapolniTabelo("P", "SELECT * FROM BLAGO WHERE SIFRABLAGA=@sSifra", _objBlagoDT, "@sSifra", "VARCHAR", 30, _objPolje._Vsebina.ToString)
                     If _objBlagoDT.Rows.Count = 0 Then Exit Sub
                     With _objBlagoDT.Rows(0)
                         _VAR("OPIS", Me, JeNul(.Item("NAZIV"), ""))

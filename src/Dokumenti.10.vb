@@ -17,14 +17,7 @@ Partial Public Class Dokumenti
         Try
             If _objPrehodi Is Nothing OrElse _objPrehodi.Select("STEVILKA<>'" & Replace(_sStevilkaDok & "", "'", "''") & "'").Length > 0 Then
                 _objPrehodi = New DataTable
-                Using _objBaza As New HDABase("P", 120)
-                    _objBaza._sSQL = "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM"
-                    _objBaza._OpenConnection()
-                    _objBaza._InitializeCommand()
-                    _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilkaDok & "")
-                    _objBaza._InitializeDataAdapter()
-                    _objBaza._objDataAdap.Fill(_objPrehodi)
-                End Using
+                _NapolniTabelo("P", "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM", _objPrehodi, "@STEVILKA", "VARCHAR", 13, _sStevilkaDok & "")
                 _objPrehodiDT = _objPrehodi
             End If
 

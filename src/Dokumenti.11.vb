@@ -122,13 +122,8 @@ Partial Public Class Dokumenti
                 _objBaza._AddParameter("@sUporabnik", "VARCHAR", 20, _gsUporabnik)
                 _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
                 _objBaza._cobjComm.ExecuteNonQuery()
-
-                _objBaza._sSQL = "SELECT * FROM " & _sTabelaGlava & " WHERE STEVILKA=@sStevilka"
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objGlavaDT)
             End Using
+            _NapolniTabelo("P", "SELECT * FROM " & _sTabelaGlava & " WHERE STEVILKA=@sStevilka", _objGlavaDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
 
             If _objGlavaDT.Rows.Count = 0 Then
                 _MojMsg("Dokument " & _sStevilka & " ne obstaja!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, _sStevilka, "")
@@ -170,25 +165,14 @@ Partial Public Class Dokumenti
         _OpustiZacetoPostavko()
         _objPostavkeDGV.DataSource = Nothing
         _objPostavkeDT.Clear()
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSqlPostavke & " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST"
-            _objBaza._OpenConnection()
-            _objBaza._InitializeCommand()
-            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-            _objBaza._InitializeDataAdapter()
-            _objBaza._objDataAdap.Fill(_objPostavkeDT)
-            _objPostavkeDGV.DataSource = _objPostavkeBindingSource
+        _NapolniTabelo("P", _sSqlPostavke & " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST", _objPostavkeDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
+        _objPostavkeDGV.DataSource = _objPostavkeBindingSource
 
-            If _sSqlAkontac <> "" Then
-                _objAkontacDT.Clear()
-                _objBaza._sSQL = _sSqlAkontac & " WHERE STEVILKA=@sStevilka ORDER BY ZAP"
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objAkontacDT)
-                _objAkontacBindingSource.DataSource = _objAkontacDT
-            End If
-        End Using
+        If _sSqlAkontac <> "" Then
+            _objAkontacDT.Clear()
+            _NapolniTabelo("P", _sSqlAkontac & " WHERE STEVILKA=@sStevilka ORDER BY ZAP", _objAkontacDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
+            _objAkontacBindingSource.DataSource = _objAkontacDT
+        End If
     End Sub
 
     ''' <summary>

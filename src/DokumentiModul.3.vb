@@ -7,6 +7,24 @@ Option Explicit On
 ''' </summary>
 Partial Module DokumentiModul
 
+    ''' <summary>
+    ''' Fills _objDT with the rows of the SELECT _sSQL on the database _sBaza ("P", "D" or "I"). Its
+    ''' parameters come in _aParametri four at a time: name, type and size as _AddParameter takes
+    ''' them (-1 for no size), and value.
+    ''' </summary>
+    Public Sub _NapolniTabelo(ByVal _sBaza As String, ByVal _sSQL As String, ByVal _objDT As DataTable, ByVal ParamArray _aParametri() As Object)
+        Using _objBaza As New HDABase(_sBaza, 120)
+            _objBaza._sSQL = _sSQL
+            _objBaza._OpenConnection()
+            _objBaza._InitializeCommand()
+            For i As Integer = 0 To _aParametri.Length - 4 Step 4
+                _objBaza._AddParameter(CStr(_aParametri(i)), CStr(_aParametri(i + 1)), CInt(_aParametri(i + 2)), _aParametri(i + 3))
+            Next
+            _objBaza._InitializeDataAdapter()
+            _objBaza._objDataAdap.Fill(_objDT)
+        End Using
+    End Sub
+
 #Region "Izpisi"
     ' Višina telesa strani v mm (A4 brez robov): vrstica, ki ne gre več nanjo, začne novo stran.
     Private Const _nVisinaStrani As Double = 270
@@ -73,14 +91,8 @@ Partial Module DokumentiModul
             _objIzbira.ShowDialog()
             If CInt(_objIzbira.Tag) = 0 Then Exit Sub
 
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "SELECT * FROM OBLIKEIZPISOV WHERE TABELE=@TABELE AND TIP='DIREKT' ORDER BY SVRSTA"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@TABELE", "VARCHAR", 50, _sTabelaGlava)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objOblikeDT)
-            End Using
+            _NapolniTabelo("P", "SELECT * FROM OBLIKEIZPISOV WHERE TABELE=@TABELE AND TIP='DIREKT' ORDER BY SVRSTA", _objOblikeDT, _
+                           "@TABELE", "VARCHAR", 50, _sTabelaGlava)
             If _objOblikeDT.Rows.Count = 0 Then
                 _MojMsg("Za " & _sTabelaGlava & " ni oblike izpisa!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, _sTabelaGlava, "")
                 Exit Sub
@@ -139,30 +151,12 @@ Partial Module DokumentiModul
         Dim _objGlavaDT As New DataTable
         Dim _objPostavkeDT As New DataTable
         Try
-            Using _objBaza As New HDABase("I", 120)
-                _objBaza._sSQL = "SELECT * FROM " & Trim(_sOblika) & " WHERE OBLIKA=@OBLIKA ORDER BY VRSTA, ZAPST"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@OBLIKA", "VARCHAR", 30, _sPoljeIz)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objOblikaDT)
-            End Using
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "SELECT * FROM " & Trim(_sTabelaGlava) & " WHERE STEVILKA=@STEVILKA"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objGlavaDT)
-            End Using
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "SELECT * FROM " & Trim(_sTabelaPostavke) & " WHERE STEVILKA=@STEVILKA ORDER BY ZAP_ST"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objPostavkeDT)
-            End Using
+            _NapolniTabelo("I", "SELECT * FROM " & Trim(_sOblika) & " WHERE OBLIKA=@OBLIKA ORDER BY VRSTA, ZAPST", _objOblikaDT, _
+                           "@OBLIKA", "VARCHAR", 30, _sPoljeIz)
+            _NapolniTabelo("P", "SELECT * FROM " & Trim(_sTabelaGlava) & " WHERE STEVILKA=@STEVILKA", _objGlavaDT, _
+                           "@STEVILKA", "VARCHAR", 13, _sStevilka)
+            _NapolniTabelo("P", "SELECT * FROM " & Trim(_sTabelaPostavke) & " WHERE STEVILKA=@STEVILKA ORDER BY ZAP_ST", _objPostavkeDT, _
+                           "@STEVILKA", "VARCHAR", 13, _sStevilka)
             If _objGlavaDT.Rows.Count = 0 Then Exit Sub
 
             If Not _bDodaj Or _objIzpisDT Is Nothing Then _objIzpisDT = New DataTable
@@ -348,14 +342,7 @@ Partial Module DokumentiModul
         End If
         _Sifget("PREHODI", "ZAP", Nothing, Nothing, False, False, _sStevilka, "")
         Dim _objPrehodiDT As New DataTable
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM"
-            _objBaza._OpenConnection()
-            _objBaza._InitializeCommand()
-            _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilka)
-            _objBaza._InitializeDataAdapter()
-            _objBaza._objDataAdap.Fill(_objPrehodiDT)
-        End Using
+        _NapolniTabelo("P", "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM", _objPrehodiDT, "@STEVILKA", "VARCHAR", 13, _sStevilka)
         _objFrmDok._objPrehodiDT = _objPrehodiDT
     End Sub
 

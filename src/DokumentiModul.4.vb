@@ -401,25 +401,20 @@ Partial Module DokumentiModul
         If _sProcedura = "" And _sTabelaPostavk = "" Then Exit Sub
         Try
             If _objTrenutni IsNot Nothing Then
-                Using _objBaza As New HDABase("P", 120)
-                    If _sProcedura = "" Then
-                        _sSelect = _VrniSqlSelectFormatDataGrid("Dok_Stolpec", _sDicTabela, _aStolpci)
-                        If _sSelect = "" Then _sSelect = "*"
-                        _objBaza._sSQL = "SELECT " & _sSelect & " FROM " & IIf(_sBaza <> "", _sBaza & ".dbo.", "") & _sTabelaPostavk &
-                                         " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST"
-                        _objBaza._OpenConnection()
-                        _objBaza._InitializeCommand()
-                        _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _objTrenutni("STEVILKA").ToString)
-                        _objBaza._InitializeDataAdapter()
-                        _objBaza._objDataAdap.Fill(_objVrsticeDT)
-                    Else
+                If _sProcedura = "" Then
+                    _sSelect = _VrniSqlSelectFormatDataGrid("Dok_Stolpec", _sDicTabela, _aStolpci)
+                    If _sSelect = "" Then _sSelect = "*"
+                    _NapolniTabelo("P", "SELECT " & _sSelect & " FROM " & IIf(_sBaza <> "", _sBaza & ".dbo.", "") & _sTabelaPostavk &
+                                   " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST", _objVrsticeDT, "@sStevilka", "VARCHAR", 13, _objTrenutni("STEVILKA").ToString)
+                Else
+                    Using _objBaza As New HDABase("P", 120)
                         _objBaza._sSQL = _sProcedura
                         _objBaza._OpenConnection()
                         _objBaza._InitializeCommand()
                         _objBaza._AddParameter("@" & _sImeParametra, _sTipParametra, CInt(_sDolzinaParametra), _objTrenutni(_sImeParametra))
                         _objBaza._FillDataTableParm(_objVrsticeDT)
-                    End If
-                End Using
+                    End Using
+                End If
             End If
 
             _objListView.BeginUpdate()

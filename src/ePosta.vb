@@ -55,15 +55,8 @@ Module ePosta
                 ._sLeto = AppVars._gsLetoKnjizenja
                 ._sEnota = _sEnota
                 ._objLetoKnjTextBox.Text = ._sLeto
-                Using _objBaza As New HDABase("P", 120)
-                    _objBaza._sSQL = ._sLastSql & " WHERE a.LETO=@nLeto AND a.OBRENOTA=@sEnota ORDER BY a.STEVILKA"
-                    _objBaza._OpenConnection()
-                    _objBaza._InitializeCommand()
-                    _objBaza._AddParameter("@nLeto", "BIGINT", -1, CLng(Val(._sLeto)))
-                    _objBaza._AddParameter("@sEnota", "VARCHAR", 2, _sEnota)
-                    _objBaza._InitializeDataAdapter()
-                    _objBaza._objDataAdap.Fill(._objDokumentDT)
-                End Using
+                _NapolniTabelo("P", ._sLastSql & " WHERE a.LETO=@nLeto AND a.OBRENOTA=@sEnota ORDER BY a.STEVILKA", ._objDokumentDT,
+                               "@nLeto", "BIGINT", -1, CLng(Val(._sLeto)), "@sEnota", "VARCHAR", 2, _sEnota)
                 ._objDokumentBS.DataSource = ._objDokumentDT
                 ._objDokumentDGV.DataSource = ._objDokumentBS
                 .ShowDialog()
