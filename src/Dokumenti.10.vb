@@ -117,7 +117,7 @@ Partial Public Class Dokumenti
             My.Forms.Pocakaj.Close()
             My.Forms.Pocakaj = Nothing
 
-            If _VAR("STARNOV", Me) = "STAR" Then _SprostiDokument()
+            If _VAR("STARNOV", Me) = "STAR" Then _ZaklepDokumenta(_sStevilkaDok, False)
             _objPostavkeDT.Clear()
             _objAkontacDT.Clear()
             _Pocisti_Hitext(Me)
@@ -146,7 +146,7 @@ Partial Public Class Dokumenti
                 _MojMsg("Najprej izberi shranjen dokument, ki ga kopiraš!", "Kopiraj", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
                 Exit Sub
             End If
-            _SprostiDokument()
+            _ZaklepDokumenta(_sStevilkaDok, False)
             _Init_PoljaDokument("", "")
             _objAkontacDT.Clear()
             _TabControl.SelectTab(0)

@@ -115,14 +115,7 @@ Partial Public Class Dokumenti
                 End If
             End If
 
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK=@sUporabnik WHERE STEVILKA=@sStevilka AND (UPORABNIK IS NULL OR UPORABNIK='' OR UPORABNIK=@sUporabnik)"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sUporabnik", "VARCHAR", 20, _gsUporabnik)
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._cobjComm.ExecuteNonQuery()
-            End Using
+            _ZaklepDokumenta(_sStevilka, True)
             _NapolniTabelo("P", "SELECT * FROM " & _sTabelaGlava & " WHERE STEVILKA=@sStevilka", _objGlavaDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
 
             If _objGlavaDT.Rows.Count = 0 Then
@@ -135,7 +128,7 @@ Partial Public Class Dokumenti
                 Return False
             End If
 
-            If _VAR("STARNOV", Me) = "STAR" And _sStevilkaDok <> _sStevilka Then _SprostiDokument()
+            If _VAR("STARNOV", Me) = "STAR" And _sStevilkaDok <> _sStevilka Then _ZaklepDokumenta(_sStevilkaDok, False)
 
             _Pocisti_Hitext(Me)
             For Each _objPolje As HiText In Me.Controls.Find("HiText", True)
@@ -239,14 +232,19 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
-    ''' Releases this user's lock on the open document.
+    ''' The lock (UPORABNIK) of document _sStevilka: _bZakleni takes it for this user, only while nobody
+    ''' else holds it; otherwise this user's lock is released.
     ''' </summary>
-    Private Sub _SprostiDokument()
+    Private Sub _ZaklepDokumenta(ByVal _sStevilka As String, ByVal _bZakleni As Boolean)
         Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK='' WHERE STEVILKA=@sStevilka AND UPORABNIK=@sUporabnik"
+            If _bZakleni Then
+                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK=@sUporabnik WHERE STEVILKA=@sStevilka AND (UPORABNIK IS NULL OR UPORABNIK='' OR UPORABNIK=@sUporabnik)"
+            Else
+                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK='' WHERE STEVILKA=@sStevilka AND UPORABNIK=@sUporabnik"
+            End If
             _objBaza._OpenConnection()
             _objBaza._InitializeCommand()
-            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilkaDok)
+            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
             _objBaza._AddParameter("@sUporabnik", "VARCHAR", 20, _gsUporabnik)
             _objBaza._cobjComm.ExecuteNonQuery()
         End Using
