@@ -63,11 +63,14 @@ Public Class DokumentVrstica
     ''' </summary>
     Private Sub _OdstraniPrazneVrstice(ByVal _objDok As Dokumenti)
         Dim _objDGV As DataGridView = _objDok._objPostavkeDGV
-        For Each _objVrstica As DataRow In _objDok._objPostavkeDT.Select("", "", DataViewRowState.Added)
-            If _objVrstica.ItemArray.All(Function(v) IsDBNull(v)) Then _objVrstica.Delete()
-        Next
+        _BrisiPrazneVrstice(_objDok._objPostavkeDT)
         If _objDGV.CurrentRow Is Nothing And _objDGV.Rows.Count > 1 Then
-            _objDGV.CurrentCell = _objDGV.Rows(_objDGV.Rows.Count - 2).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            For Each _objCelica As DataGridViewCell In _objDGV.Rows(_objDGV.Rows.Count - 2).Cells
+                If _objCelica.Visible Then
+                    _objDGV.CurrentCell = _objCelica
+                    Exit For
+                End If
+            Next
         End If
     End Sub
 
@@ -116,7 +119,7 @@ Public Class DokumentVrstica
         For Each _objKontrola As Control In Me.Controls.Find("HiText", True)
             If CType(_objKontrola, HiText)._Enabled Then _aPolja.Add(_objKontrola)
         Next
-        _aPolja.Sort(Function(a, b) a._Index.CompareTo(b._Index))
+        _aPolja.Sort(AddressOf mDic._PrimerjajIndeks)
         Return _aPolja
     End Function
 

@@ -166,7 +166,11 @@ Partial Public Class Dokumenti
             If Not _JePoljeDT("ZNESEK", _objAkontacDT) Then Exit Sub
             _objSumAKONTACIJE.Columns.Add("AKONTACIJE", 120)
             Dim _objVsota As New ListViewItem("Skupaj")
-            For Each _sValuta As String In _objAkontacDT.Rows.Cast(Of DataRow).Select(Function(r) r("VALUTA").ToString).Distinct
+            Dim _aValute As New List(Of String)
+            For Each _objVrstica As DataRow In _objAkontacDT.Rows
+                If Not _aValute.Contains(_objVrstica("VALUTA").ToString) Then _aValute.Add(_objVrstica("VALUTA").ToString)
+            Next
+            For Each _sValuta As String In _aValute
                 _objSumAKONTACIJE.Columns.Add(_sValuta, 100, HorizontalAlignment.Right)
                 _objVsota.SubItems.Add(Format(JeNul(_objAkontacDT.Compute("SUM(ZNESEK)", "VALUTA='" & Replace(_sValuta, "'", "''") & "'"), 0), "#,##0.00"))
             Next

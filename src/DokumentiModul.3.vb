@@ -162,8 +162,12 @@ Partial Module DokumentiModul
             If Not _bDodaj Or _objIzpisDT Is Nothing Then _objIzpisDT = New DataTable
             ' Toliko skupin Col/FontC/PorC/CXC, kolikor elementov ima najdaljša vrstica oblike.
             Dim _nStolpcev As Integer = 1
-            For Each _objSkupina In _objOblikaDT.Rows.Cast(Of DataRow).GroupBy(Function(r) r("TIP").ToString.ToUpper & "/" & r("VRSTA").ToString)
-                _nStolpcev = Math.Max(_nStolpcev, _objSkupina.Count)
+            Dim _aElementov As New Dictionary(Of String, Integer)
+            Dim _sSkupina As String
+            For Each _objEl As DataRow In _objOblikaDT.Rows
+                _sSkupina = _objEl("TIP").ToString.ToUpper & "/" & _objEl("VRSTA").ToString
+                If _aElementov.ContainsKey(_sSkupina) Then _aElementov(_sSkupina) += 1 Else _aElementov(_sSkupina) = 1
+                _nStolpcev = Math.Max(_nStolpcev, _aElementov(_sSkupina))
             Next
             _PripraviIzpisDT(_objIzpisDT, _nStolpcev)
 
@@ -213,9 +217,19 @@ Partial Module DokumentiModul
     Private Sub _DodajPodrocje(ByVal _objIzpisDT As DataTable, ByVal _objOblikaDT As DataTable, ByVal _sTip As String, _
                                ByVal _objGlavaDR As DataRow, ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable, _
                                ByRef _nStran As Integer, ByRef _nY As Double)
-        Dim _aElementi() As DataRow = _objOblikaDT.Select("TIP='" & _sTip & "'", "VRSTA, ZAPST")
-        For Each _objVrsta In _aElementi.GroupBy(Function(r) CInt(JeNul(r("VRSTA"), 0)))
-            Dim _objVrsticaDR As DataRow = _SestaviVrstico(_objIzpisDT, _objVrsta.ToArray, _objPodatkiDR, _objPostavkeDT)
+        Dim _aVrste As New List(Of Integer)
+        Dim _aElementi As New Dictionary(Of Integer, List(Of DataRow))
+        Dim _nVrsta As Integer
+        For Each _objEl As DataRow In _objOblikaDT.Select("TIP='" & _sTip & "'", "VRSTA, ZAPST")
+            _nVrsta = CInt(JeNul(_objEl("VRSTA"), 0))
+            If Not _aElementi.ContainsKey(_nVrsta) Then
+                _aVrste.Add(_nVrsta)
+                _aElementi.Add(_nVrsta, New List(Of DataRow))
+            End If
+            _aElementi(_nVrsta).Add(_objEl)
+        Next
+        For Each _nVrsta In _aVrste
+            Dim _objVrsticaDR As DataRow = _SestaviVrstico(_objIzpisDT, _aElementi(_nVrsta).ToArray, _objPodatkiDR, _objPostavkeDT)
             If _nY > 0 And _nY + _objVrsticaDR("MaxHeight") > _nVisinaStrani Then
                 _nStran += 1
                 _nY = 0

@@ -119,7 +119,7 @@ Partial Module DokumentiModul
             For Each _objKontrola As Control In _objDok.Controls.Find("HiText", True)
                 _aPolja.Add(_objKontrola)
             Next
-            _aPolja.Sort(Function(a, b) a._Index.CompareTo(b._Index))
+            _aPolja.Sort(AddressOf mDic._PrimerjajIndeks)
 
             For Each _objPolje As HiText In _aPolja
                 _sVsebina = Trim(JeNul(_objPolje._Vsebina, "").ToString)
@@ -203,6 +203,20 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
+    ''' Deletes the added lines of _objPostavkeDT that hold nothing.
+    ''' </summary>
+    Public Sub _BrisiPrazneVrstice(ByVal _objPostavkeDT As DataTable)
+        Dim _bPrazna As Boolean
+        For Each _objVrstica As DataRow In _objPostavkeDT.Select("", "", DataViewRowState.Added)
+            _bPrazna = True
+            For Each _objVrednost As Object In _objVrstica.ItemArray
+                If Not IsDBNull(_objVrednost) Then _bPrazna = False
+            Next
+            If _bPrazna Then _objVrstica.Delete()
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Saves the document in one transaction. A new document (STARNOV not "STAR") gets its number
     ''' and is inserted; a saved one is updated and its lines rewritten. The header columns are the
     ''' header fields whose data field is a column of the header table; every line is written with
@@ -219,20 +233,13 @@ Partial Module DokumentiModul
         Dim _bNov As Boolean
         Dim _sStolpci As String = "", _sVrednosti As String = "", _sSet As String = ""
         Dim _nZapSt As Integer
-        Dim _bPrazna As Boolean
         Dim _objTrans As SqlClient.SqlTransaction
         Try
             With _objDok
                 ' A line that holds nothing is none (Mono's grid puts one into the table when its row for a
                 ' new line becomes current), and neither is a line the grid has begun. The empty ones go
                 ' first: taking them out can move the grid onto its row for a new line.
-                For Each _objVrstica As DataRow In ._objPostavkeDT.Select("", "", DataViewRowState.Added)
-                    _bPrazna = True
-                    For Each _objVrednost As Object In _objVrstica.ItemArray
-                        If Not IsDBNull(_objVrednost) Then _bPrazna = False
-                    Next
-                    If _bPrazna Then _objVrstica.Delete()
-                Next
+                _BrisiPrazneVrstice(._objPostavkeDT)
                 ._OpustiZacetoPostavko()
                 _bNov = _VAR("STARNOV", _objDok) <> "STAR"
 

@@ -138,6 +138,7 @@ Public Class SifrantF4
         Dim bNova As Boolean
         Dim oVrednosti As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Dim sStolpci As New List(Of String)
+        Dim sParametri As New List(Of String)
         Try
             Using objHda As New HDABase("P", 120)
                 If objKljuc.ToString.Trim = "" Or (_objShemaDT.Columns(_sVrniKey).DataType IsNot GetType(String) And Val(objKljuc.ToString) = 0) Then
@@ -160,9 +161,10 @@ Public Class SifrantF4
             Using objHda As New HDABase("P", 120)
                 For Each sStolpec As String In oVrednosti.Keys
                     sStolpci.Add(IIf(bNova, sStolpec, sStolpec & "=@P" & sStolpci.Count))
+                    sParametri.Add("@P" & sParametri.Count)
                 Next
                 If bNova Then
-                    objHda._sSQL = "INSERT INTO " & _sTabeladic & " (" & String.Join(", ", sStolpci) & ") VALUES (@P" & String.Join(", @P", Enumerable.Range(0, sStolpci.Count)) & ")"
+                    objHda._sSQL = "INSERT INTO " & _sTabeladic & " (" & String.Join(", ", sStolpci) & ") VALUES (" & String.Join(", ", sParametri) & ")"
                 Else
                     objHda._sSQL = "UPDATE " & _sTabeladic & " SET " & String.Join(", ", sStolpci) & " WHERE " & _sVrniKey & "=@KLJUC"
                 End If
