@@ -339,6 +339,9 @@ Partial Module DokumentiModul
 #End Region
 
 #Region "Kontekstni meniji"
+    Private _objMeniDok As Dokumenti        ' the document whose right-click menu was opened last
+    Private _objMeniPolje As HiText         ' the header field whose right-click menu was opened last
+
     ''' <summary>
     ''' Right-click on a header field: the actions its keys have (calendar on a date field, the list
     ''' and the accounting unit on the number field) and clearing the field.
@@ -346,15 +349,17 @@ Partial Module DokumentiModul
     Public Sub _ContextMenuHiTextDokumenti(ByVal _objHiText As HiText, ByVal _objDok As Dokumenti)
         Dim _objMeni As New ContextMenuStrip
         Try
+            _objMeniDok = _objDok
+            _objMeniPolje = _objHiText
             If _objHiText._JeDatum And _objHiText._Enabled Then
-                _objMeni.Items.Add("Koledar (F3)", Nothing, Sub() _objDok._MojHiText_KeyDown(_objHiText, New KeyEventArgs(Keys.F3)))
+                _objMeni.Items.Add("Koledar (F3)", Nothing, AddressOf _MeniPolja_Click)
             End If
             If UCase(_objHiText._sDataField) = "STEVILKA1" Then
-                _objMeni.Items.Add("Seznam dokumentov (F3)", Nothing, Sub() _objDok._MojHiText_KeyDown(_objHiText, New KeyEventArgs(Keys.F3)))
-                _objMeni.Items.Add("Obračunska enota (F4)", Nothing, Sub() _objDok._MojHiText_KeyDown(_objHiText, New KeyEventArgs(Keys.F4)))
+                _objMeni.Items.Add("Seznam dokumentov (F3)", Nothing, AddressOf _MeniPolja_Click)
+                _objMeni.Items.Add("Obračunska enota (F4)", Nothing, AddressOf _MeniPolja_Click)
             End If
             If _objHiText._Enabled Then
-                _objMeni.Items.Add("Počisti polje", Nothing, Sub() _objHiText._Vsebina = "")
+                _objMeni.Items.Add("Počisti polje", Nothing, AddressOf _MeniPolja_Click)
             End If
             If _objMeni.Items.Count > 0 Then _objMeni.Show(Cursor.Position)
         Catch ex As Exception
@@ -368,17 +373,54 @@ Partial Module DokumentiModul
     Public Sub _ContextMenuPostavkeDok(ByVal _objDok As Dokumenti)
         Dim _objMeni As New ContextMenuStrip
         Try
-            For Each _objGumb As Button In New Button() {_objDok._objBTNUredi, _objDok._objBTNVrini, _objDok._objBTNBrisi, _objDok._objBTNIzberi,
-                                                         _objDok._objBTNKopi, _objDok._objBTNPrilepi, _objDok._objBTNObnovi, _objDok._objBTBrisiVse}
-                Dim _objTaGumb As Button = _objGumb
-                _objMeni.Items.Add(Replace(_objTaGumb.Text, "&", ""), _objTaGumb.Image, Sub() _objTaGumb.PerformClick())
+            _objMeniDok = _objDok
+            For Each _objGumb As Button In _GumbiPostavk(_objDok)
+                _objMeni.Items.Add(Replace(_objGumb.Text, "&", ""), _objGumb.Image, AddressOf _MeniPostavk_Click)
             Next
             _objMeni.Items.Add(New ToolStripSeparator)
-            _objMeni.Items.Add("Urejevalnik besedila (F7)", Nothing, Sub() _Editor_vrstic(_objDok))
+            _objMeni.Items.Add("Urejevalnik besedila (F7)", Nothing, AddressOf _MeniPostavk_Click)
             _objMeni.Show(Cursor.Position)
         Catch ex As Exception
             HLovilecNapak._HisLog(ex.Message & "/" & ex.ToString, False)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The line buttons of the document, in the order of the lines' menu.
+    ''' </summary>
+    Private Function _GumbiPostavk(ByVal _objDok As Dokumenti) As Button()
+        Return New Button() {_objDok._objBTNUredi, _objDok._objBTNVrini, _objDok._objBTNBrisi, _objDok._objBTNIzberi,
+                             _objDok._objBTNKopi, _objDok._objBTNPrilepi, _objDok._objBTNObnovi, _objDok._objBTBrisiVse}
+    End Function
+
+    ''' <summary>
+    ''' An item of the header field's menu: the key it names pressed on the field, or the field cleared.
+    ''' </summary>
+    Private Sub _MeniPolja_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Select Case Replace(sender.text, "&", "")
+            Case "Koledar (F3)", "Seznam dokumentov (F3)"
+                _objMeniDok._MojHiText_KeyDown(_objMeniPolje, New KeyEventArgs(Keys.F3))
+            Case "Obračunska enota (F4)"
+                _objMeniDok._MojHiText_KeyDown(_objMeniPolje, New KeyEventArgs(Keys.F4))
+            Case "Počisti polje"
+                _objMeniPolje._Vsebina = ""
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' An item of the lines' menu: the text editor of the lines, or the line button of the item's text.
+    ''' </summary>
+    Private Sub _MeniPostavk_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Replace(sender.text, "&", "") = "Urejevalnik besedila (F7)" Then
+            _Editor_vrstic(_objMeniDok)
+            Exit Sub
+        End If
+        For Each _objGumb As Button In _GumbiPostavk(_objMeniDok)
+            If Replace(_objGumb.Text, "&", "") = Replace(sender.text, "&", "") Then
+                _objGumb.PerformClick()
+                Exit For
+            End If
+        Next
     End Sub
 #End Region
 
