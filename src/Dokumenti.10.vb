@@ -3,15 +3,16 @@ Option Strict Off
 Partial Public Class Dokumenti
     Inherits System.Windows.Forms.Form
 
-    ' Šifra stroška dnevnice; kilometrina ima "      3" (DodajKM).
+    ' The expense code of the daily allowance; the mileage has "      3" (DodajKM).
     Private Const _sStrosekDnevnica As String = "      1"
 
 #Region "Obračun potnega naloga"
     ''' <summary>
-    ''' Obračun potnega naloga: pobriše prejšnji obračun (vrstice dnevnic in kilometrine), za vsak prehod
-    ''' meje doda tujo dnevnico države (DRZAVE) za čas do naslednjega prehoda oziroma do prihoda, nato
-    ''' kilometrino (DodajKM). Zneski so v valuti obračuna (OBR_VALUTA) po tečaju na dan prihoda.
-    ''' Prehodi, ki niso tega naloga (ali jih še ni), se preberejo iz PREHODI.
+    ''' The settlement of the travel order: deletes the previous settlement (the lines of daily
+    ''' allowances and mileage), adds for every border crossing the country's foreign daily allowance
+    ''' (DRZAVE) for the time up to the next crossing or to the arrival, then the mileage (DodajKM).
+    ''' The amounts are in the settlement currency (OBR_VALUTA) at the rate of the arrival day.
+    ''' Crossings that are not this order's (or none yet) are read from PREHODI.
     ''' </summary>
     Public Sub Obracun(ByVal _objPrehodi As DataTable)
         Try
@@ -21,8 +22,8 @@ Partial Public Class Dokumenti
                 _objPrehodiDT = _objPrehodi
             End If
 
-            ' Vrstico, ki jo je mreža začela, bi obračun shranil prazno: zavrže se, dodajanje vrstic v mreži pa
-            ' ostane izklopljeno do kilometrine.
+            ' A line the grid has begun would be saved empty by the settlement: it is dropped, and adding
+            ' lines in the grid stays off until the mileage.
             _objPostavkeDGV.AllowUserToAddRows = False
             _objPostavkeBindingSource.CancelEdit()
             For i As Integer = _objPostavkeDT.Rows.Count - 1 To 0 Step -1
@@ -55,7 +56,7 @@ Partial Public Class Dokumenti
                 End If
             Next
 
-            ' DodajKM oštevilči svojo vrstico po vrsticah mreže, skupaj z vrstico za novo.
+            ' DodajKM numbers its line by the grid's rows, the row for a new line included.
             _objPostavkeDGV.AllowUserToAddRows = True
             DodajKM()
             _objPostavkeDT.AcceptChanges()
@@ -67,7 +68,8 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
-    ''' Dnevnic za čas v državi: vsakih polnih 24 ur ena, ostanek nad 12 ur še ena, od 8 do 12 ur pol.
+    ''' The daily allowances for a time in a country: one for every full 24 hours, one more for a
+    ''' remainder over 12 hours, a half for 8 to 12 hours.
     ''' </summary>
     Private Function _SteviloDnevnic(ByVal _nUr As Double) As Double
         Dim _nDnevnic As Double = Int(_nUr / 24)
@@ -81,14 +83,14 @@ Partial Public Class Dokumenti
     End Function
 
     ''' <summary>
-    ''' "Zberi podatke": nalogi seznama (SQL seznama z njegovimi pogoji) gredo v _objSeznamDT, vsak se odpre,
-    ''' obračuna (Obracun) in shrani. Nato forma ostane na novem dokumentu.
+    ''' "Zberi podatke": the orders of the list (the list SQL with its conditions) go into _objSeznamDT;
+    ''' each is opened, settled (Obracun) and saved. Then the form stays on a new document.
     ''' </summary>
     Public Sub _SerijskiDnev()
         Dim _aStevilke As New List(Of String)
         Dim _nNapak As Integer = 0
         Try
-            ' Nalogi v seznam, ki ga klicatelj nato pokaže (_NapolniSeznamDataGrid).
+            ' The orders go into the list, which the caller then shows (_NapolniSeznamDataGrid).
             _objSeznamDT = New DataTable
             Using _objBaza As New HDABase("P", 120)
                 _objBaza._sSQL = _sSqlSeznam
@@ -133,9 +135,9 @@ Partial Public Class Dokumenti
 #End Region
 
     ''' <summary>
-    ''' "Kopiraj": dokument (trenutni v seznamu, kadar je odprt seznam, sicer odprti) postane nov
-    ''' dokument z istimi podatki glave in postavkami; številko dobi ob shranjevanju. Izvirnik se
-    ''' sprosti, akontacije ostanejo izvirniku.
+    ''' "Kopiraj": the document (the current one of the list when the list is open, otherwise the open
+    ''' one) becomes a new document with the same header data and lines; it gets its number when it is
+    ''' saved. The original is released; the advances stay with the original.
     ''' </summary>
     Public Sub _Kopiraj_vNovDok(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
@@ -158,7 +160,7 @@ Partial Public Class Dokumenti
 
 #Region "Akontacije"
     ''' <summary>
-    ''' Vsota akontacij po valutah v _objSumAKONTACIJE, ob vsaki spremembi seznama akontacij.
+    ''' The sum of the advances by currency in _objSumAKONTACIJE, on every change of the advances list.
     ''' </summary>
     Private Sub _objAkontacBindingSource_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles _objAkontacBindingSource.ListChanged
         Try

@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Modul dokumentov: tiskanje in predogled po oblikah izpisov, menjalnica, prehodi in delovni nalogi
-''' potnega naloga, datoteka dokumenta iz baze.
+''' The documents' module: printing and preview by the print layouts, the currency exchange, the
+''' border crossings and work orders of a travel order, a document's file from the database.
 ''' </summary>
 Partial Module DokumentiModul
 
@@ -26,14 +26,14 @@ Partial Module DokumentiModul
     End Sub
 
 #Region "Izpisi"
-    ' Višina telesa strani v mm (A4 brez robov): vrstica, ki ne gre več nanjo, začne novo stran.
+    ' Height of the page body in mm (A4 without margins): a row that no longer fits on it starts a new page.
     Private Const _nVisinaStrani As Double = 270
-    ' Vrstica izpisa brez višine v obliki dobi to višino (mm).
+    ' A print row without a height in the layout gets this height (mm).
     Private Const _nPrivzetaVisina As Double = 5
 
     ''' <summary>
-    ''' Tiskanje ali predogled enega dokumenta: izbira tiskanja (DokumentIzbTisk), oblika izpisa iz
-    ''' OBLIKEIZPISOV in izpis.
+    ''' Printing or preview of one document: the print choice (DokumentIzbTisk), the layout from
+    ''' OBLIKEIZPISOV, and the print.
     ''' </summary>
     Public Sub _IzbiraIzpisa(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, ByVal _sStevilka As String, _
                              ByVal _sDokOznaka As String, ByVal _objFrmDok As Dokumenti)
@@ -41,8 +41,8 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Tiskanje ali predogled več dokumentov skupaj: uporabnik vpiše prvo in zadnjo številko, vsi
-    ''' dokumenti med njima gredo v en izpis, vsak od nove strani.
+    ''' Printing or preview of several documents together: the user types the first and the last
+    ''' number, and all documents between them go into one print, each from a new page.
     ''' </summary>
     Public Sub _IzbiraIzpisaTiskajSkupaj(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, _
                                          ByVal _sDokOznaka As String, ByVal _sObrEnota As String)
@@ -77,8 +77,8 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' DokumentIzbTisk odloči: Tag 1 tiskanje, 2 predogled, 0 nič. Obliko da OBLIKEIZPISOV (TIP DIREKT) za
-    ''' tabelo glave; če jih je več, jo uporabnik izbere.
+    ''' DokumentIzbTisk decides: Tag 1 prints, 2 previews, 0 does nothing. The layout comes from
+    ''' OBLIKEIZPISOV (TIP DIREKT) for the header table; where there are several, the user picks one.
     ''' </summary>
     Private Sub _IzpisiDokumente(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, _
                                  ByVal _aStevilke() As String, ByVal _sObrEnota As String)
@@ -110,7 +110,7 @@ Partial Module DokumentiModul
                 End Using
                 If _nOblika < 0 Then Exit Sub
             End If
-            ' IZPISDIC je tabela oblike v "I", kadar je prazen, je tabela kar SIFRA.
+            ' IZPISDIC is the layout's table in "I"; when it is empty, the table is SIFRA itself.
             Dim _sPoljeIz As String = _objOblikeDT.Rows(_nOblika)("SIFRA").ToString
             Dim _sOblika As String = _sPoljeIz
             If _objOblikeDT.Rows(_nOblika)("IZPISDIC").ToString <> "" Then _sOblika = _objOblikeDT.Rows(_nOblika)("IZPISDIC").ToString
@@ -139,10 +139,11 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Doda v _objIzpisDT izpis dokumenta _sStevilka po obliki: vrstice oblike so v tabeli _sOblika
-    ''' baze "I" z OBLIKA = _sPoljeIz. Področja: GLAVA (na začetku), NASLOV (za glavo in na vrhu vsake
-    ''' nove strani), POSTAVKA (za vsako postavko), NOGA (na koncu). Elementi z istim VRSTA so ena vrstica
-    ''' izpisa. Z _bDodaj se izpis doda obstoječim vrsticam in začne na novi strani.
+    ''' Adds to _objIzpisDT the print of document _sStevilka by the layout: the layout's rows are in
+    ''' table _sOblika of database "I" with OBLIKA = _sPoljeIz. Areas: GLAVA (at the start), NASLOV
+    ''' (after the header and at the top of every new page), POSTAVKA (for every line), NOGA (at the
+    ''' end). Elements with the same VRSTA are one print row. With _bDodaj the print is added to the
+    ''' rows already there and starts on a new page.
     ''' </summary>
     Public Sub _IzpisiDOKUMENTOVRazno(ByVal _sTabelaGlava As String, ByVal _sTabelaPostavke As String, ByVal _sOblika As String, _
                                       ByVal _sPoljeIz As String, ByVal _sStevilka As String, ByRef _objIzpisDT As DataTable, _
@@ -160,7 +161,7 @@ Partial Module DokumentiModul
             If _objGlavaDT.Rows.Count = 0 Then Exit Sub
 
             If Not _bDodaj Or _objIzpisDT Is Nothing Then _objIzpisDT = New DataTable
-            ' Toliko skupin Col/FontC/PorC/CXC, kolikor elementov ima najdaljša vrstica oblike.
+            ' As many Col/FontC/PorC/CXC groups as the longest row of the layout has elements.
             Dim _nStolpcev As Integer = 1
             Dim _aElementov As New Dictionary(Of String, Integer)
             Dim _sSkupina As String
@@ -188,8 +189,9 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Stolpci tabele izpisa: za vsako celico n skupaj Col n, FontC n, PorC n, CXC n (izvozi preskočijo
-    ''' prazno celico za štiri stolpce), nato MaxCol, Page, MaxHeight, MAXHEIGHTCRLF, CurrentX2, SLIKA.
+    ''' The columns of the print table: for every cell n together Col n, FontC n, PorC n, CXC n (the
+    ''' exports skip an empty cell by four columns), then MaxCol, Page, MaxHeight, MAXHEIGHTCRLF,
+    ''' CurrentX2, SLIKA.
     ''' </summary>
     Private Sub _PripraviIzpisDT(ByVal _objIzpisDT As DataTable, ByVal _nStolpcev As Integer)
         For n As Integer = 1 To _nStolpcev
@@ -211,8 +213,8 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Doda vrstice področja _sTip. Vrstica, ki ne gre več na stran, začne novo stran, ta pa dobi
-    ''' najprej vrstice področja NASLOV.
+    ''' Adds the rows of area _sTip. A row that no longer fits on the page starts a new page, which
+    ''' first gets the rows of area NASLOV.
     ''' </summary>
     Private Sub _DodajPodrocje(ByVal _objIzpisDT As DataTable, ByVal _objOblikaDT As DataTable, ByVal _sTip As String, _
                                ByVal _objGlavaDR As DataRow, ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable, _
@@ -242,9 +244,10 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Ena vrstica izpisa iz elementov oblike. Element z OPIS /LINE/, /DLINE/ ali /SLIKA/;ime je sam
-    ''' vrstica (črta od X do X2, slika na X širine X2); drugi so celice: besedilo OPIS ali vrednost
-    ''' polja DATAFIELD (s funkcijo, npr. SUM(VREDNOST), čez postavke) v obliki NUMBERFORMAT.
+    ''' One print row from the layout's elements. An element with OPIS /LINE/, /DLINE/ or /SLIKA/;name
+    ''' is a row by itself (a line from X to X2, a picture at X, X2 wide); the others are cells: the
+    ''' text OPIS or the value of field DATAFIELD (with a function over the lines, e.g. SUM(VREDNOST))
+    ''' in the format NUMBERFORMAT.
     ''' </summary>
     Private Function _SestaviVrstico(ByVal _objIzpisDT As DataTable, ByVal _aElementi() As DataRow, _
                                      ByVal _objPodatkiDR As DataRow, ByVal _objPostavkeDT As DataTable) As DataRow
@@ -273,14 +276,14 @@ Partial Module DokumentiModul
             _objVrsticaDR("MaxCol") = n
         Next
         If _nVisina = 0 Then _nVisina = _nPrivzetaVisina
-        ' Celica v več vrsticah dvigne višino vrstice, MAXHEIGHTCRLF to pove izvozom.
+        ' A cell of several lines raises the row's height; MAXHEIGHTCRLF tells the exports.
         _objVrsticaDR("MaxHeight") = _nVisina * _nVrstic
         If _nVrstic > 1 Then _objVrsticaDR("MAXHEIGHTCRLF") = _nVisina * _nVrstic
         Return _objVrsticaDR
     End Function
 
     ''' <summary>
-    ''' FontC celice: pisava;velikost;krepko;ležeče;podčrtano;ozadje;barva;širina(mm);okvir.
+    ''' A cell's FontC: font;size;bold;italic;underlined;background;colour;width(mm);frame.
     ''' </summary>
     Private Function _FontCelice(ByVal _objEl As DataRow) As String
         Dim _sPisava As String = _objEl("PISAVA").ToString
@@ -316,9 +319,9 @@ Partial Module DokumentiModul
 
 #Region "Potni nalog"
     ''' <summary>
-    ''' Faktor za preračun zneska iz valute _sIzValute v _sVValuto na dan _dDatum po tečajnici TECAJ
-    ''' (SREDNJI = enot valute za 1 EUR, velja zadnji tečaj do tega dne). Prazna valuta je EUR. Brez tečaja
-    ''' sporočilo in 0.
+    ''' The factor that converts an amount from currency _sIzValute into _sVValuto on day _dDatum by
+    ''' the rate list TECAJ (SREDNJI = units of the currency for 1 EUR; the last rate up to that day
+    ''' holds). An empty currency is EUR. Without a rate, a message and 0.
     ''' </summary>
     Public Function Menjalnica(ByVal _sIzValute As String, ByVal _sVValuto As String, ByVal _dDatum As Date) As Double
         Dim _nIz As Double = _TecajValute(_sIzValute, _dDatum)
@@ -347,7 +350,8 @@ Partial Module DokumentiModul
     End Function
 
     ''' <summary>
-    ''' Vnos prehodov meje potnega naloga (PREHODI), ki jih nato uporabi obračun dnevnic.
+    ''' Entry of the travel order's border crossings (PREHODI), which the settlement of the daily
+    ''' allowances then uses.
     ''' </summary>
     Public Sub _Prehodi(ByVal _objFrmDok As Dokumenti, ByVal _sStevilka As String)
         If Len(_sStevilka) <> 13 Then
@@ -361,7 +365,7 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Vnos delovnih nalogov, opravljenih na potnem nalogu (DELOVNI).
+    ''' Entry of the work orders done on the travel order (DELOVNI).
     ''' </summary>
     Public Sub _Delovni(ByVal _objFrmDok As Dokumenti, ByVal _sStevilka As String)
         If Len(_sStevilka) <> 13 Then
@@ -373,8 +377,8 @@ Partial Module DokumentiModul
 #End Region
 
     ''' <summary>
-    ''' Zapiše datoteko, shranjeno v bazi pod potjo _sShranjenaPot (DATOTEKE_BINARY), v _sLokalnaPot in
-    ''' jo z _bOdpri odpre s programom, ki je za to vrsto datotek.
+    ''' Writes the file kept in the database under the path _sShranjenaPot (DATOTEKE_BINARY) to
+    ''' _sLokalnaPot and, with _bOdpri, opens it with the program for that type of file.
     ''' </summary>
     Public Sub _PreberiFileIzSQLServer(ByVal _sLokalnaPot As String, ByVal _sShranjenaPot As String, ByVal _bOdpri As Boolean, ByVal _sImeDatoteke As String)
         Dim _aPodatki() As Byte = Nothing

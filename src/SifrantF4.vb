@@ -1,24 +1,26 @@
 ''' <summary>
-''' Vzdrževanje šifranta. Tabela _sTabeladic iz "P" je v mreži (stolpci iz vrstic F3_Stolpec slovarja), nad
-''' njo so polja (F4_Polje), pod njo gumbi (F4_Button) istoimenske tabele slovarja; vrstica F4_Forma da napis,
-''' velikost in v DATAFIELD stolpec nadrejene šifre. Klik na vrstico jo naloži v polja; "Shrani" jo doda ali
-''' popravi, "Briši" jo zbriše, "Nov" počisti polja, vse po ključnem stolpcu _sVrniKey, ki mora biti med polji.
-''' Klicatelj nastavi javna polja, pokliče _Azuriraj in formo prikaže; gumb postavi Tag na svoj napis.
+''' Maintenance of a code list. Table _sTabeladic of "P" is in the grid (columns from the dictionary's
+''' F3_Stolpec rows), above it the fields (F4_Polje), below it the buttons (F4_Button) of the dictionary
+''' table of the same name; the F4_Forma row gives the caption, the size and, in DATAFIELD, the column
+''' of the parent code. A click on a row loads it into the fields; "Shrani" adds or updates it, "Briši"
+''' deletes it, "Nov" clears the fields, all by the key column _sVrniKey, which must be among the
+''' fields. The caller sets the public fields, calls _Azuriraj and shows the form; a button sets Tag to
+''' its caption.
 ''' </summary>
 Public Class SifrantF4
-    Public _sTabeladic As String = ""           ' tabela šifranta v "P" in istoimenska tabela slovarja v "D"
-    Public _sVrniKey As String = ""             ' ključni stolpec tabele šifranta
-    Public _sNadrejenaSifra As String = ""      ' nadrejena šifra: omeji vrstice in se zapiše v stolpec nadrejene šifre
-    Public _bVrni As Boolean = False            ' True: dvoklik ali Enter na vrstici jo izbere
-    Public _bUporTab As Boolean = False         ' polja so na zavihkih (vrstice F4_TabControl)
-    Public _objKljuc As Object = Nothing        ' pred prikazom ključ vrstice, na katero se postavi; po izbiri (Tag "Izberi") izbrani ključ
+    Public _sTabeladic As String = ""           ' the code list's table in "P" and the dictionary table of the same name in "D"
+    Public _sVrniKey As String = ""             ' the key column of the code list's table
+    Public _sNadrejenaSifra As String = ""      ' the parent code: limits the rows and is written into the parent code's column
+    Public _bVrni As Boolean = False            ' True: a double-click or Enter on a row picks it
+    Public _bUporTab As Boolean = False         ' the fields are on tabs (F4_TabControl rows)
+    Public _objKljuc As Object = Nothing        ' before showing, the key of the row to go to; after a pick (Tag "Izberi"), the picked key
 
-    Private _sNadrejenoPolje As String = ""     ' stolpec nadrejene šifre (DATAFIELD vrstice F4_Forma)
-    Private _objF4DT As New DataTable           ' vrstice šifranta v mreži
-    Private _objShemaDT As New DataTable        ' stolpci tabele šifranta, za tipe parametrov
+    Private _sNadrejenoPolje As String = ""     ' the parent code's column (DATAFIELD of the F4_Forma row)
+    Private _objF4DT As New DataTable           ' the code list's rows in the grid
+    Private _objShemaDT As New DataTable        ' the columns of the code list's table, for the parameters' types
 
     ''' <summary>
-    ''' Zgradi formo iz slovarja _sTabeladic in naloži vrstice šifranta.
+    ''' Builds the form from the dictionary _sTabeladic and loads the code list's rows.
     ''' </summary>
     Public Sub _Azuriraj()
         Try
@@ -34,7 +36,7 @@ Public Class SifrantF4
 
             _Nalozi_HiText("F4_Polje", _sTabeladic, Me, _bUporTab, Nothing, _objPanelZgornji, Nothing)
             _Pocisti_Hitext(Me)
-            ' zgornji panel je visok kot polja v njem (z zavihki še glava zavihkov)
+            ' the upper panel is as high as its fields (with tabs, and the tabs' header)
             Dim nVisina As Integer = 0
             For Each objPolje As Control In _objPanelZgornji.Controls.Find("HiText", True)
                 nVisina = Math.Max(nVisina, objPolje.Bottom)
@@ -58,7 +60,7 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Vrstice šifranta v mrežo, po ključu; z nadrejeno šifro samo njene.
+    ''' The code list's rows into the grid, by key; with a parent code only its own.
     ''' </summary>
     Private Sub NaloziSeznam()
         Dim sSel As String = _VrniSqlSelectFormatDataGrid("F3_Stolpec", _sTabeladic, Nothing)
@@ -76,7 +78,8 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Doda parameter v tipu stolpca tabele šifranta; prazna številka ali datum je NULL, prazna logična False.
+    ''' Adds a parameter of the type of the code list's column; an empty number or date is NULL, an
+    ''' empty logical False.
     ''' </summary>
     Private Sub DodajParameter(ByVal objHda As HDABase, ByVal sIme As String, ByVal sStolpec As String, ByVal objVrednost As Object)
         Dim sVrednost As String = JeNul(objVrednost, "").ToString
@@ -95,7 +98,7 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Polja forme, ki so stolpci tabele šifranta.
+    ''' The form's fields that are columns of the code list's table.
     ''' </summary>
     Private Function VrniPolja() As List(Of HiText)
         Dim aPolja As New List(Of HiText)
@@ -106,7 +109,7 @@ Public Class SifrantF4
     End Function
 
     ''' <summary>
-    ''' Postavi mrežo na vrstico s ključem in vrstico naloži v polja.
+    ''' Moves the grid to the row with the key and loads the row into the fields.
     ''' </summary>
     Private Sub Postavi(ByVal objKljuc As Object)
         For i As Integer = 0 To _objBindingSource.Count - 1
@@ -130,8 +133,8 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Doda vrstico, če njenega ključa v tabeli še ni, sicer jo popravi. Prazen ključ (številski tudi 0)
-    ''' dobi številko za ena večjo od največje.
+    ''' Adds the row when its key is not in the table yet, otherwise updates it. An empty key (a numeric
+    ''' one also 0) gets the number one above the highest.
     ''' </summary>
     Private Sub Shrani()
         Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
@@ -186,7 +189,7 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Zbriše vrstico s ključem iz polj, ko uporabnik potrdi.
+    ''' Deletes the row with the key of the fields, once the user confirms.
     ''' </summary>
     Private Sub Brisi()
         Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
@@ -209,7 +212,7 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Izbere trenutno vrstico: njen ključ v _objKljuc, Tag "Izberi", forma se skrije.
+    ''' Picks the current row: its key into _objKljuc, Tag "Izberi", and the form hides.
     ''' </summary>
     Private Sub Izberi()
         If _objBindingSource.Current Is Nothing Then Exit Sub
@@ -239,7 +242,8 @@ Public Class SifrantF4
     End Sub
 
     Private Sub SifrantF4_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        ' Z Hide končan dialog dobi še DialogResult: po golem Hide Mono pusti klicateljevo formo onemogočeno.
+        ' A dialog ended with Hide also gets a DialogResult: after a bare Hide, Mono leaves the caller's
+        ' form disabled.
         If Not Me.Visible And Me.Modal Then Me.DialogResult = DialogResult.OK
     End Sub
 
