@@ -520,13 +520,9 @@ Partial Public Class Dokumenti
             Case Keys.PageUp
                 _objSeznamBindingSource.Position = Math.Max(_objSeznamBindingSource.Position - _objSeznamDGV.DisplayedRowCount(False), 0)
                 e.SuppressKeyPress = True
-            Case Keys.Enter
-                e.SuppressKeyPress = True
-                _objSeznamDGV_DoubleClick(sender, e)
-            Case Keys.Escape
-                e.SuppressKeyPress = True
-                _TabControl.SelectTab(0)
-                _VrniHitext("STEVILKA1", Me).Focus()
+            Case Keys.Enter, Keys.Escape
+                ' Enter opens the current document and Esc goes back to the Dokument tab, as in the list.
+                _objSeznamDGV_KeyDown(sender, e)
         End Select
     End Sub
 
