@@ -3,33 +3,27 @@ Option Strict Off
 Partial Public Class Dokumenti
     Inherits System.Windows.Forms.Form
 
-    ' Šifra stroška dnevnice; kilometrina ima "      3" (DodajKM).
+    ' The expense code of the daily allowance; the mileage has "      3" (DodajKM).
     Private Const _sStrosekDnevnica As String = "      1"
 
 #Region "Obračun potnega naloga"
     ''' <summary>
-    ''' Obračun potnega naloga: pobriše prejšnji obračun (vrstice dnevnic in kilometrine), za vsak prehod
-    ''' meje doda tujo dnevnico države (DRZAVE) za čas do naslednjega prehoda oziroma do prihoda, nato
-    ''' kilometrino (DodajKM). Zneski so v valuti obračuna (OBR_VALUTA) po tečaju na dan prihoda.
-    ''' Prehodi, ki niso tega naloga (ali jih še ni), se preberejo iz PREHODI.
+    ''' The settlement of the travel order: deletes the previous settlement (the lines of daily
+    ''' allowances and mileage), adds for every border crossing the country's foreign daily allowance
+    ''' (DRZAVE) for the time up to the next crossing or to the arrival, then the mileage (DodajKM).
+    ''' The amounts are in the settlement currency (OBR_VALUTA) at the rate of the arrival day.
+    ''' Crossings that are not this order's (or none yet) are read from PREHODI.
     ''' </summary>
     Public Sub Obracun(ByVal _objPrehodi As DataTable)
         Try
             If _objPrehodi Is Nothing OrElse _objPrehodi.Select("STEVILKA<>'" & Replace(_sStevilkaDok & "", "'", "''") & "'").Length > 0 Then
                 _objPrehodi = New DataTable
-                Using _objBaza As New HDABase("P", 120)
-                    _objBaza._sSQL = "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM"
-                    _objBaza._OpenConnection()
-                    _objBaza._InitializeCommand()
-                    _objBaza._AddParameter("@STEVILKA", "VARCHAR", 13, _sStevilkaDok & "")
-                    _objBaza._InitializeDataAdapter()
-                    _objBaza._objDataAdap.Fill(_objPrehodi)
-                End Using
+                _NapolniTabelo("P", "SELECT * FROM PREHODI WHERE STEVILKA=@STEVILKA ORDER BY DATUM", _objPrehodi, "@STEVILKA", "VARCHAR", 13, _sStevilkaDok & "")
                 _objPrehodiDT = _objPrehodi
             End If
 
-            ' Vrstico, ki jo je mreža začela, bi obračun shranil prazno: zavrže se, dodajanje vrstic v mreži pa
-            ' ostane izklopljeno do kilometrine.
+            ' A line the grid has begun would be saved empty by the settlement: it is dropped, and adding
+            ' lines in the grid stays off until the mileage.
             _objPostavkeDGV.AllowUserToAddRows = False
             _objPostavkeBindingSource.CancelEdit()
             For i As Integer = _objPostavkeDT.Rows.Count - 1 To 0 Step -1
@@ -62,7 +56,7 @@ Partial Public Class Dokumenti
                 End If
             Next
 
-            ' DodajKM oštevilči svojo vrstico po vrsticah mreže, skupaj z vrstico za novo.
+            ' DodajKM numbers its line by the grid's rows, the row for a new line included.
             _objPostavkeDGV.AllowUserToAddRows = True
             DodajKM()
             _objPostavkeDT.AcceptChanges()
@@ -74,7 +68,8 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
-    ''' Dnevnic za čas v državi: vsakih polnih 24 ur ena, ostanek nad 12 ur še ena, od 8 do 12 ur pol.
+    ''' The daily allowances for a time in a country: one for every full 24 hours, one more for a
+    ''' remainder over 12 hours, a half for 8 to 12 hours.
     ''' </summary>
     Private Function _SteviloDnevnic(ByVal _nUr As Double) As Double
         Dim _nDnevnic As Double = Int(_nUr / 24)
@@ -88,14 +83,14 @@ Partial Public Class Dokumenti
     End Function
 
     ''' <summary>
-    ''' "Zberi podatke": nalogi seznama (SQL seznama z njegovimi pogoji) gredo v _objSeznamDT, vsak se odpre,
-    ''' obračuna (Obracun) in shrani. Nato forma ostane na novem dokumentu.
+    ''' "Zberi podatke": the orders of the list (the list SQL with its conditions) go into _objSeznamDT;
+    ''' each is opened, settled (Obracun) and saved. Then the form stays on a new document.
     ''' </summary>
     Public Sub _SerijskiDnev()
         Dim _aStevilke As New List(Of String)
         Dim _nNapak As Integer = 0
         Try
-            ' Nalogi v seznam, ki ga klicatelj nato pokaže (_NapolniSeznamDataGrid).
+            ' The orders go into the list, which the caller then shows (_NapolniSeznamDataGrid).
             _objSeznamDT = New DataTable
             Using _objBaza As New HDABase("P", 120)
                 _objBaza._sSQL = _sSqlSeznam
@@ -124,7 +119,7 @@ Partial Public Class Dokumenti
             My.Forms.Pocakaj.Close()
             My.Forms.Pocakaj = Nothing
 
-            If _VAR("STARNOV", Me) = "STAR" Then _SprostiDokument()
+            If _VAR("STARNOV", Me) = "STAR" Then _ZaklepDokumenta(_sStevilkaDok, False)
             _objPostavkeDT.Clear()
             _objAkontacDT.Clear()
             _Pocisti_Hitext(Me)
@@ -140,9 +135,9 @@ Partial Public Class Dokumenti
 #End Region
 
     ''' <summary>
-    ''' "Kopiraj": dokument (trenutni v seznamu, kadar je odprt seznam, sicer odprti) postane nov
-    ''' dokument z istimi podatki glave in postavkami; številko dobi ob shranjevanju. Izvirnik se
-    ''' sprosti, akontacije ostanejo izvirniku.
+    ''' "Kopiraj": the document (the current one of the list when the list is open, otherwise the open
+    ''' one) becomes a new document with the same header data and lines; it gets its number when it is
+    ''' saved. The original is released; the advances stay with the original.
     ''' </summary>
     Public Sub _Kopiraj_vNovDok(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
@@ -153,7 +148,7 @@ Partial Public Class Dokumenti
                 _MojMsg("Najprej izberi shranjen dokument, ki ga kopiraš!", "Kopiraj", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", "")
                 Exit Sub
             End If
-            _SprostiDokument()
+            _ZaklepDokumenta(_sStevilkaDok, False)
             _Init_PoljaDokument("", "")
             _objAkontacDT.Clear()
             _TabControl.SelectTab(0)
@@ -165,7 +160,7 @@ Partial Public Class Dokumenti
 
 #Region "Akontacije"
     ''' <summary>
-    ''' Vsota akontacij po valutah v _objSumAKONTACIJE, ob vsaki spremembi seznama akontacij.
+    ''' The sum of the advances by currency in _objSumAKONTACIJE, on every change of the advances list.
     ''' </summary>
     Private Sub _objAkontacBindingSource_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles _objAkontacBindingSource.ListChanged
         Try
@@ -173,7 +168,11 @@ Partial Public Class Dokumenti
             If Not _JePoljeDT("ZNESEK", _objAkontacDT) Then Exit Sub
             _objSumAKONTACIJE.Columns.Add("AKONTACIJE", 120)
             Dim _objVsota As New ListViewItem("Skupaj")
-            For Each _sValuta As String In _objAkontacDT.Rows.Cast(Of DataRow).Select(Function(r) r("VALUTA").ToString).Distinct
+            Dim _aValute As New List(Of String)
+            For Each _objVrstica As DataRow In _objAkontacDT.Rows
+                If Not _aValute.Contains(_objVrstica("VALUTA").ToString) Then _aValute.Add(_objVrstica("VALUTA").ToString)
+            Next
+            For Each _sValuta As String In _aValute
                 _objSumAKONTACIJE.Columns.Add(_sValuta, 100, HorizontalAlignment.Right)
                 _objVsota.SubItems.Add(Format(JeNul(_objAkontacDT.Compute("SUM(ZNESEK)", "VALUTA='" & Replace(_sValuta, "'", "''") & "'"), 0), "#,##0.00"))
             Next

@@ -115,20 +115,8 @@ Partial Public Class Dokumenti
                 End If
             End If
 
-            Using _objBaza As New HDABase("P", 120)
-                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK=@sUporabnik WHERE STEVILKA=@sStevilka AND (UPORABNIK IS NULL OR UPORABNIK='' OR UPORABNIK=@sUporabnik)"
-                _objBaza._OpenConnection()
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sUporabnik", "VARCHAR", 20, _gsUporabnik)
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._cobjComm.ExecuteNonQuery()
-
-                _objBaza._sSQL = "SELECT * FROM " & _sTabelaGlava & " WHERE STEVILKA=@sStevilka"
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objGlavaDT)
-            End Using
+            _ZaklepDokumenta(_sStevilka, True)
+            _NapolniTabelo("P", "SELECT * FROM " & _sTabelaGlava & " WHERE STEVILKA=@sStevilka", _objGlavaDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
 
             If _objGlavaDT.Rows.Count = 0 Then
                 _MojMsg("Dokument " & _sStevilka & " ne obstaja!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, _sStevilka, "")
@@ -140,7 +128,7 @@ Partial Public Class Dokumenti
                 Return False
             End If
 
-            If _VAR("STARNOV", Me) = "STAR" And _sStevilkaDok <> _sStevilka Then _SprostiDokument()
+            If _VAR("STARNOV", Me) = "STAR" And _sStevilkaDok <> _sStevilka Then _ZaklepDokumenta(_sStevilkaDok, False)
 
             _Pocisti_Hitext(Me)
             For Each _objPolje As HiText In Me.Controls.Find("HiText", True)
@@ -170,25 +158,14 @@ Partial Public Class Dokumenti
         _OpustiZacetoPostavko()
         _objPostavkeDGV.DataSource = Nothing
         _objPostavkeDT.Clear()
-        Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = _sSqlPostavke & " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST"
-            _objBaza._OpenConnection()
-            _objBaza._InitializeCommand()
-            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-            _objBaza._InitializeDataAdapter()
-            _objBaza._objDataAdap.Fill(_objPostavkeDT)
-            _objPostavkeDGV.DataSource = _objPostavkeBindingSource
+        _NapolniTabelo("P", _sSqlPostavke & " WHERE STEVILKA=@sStevilka ORDER BY ZAP_ST", _objPostavkeDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
+        _objPostavkeDGV.DataSource = _objPostavkeBindingSource
 
-            If _sSqlAkontac <> "" Then
-                _objAkontacDT.Clear()
-                _objBaza._sSQL = _sSqlAkontac & " WHERE STEVILKA=@sStevilka ORDER BY ZAP"
-                _objBaza._InitializeCommand()
-                _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
-                _objBaza._InitializeDataAdapter()
-                _objBaza._objDataAdap.Fill(_objAkontacDT)
-                _objAkontacBindingSource.DataSource = _objAkontacDT
-            End If
-        End Using
+        If _sSqlAkontac <> "" Then
+            _objAkontacDT.Clear()
+            _NapolniTabelo("P", _sSqlAkontac & " WHERE STEVILKA=@sStevilka ORDER BY ZAP", _objAkontacDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
+            _objAkontacBindingSource.DataSource = _objAkontacDT
+        End If
     End Sub
 
     ''' <summary>
@@ -255,14 +232,19 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
-    ''' Releases this user's lock on the open document.
+    ''' The lock (UPORABNIK) of document _sStevilka: _bZakleni takes it for this user, only while nobody
+    ''' else holds it; otherwise this user's lock is released.
     ''' </summary>
-    Private Sub _SprostiDokument()
+    Private Sub _ZaklepDokumenta(ByVal _sStevilka As String, ByVal _bZakleni As Boolean)
         Using _objBaza As New HDABase("P", 120)
-            _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK='' WHERE STEVILKA=@sStevilka AND UPORABNIK=@sUporabnik"
+            If _bZakleni Then
+                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK=@sUporabnik WHERE STEVILKA=@sStevilka AND (UPORABNIK IS NULL OR UPORABNIK='' OR UPORABNIK=@sUporabnik)"
+            Else
+                _objBaza._sSQL = "UPDATE " & _sTabelaGlava & " SET UPORABNIK='' WHERE STEVILKA=@sStevilka AND UPORABNIK=@sUporabnik"
+            End If
             _objBaza._OpenConnection()
             _objBaza._InitializeCommand()
-            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilkaDok)
+            _objBaza._AddParameter("@sStevilka", "VARCHAR", 13, _sStevilka)
             _objBaza._AddParameter("@sUporabnik", "VARCHAR", 20, _gsUporabnik)
             _objBaza._cobjComm.ExecuteNonQuery()
         End Using
@@ -538,13 +520,9 @@ Partial Public Class Dokumenti
             Case Keys.PageUp
                 _objSeznamBindingSource.Position = Math.Max(_objSeznamBindingSource.Position - _objSeznamDGV.DisplayedRowCount(False), 0)
                 e.SuppressKeyPress = True
-            Case Keys.Enter
-                e.SuppressKeyPress = True
-                _objSeznamDGV_DoubleClick(sender, e)
-            Case Keys.Escape
-                e.SuppressKeyPress = True
-                _TabControl.SelectTab(0)
-                _VrniHitext("STEVILKA1", Me).Focus()
+            Case Keys.Enter, Keys.Escape
+                ' Enter opens the current document and Esc goes back to the Dokument tab, as in the list.
+                _objSeznamDGV_KeyDown(sender, e)
         End Select
     End Sub
 
