@@ -155,14 +155,7 @@ Partial Module Exporti
             ' As in _IzvozExcel: OPENOFFICE 1 opens the file in OpenOffice, otherwise the system
             ' opens it with the program of its extension.
             Dim _objNastavitevDT As New DataTable
-            Using _objHDA As New HDABase("P", 120)
-                _objHDA._sSQL = "SELECT VREDNOST FROM NASTAVITVE WHERE SPREMENLJIVKA='OPENOFFICE' AND UPORABNIK=@UPORABNIK"
-                _objHDA._OpenConnection()
-                _objHDA._InitializeCommand()
-                _objHDA._AddParameter("@UPORABNIK", "VARCHAR", 20, _gsUporabnik)
-                _objHDA._InitializeDataAdapter()
-                _objHDA._objDataAdap.Fill(_objNastavitevDT)
-            End Using
+            DokumentiModul._NapolniTabelo("P", "SELECT VREDNOST FROM NASTAVITVE WHERE SPREMENLJIVKA='OPENOFFICE' AND UPORABNIK=@UPORABNIK", _objNastavitevDT, "@UPORABNIK", "VARCHAR", 20, _gsUporabnik)
             If _objNastavitevDT.Rows.Count > 0 AndAlso _objNastavitevDT.Rows(0)("VREDNOST").ToString = "1" Then
                 _OdpriOpenOffice(_sOutputFileName)
             Else
