@@ -171,20 +171,29 @@ Partial Public Class Dokumenti
     ''' <summary>
     ''' Drops a line the grid has begun with nothing entered, so that the grid shows again the lines of
     ''' the table and its row for a new line. Mono's grid begins such a line as soon as its row for a new
-    ''' line becomes current and ends it only through its own CancelEdit, which begins the next one at
-    ''' once unless the grid is being bound; a line dropped by a change of the table leaves the grid
-    ''' drawing its last line as the row for a new line. So the grid is put on its last row and bound
-    ''' anew (a binding context of its own), which drops the line and begins none.
+    ''' line becomes current, marks that in its field new_row_editing (which .NET's grid has not) and
+    ''' ends it only through its own CancelEdit, which begins the next one at once unless the grid is
+    ''' being bound. A line the grid still holds is dropped so: the grid is put on it and bound anew (a
+    ''' binding context of its own). A line already dropped by a change of the table (a save, a delete
+    ''' of the empty lines, the reset after a print) leaves only the mark, also where the grid looks
+    ''' right, and after the next reading of the lines the grid would draw their last as its row for a
+    ''' new line: the mark is cleared and the grid bound anew.
     ''' </summary>
     Friend Sub _OpustiZacetoPostavko()
-        If _objPostavkeDGV.Rows.Count = _objPostavkeBindingSource.Count + 1 And _objPostavkeBindingSource.Count = _objPostavkeDT.Select().Length Then Exit Sub
-        For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
-            If _objStolpec.Visible Then
-                _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
-                _objPostavkeDGV.BindingContext = New BindingContext
-                Exit For
-            End If
-        Next
+        Dim _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If _objZacetaVrstica Is Nothing Then Exit Sub
+        If Not CBool(_objZacetaVrstica.GetValue(_objPostavkeDGV)) Then Exit Sub
+        If _objPostavkeBindingSource.Count < _objPostavkeDGV.Rows.Count Then
+            _objZacetaVrstica.SetValue(_objPostavkeDGV, False)
+        Else
+            For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
+                If _objStolpec.Visible Then
+                    _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
+                    Exit For
+                End If
+            Next
+        End If
+        _objPostavkeDGV.BindingContext = New BindingContext
     End Sub
 
     ''' <summary>

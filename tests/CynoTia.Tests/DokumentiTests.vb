@@ -293,8 +293,10 @@ Public Class DokumentiTests
         Try
             Dim _objDok As Dokumenti = Odpri("PROMET")
             OdpriIzSeznama(_objDok, "2024X80000001")
-            ' A click on the row for a new line, then the save; the order is opened again.
+            ' A click on the row for a new line and back on the first line, then the save; the order is
+            ' opened again.
             Vrstica(_objDok, -1)
+            Vrstica(_objDok, 0)
             Using Odgovarjaj()
                 Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
             End Using
