@@ -1,4 +1,4 @@
-Imports CynoTia.SplosneFinP
+Imports HDA2.SplosneFinP
 Partial Public Class Dokumenti
     Inherits System.Windows.Forms.Form
 

@@ -321,7 +321,7 @@ Partial Module DokumentiModul
     ''' <summary>
     ''' The factor that converts an amount from currency _sIzValute into _sVValuto on day _dDatum by
     ''' the rate list TECAJ (SREDNJI = units of the currency for 1 EUR; the last rate up to that day
-    ''' holds). An empty currency is EUR. Without a rate, a message and 0.
+    ''' holds). An empty currency is the home currency _gDomValuta. Without a rate, a message and 0.
     ''' </summary>
     Public Function Menjalnica(ByVal _sIzValute As String, ByVal _sVValuto As String, ByVal _dDatum As Date) As Double
         Dim _nIz As Double = _TecajValute(_sIzValute, _dDatum)
@@ -333,7 +333,7 @@ Partial Module DokumentiModul
     Private Function _TecajValute(ByVal _sValuta As String, ByVal _dDatum As Date) As Double
         Dim _nTecaj As Double = 0
         _sValuta = Trim(_sValuta & "").ToUpper
-        If _sValuta = "" Or _sValuta = "EUR" Then Return 1
+        If _sValuta = "" Or _sValuta = _gDomValuta Then Return 1
         Using _objBaza As New HDABase("P", 120)
             _objBaza._sSQL = "SELECT TOP 1 SREDNJI FROM TECAJ WHERE DEVIZA=@DEVIZA AND DATUM<=@DATUM ORDER BY DATUM DESC"
             _objBaza._OpenConnection()

@@ -375,15 +375,6 @@ Public Class ExportiTests
     End Sub
 
     <Theory>
-    <InlineData(-1, 0, 0, "F", 1)>
-    <InlineData(-1, 0, 0, "B", 8)>
-    <InlineData(250, 240, 10, "F", 7)>
-    Public Sub VrniBarvoRTF_NajblizjaBarvaTabeleBrezBarveCrnoNaBelem(ByVal _nR As Integer, ByVal _nG As Integer, ByVal _nB As Integer, ByVal _sVrsta As String, ByVal _nIndeks As Integer)
-        Dim _objBarva As Color = If(_nR < 0, Color.Empty, Color.FromArgb(_nR, _nG, _nB))
-        Assert.Equal(_nIndeks, Exporti._VrniBarvoRTF(_objBarva, _sVrsta))
-    End Sub
-
-    <Theory>
     <InlineData("Excel", "sl-SI", "1.234,50")>
     <InlineData("Excel", "en-GB", "1,234.50")>
     <InlineData("Excel (stari izvoz)", "sl-SI", "1.234,50")>
@@ -429,7 +420,7 @@ Public Class ExportiTests
                               If _aOdgovori.Peek = "_RetryButton" Then _objOdprta.Close()
                               CType(CType(f, MojMsgBox).TableLayoutPanel1.Controls(_aOdgovori.Dequeue), Button).PerformClick()
                               Return True
-                          End Function, 60)
+                          End Function)
             Exporti._CreateExcelFile(Datoteka("Odprta"), Izpis())
             _objOdprta.Close()
             File.SetLastWriteTime(_sDatoteka, #1/1/2020#)

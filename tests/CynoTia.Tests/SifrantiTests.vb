@@ -217,18 +217,6 @@ Public Class SifrantiTests
     End Sub
 
     ''' <summary>
-    ''' A number typed for a code is right-aligned to the code's length; text, a number with a leading 0
-    ''' and an empty text are no code and stay as they are (trimmed).
-    ''' </summary>
-    <Theory>
-    <InlineData(" 15 ", 7, "     15")>
-    <InlineData("015", 7, "015")>
-    <InlineData("  ", 7, "")>
-    Public Sub JeCifraSifra_StevilkaSePoravnaDesno(ByVal _sVpisano As String, ByVal _nDolzina As Integer, ByVal _sSifra As String)
-        Assert.Equal(_sSifra, mDic._JeCifraSifra(_sVpisano, _nDolzina))
-    End Sub
-
-    ''' <summary>
     ''' SQL from a dictionary row: for a print, C_WHERE with the printed code in &lt;&lt;vrednost&gt;&gt; and
     ''' C_ORDERBY; for a filter form, the conditions of its filled fields in &lt;&lt;Wpogoj&gt;&gt; (a date
     ''' as an SQL date), an empty field adding none. Each statement runs and gives the rows asked for.

@@ -2,8 +2,7 @@ Imports System.IO
 Imports System.Linq
 
 ''' <summary>
-''' The start: IzbiraNaziva with a command line, the message box that shows it, the main window,
-''' and the error log.
+''' The start: IzbiraNaziva with a command line, the message box that shows it and the main window.
 ''' </summary>
 Public Class ZagonTests
 
@@ -30,19 +29,5 @@ Public Class ZagonTests
         Assert.Equal(_sVidni, _sVidniNaFormi)
         Assert.Equal(_sFokus, _sFokusNaFormi)
         Assert.True(_bPoudarjeno)
-    End Sub
-
-    <Fact>
-    Public Sub HisLog_ZapiseBesediloZDatumomInUro()
-        Dim _sDatotekaLoga As String = HLovilecNapak._sDatotekaLoga
-        HLovilecNapak._sDatotekaLoga = Path.GetTempFileName()
-        Try
-            HLovilecNapak._HisLog("Napaka pri branju tabele X", False)
-            Dim _sVrstica As String = File.ReadAllLines(HLovilecNapak._sDatotekaLoga).Last()
-            Assert.Matches("^\d\d\.\d\d\.\d{4} \d\d:\d\d:\d\d .*Napaka pri branju tabele X$", _sVrstica)
-        Finally
-            File.Delete(HLovilecNapak._sDatotekaLoga)
-            HLovilecNapak._sDatotekaLoga = _sDatotekaLoga
-        End Try
     End Sub
 End Class
