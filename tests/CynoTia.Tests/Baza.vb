@@ -82,7 +82,7 @@ Public MustInherit Class OknaTest
     End Sub
 
     Protected Shared Function Odgovori(ByVal _odgovor As Func(Of Form, Boolean)) As IDisposable
-        Return New Odgovor(_odgovor, 60)
+        Return New Odgovor(_odgovor)
     End Function
 
     ''' <summary>A dictionary form built on _sTabelaDic as the menu opens it.</summary>

@@ -9,35 +9,45 @@ Imports System.Linq
 ''' </summary>
 Module Dialogi
     ''' <summary>
-    ''' Calls _odgovor for each visible form until it returns True for one; the timer stops then.
+    ''' Calls _odgovor for each visible form until it returns True for one. After 60 seconds a second
+    ''' timer hides every form still shown, and goes on doing so until the first is disposed: it ticks
+    ''' also while an answer waits in a dialog of its own (Mono fires no timer while its tick runs), so
+    ''' a dialog nobody answers ends the test instead of holding it.
     ''' </summary>
     Public Function Odgovori(ByVal _odgovor As Func(Of Form, Boolean)) As Timer
         Dim _objTimer As New Timer With {.Interval = 150}
+        Dim _objRok As New Timer With {.Interval = 60000}
         AddHandler _objTimer.Tick, Sub()
                                        For Each _objForma As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                            If _objForma.Visible AndAlso _odgovor(_objForma) Then Exit For
                                        Next
                                    End Sub
+        AddHandler _objRok.Tick, Sub()
+                                     _objRok.Interval = 150
+                                     For Each _objForma As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If _objForma.Visible Then _objForma.Hide()
+                                     Next
+                                 End Sub
+        AddHandler _objTimer.Disposed, Sub() _objRok.Dispose()
         _objTimer.Start()
+        _objRok.Start()
         Return _objTimer
     End Function
 End Module
 
 ''' <summary>
 ''' Dialogi.Odgovori for a test. An answer that fails hides the form it answers and every form
-''' after it, and the failure is thrown when the answering ends; after _nSekund seconds every form still
-''' open is hidden. Either way a dialog the test did not expect ends the test instead of holding it.
+''' after it, and the failure is thrown when the answering ends.
 ''' </summary>
 Public NotInheritable Class Odgovor
     Implements IDisposable
     Private ReadOnly _objCasovnik As Timer
     Private _objNapaka As Exception
 
-    Public Sub New(ByVal _odgovor As Func(Of Form, Boolean), ByVal _nSekund As Integer)
-        Dim _dRok As Date = Now.AddSeconds(_nSekund)
+    Public Sub New(ByVal _odgovor As Func(Of Form, Boolean))
         _objCasovnik = Dialogi.Odgovori(Function(f)
                                             Try
-                                                If _objNapaka Is Nothing And Now < _dRok Then Return _odgovor(f)
+                                                If _objNapaka Is Nothing Then Return _odgovor(f)
                                             Catch ex As Exception
                                                 _objNapaka = ex
                                             End Try

@@ -57,6 +57,8 @@ Public Class DialogiTests
         Try
             Using Odgovori(Function(f)
                                Dim _objGrid As SplosnaGrid = TryCast(f, SplosnaGrid)
+                               ' Only the innermost dialog is answered, once the one the last step closed is gone.
+                               If Application.OpenForms.Cast(Of Form)().Last(Function(o) o.Visible) IsNot f Then Return False
                                Select Case True
                                    Case TypeOf f Is MojInputBox And _nKorak = 0
                                        _nKorak = 1

@@ -287,7 +287,7 @@ Public Class GostiteljiTests
                                   Return True
                               End If
                               Return False
-                          End Function, 60)
+                          End Function)
             _objMeni.PerformClick()
             _objMeni.PerformClick()
         End Using
@@ -364,7 +364,7 @@ Public Class GostiteljiTests
                                       _objForma.cmdAcquire.PerformClick()
                                       _objForma.Hide()
                                       Return True
-                                  End Function, 60)
+                                  End Function)
                     _objForma.ShowDialog()
                 End Using
                 Assert.Equal(New Size(600, 600), _objForma.PictureBox1.Image.Size)
