@@ -144,14 +144,14 @@ Partial Module Exporti
                                     ' directory and linked there by absolute path.
                                     If System.IO.File.Exists(CurDir.ToString & "\" & Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1)) Then System.IO.File.Delete(CurDir.ToString & "\" & Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1))
                                     Dim _objBitMap As Image = _VrniSlikoFromLogotipi(Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1), False)
-                                    _objBitMap.Save(CurDir.ToString & "\" & Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1))
+                                    _objBitMap.Save(Path.Combine(CurDir, Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1)))
 
 
                                     ' Pixel sizes are divided by 3.3. A 330 px high image gives a
                                     ' row and picture height of 100.
                                     _sVstavek.Append("<TR height=" & CInt(_objBitMap.Height / 3.3) & ">")
 
-                                    _sVstavek.Append("<IMG SRC=" & CurDir.ToString & "\" & Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1) & " width=" & CInt(_objBitMap.Width / 3.3) & " height=" & CInt(_objBitMap.Height / 3.3) & "/>")
+                                    _sVstavek.Append("<IMG SRC=" & Path.Combine(CurDir, Split(_objDataTable.Rows(_Row).Item(_Cn).ToString, ";")(1)) & " width=" & CInt(_objBitMap.Width / 3.3) & " height=" & CInt(_objBitMap.Height / 3.3) & "/>")
                                 ElseIf _objDataTable.Rows(_Row).Item(_Cn).ToString <> "/LINE/" And _objDataTable.Rows(_Row).Item(_Cn).ToString <> "/DLINE/" Then
                                     If Not LTrim(_objDataTable.Rows(_Row).Item(_Cn).ToString) = "" Then
                                         _sLine = Replace(_objDataTable.Rows(_Row).Item(_Cn).ToString, vbCrLf, " ")

@@ -172,11 +172,11 @@ Sprehod:
                                     System.IO.File.Delete(CurDir().ToString & "\" & Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1))
                                 End If
                                 Dim _Slikca As Image = HiBrowseModul._VrniSlikoFromLogotipi(Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1), False)
-                                _Slikca.Save(CurDir().ToString & "\" & Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1))
+                                _Slikca.Save(Path.Combine(CurDir(), Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1)))
                                 ' Pictures are scaled to 1/3.3 of their pixel size, e.g. a 330 px
                                 ' high logo gives a row and image height of 100.
                                 _sbzapisE.Append("<TR height=" & CInt(_Slikca.Height / 3.3) & ">")
-                                _sbzapisE.Append("<IMG SRC=" & CurDir().ToString & "\" & Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1) & " width=" & CInt(_Slikca.Width / 3.3) & " height=" & CInt(_Slikca.Height / 3.3) & "/>")
+                                _sbzapisE.Append("<IMG SRC=" & Path.Combine(CurDir(), Split(_objDataTable.Rows(_iStrN)(_iStolpecN).ToString, ";")(1)) & " width=" & CInt(_Slikca.Width / 3.3) & " height=" & CInt(_Slikca.Height / 3.3) & "/>")
                             Else
 
                                 If _objDataTable.Rows(_iStrN)(_iStolpecN).ToString <> "/LINE/" And _objDataTable.Rows(_iStrN)(_iStolpecN).ToString <> "/DLINE/" Then
