@@ -6,7 +6,8 @@
 ' reads typed input: a number written the en-US way (1,234.5), else one with a decimal comma and
 ' dots between thousands (1234,5 or 1.234,5, as Excel reads it under the program's Slovenian
 ' settings), a month-first date with "/" (12/31/2024), else it stays text; a cell formatted as
-' text ("@") keeps text as it is. The value read back is the number or date. Pasted pictures are
+' text ("@") keeps text as it is. The value read back is the number or date; a date gets the short
+' date format. Pasted pictures are
 ' kept in memory only, as SpreadsheetML has no pictures. Written from the calls in Exporti.6.vb and
 ' Exporti.7.vb and _IzvozExcelDT (Exporti.8.vb) only.
 
@@ -418,9 +419,16 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         ''' <summary>
         ''' What the cell keeps of a value put into it: text is read as typed input (see the top of
-        ''' the file), other values are kept.
+        ''' the file), other values are kept. A date in a cell of the General format gives the cell the
+        ''' short date format, as Excel does.
         ''' </summary>
         Private Function _Vnos(ByVal _oVnos As Object) As Object
+            Dim _oVrednost As Object = _Preberi(_oVnos)
+            If TypeOf _oVrednost Is Date AndAlso (_sOblika Is Nothing OrElse _sOblika = "General") Then _sOblika = "Short Date"
+            Return _oVrednost
+        End Function
+
+        Private Function _Preberi(ByVal _oVnos As Object) As Object
             If Not TypeOf _oVnos Is String OrElse _sOblika = "@" Then Return _oVnos
             Dim _sBesedilo As String = CStr(_oVnos).Trim
             Dim _objUS As CultureInfo = CultureInfo.GetCultureInfo("en-US")
