@@ -58,6 +58,7 @@ Public Class HiText
 
     Private _sVnosVsebina As String = ""                ' vsebina ob vstopu v polje
     Private _sPreverjenaVsebina As String = ""          ' zadnja šifra, ki je bila najdena ali izbrana
+    Private _sZavrnjenaVsebina As String = ""           ' zadnja šifra, ki je bila zavrnjena
     Private _nVisinaBrezListe As Integer               ' višina brez seznama predlogov
     Private _bSeznamOdprt As Boolean
 
@@ -526,7 +527,8 @@ Public Class HiText
     ''' <summary>
     ''' Looks a typed code up in _Sifrant by _VrniPolje. False (after the message) when the code
     ''' is not there and new codes are not allowed. An empty field, an unchanged value and the
-    ''' value last found or chosen are not looked up.
+    ''' value last found or chosen are not looked up; a refused code is looked up each time, and a
+    ''' refusal clears the description and what was found before it.
     ''' </summary>
     Private Function _PreveriSifro() As Boolean
         Dim _sKoda As String = _uTextBox.Text
@@ -539,7 +541,7 @@ Public Class HiText
             If _sVrniOpis.ToUpper <> "XKEY" Then _ulblOpisSifre.Text = ""
             Return True
         End If
-        If _sKoda = _sVnosVsebina Or _sKoda = _sPreverjenaVsebina Then Return True
+        If (_sKoda = _sVnosVsebina And _sKoda <> _sZavrnjenaVsebina) Or _sKoda = _sPreverjenaVsebina Then Return True
 
         Try
             Using _objBaza As New HDABase("P", 120)
@@ -568,6 +570,11 @@ Public Class HiText
             Return True
         End If
 
+        If _sVrniOpis.ToUpper <> "XKEY" Then _ulblOpisSifre.Text = ""
+        _sVnosVsebina = ""
+        _sPreverjenaVsebina = ""
+        ' The focus given back after the message enters the field again with this code.
+        _sZavrnjenaVsebina = _sKoda
         _MojMsg(Prevodi._Prevedi("ŠIFRA: ") & _sKoda & Prevodi._Prevedi(" NE OBSTAJA!"), "NAPAKA", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, _sKoda, "")
         Return False
     End Function

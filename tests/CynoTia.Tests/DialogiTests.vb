@@ -482,6 +482,23 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' An unknown advance invoice after a known one is refused, its description cleared, and refused
+    ''' again when the field, given the focus back after the message, is left once more.
+    ''' </summary>
+    <Fact>
+    Public Sub SplosnaRTF_NeznanAvansniRacunOstaneZavrnjen()
+        Dim _aSporocila As New List(Of String)
+        Using _objOdgovori = Sporocila(_aSporocila), _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("GLAVA")
+            _objForma._sStevilkaDok = "2026N10000010"
+            Vnesi(_objForma, "STAVANSA", "2026N10000001")
+            Assert.True(Vnesi(_objForma, "STAVANSA", "2026N19999999"))
+            Assert.Equal("", mDic._VrniHitext("STAVANSA", _objForma)._ulblOpisSifre.Text)
+            Assert.True(Vnesi(_objForma, "STAVANSA", "2026N19999999"))
+        End Using
+        Assert.Equal(2, _aSporocila.Count)
+    End Sub
+
+    ''' <summary>
     ''' With the setting MIT, a header's prepayments are the instalments of the pro-forma invoices that
     ''' went into it, asked for only while the field holds 0.
     ''' </summary>
