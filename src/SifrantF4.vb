@@ -3,9 +3,9 @@
 ''' F3_Stolpec rows), above it the fields (F4_Polje), below it the buttons (F4_Button) of the dictionary
 ''' table of the same name; the F4_Forma row gives the caption, the size and, in DATAFIELD, the column
 ''' of the parent code. A click on a row loads it into the fields; "Shrani" adds or updates it, "Briši"
-''' deletes it, "Nov" clears the fields, all by the key column _sVrniKey, which must be among the
-''' fields. The caller sets the public fields, calls _Azuriraj and shows the form; a button sets Tag to
-''' its caption.
+''' deletes it, "Nov" clears the fields to the values the caller set before showing the form, all by
+''' the key column _sVrniKey, which must be among the fields. The caller sets the public fields, calls
+''' _Azuriraj (and may set fields) and shows the form; a button sets Tag to its caption.
 ''' </summary>
 Public Class SifrantF4
     Public _sTabeladic As String = ""           ' the code list's table in "P" and the dictionary table of the same name in "D"
@@ -18,6 +18,7 @@ Public Class SifrantF4
     Private _sNadrejenoPolje As String = ""     ' the parent code's column (DATAFIELD of the F4_Forma row)
     Private _objF4DT As New DataTable           ' the code list's rows in the grid
     Private _objShemaDT As New DataTable        ' the columns of the code list's table, for the parameters' types
+    Private _objZacetne As New Dictionary(Of String, Object)   ' the fields' values when the form is shown: a new row's start values
 
     ''' <summary>
     ''' Builds the form from the dictionary _sTabeladic and loads the code list's rows.
@@ -226,6 +227,9 @@ Public Class SifrantF4
         Select Case Replace(sender.text, "&", "").ToUpper
             Case "NOV"
                 _Pocisti_Hitext(Me)
+                For Each objZacetna As KeyValuePair(Of String, Object) In _objZacetne
+                    _VAR(objZacetna.Key, Me, objZacetna.Value)
+                Next
             Case "SHRANI"
                 Shrani()
             Case "BRIŠI"
@@ -238,6 +242,9 @@ Public Class SifrantF4
     End Sub
 
     Private Sub SifrantF4_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        For Each objPolje As HiText In VrniPolja()
+            _objZacetne(objPolje._sDataField) = objPolje._Vsebina
+        Next
         If JeNul(_objKljuc, "").ToString <> "" Then Postavi(_objKljuc)
     End Sub
 

@@ -448,14 +448,15 @@ Public Class DokumentiOstaloTests
 
     <Fact>
     Public Sub Akontacije_NovaJeNalogaVSeznamuSamoNjegove_PoShranjevanjuNiPrejsnjih()
-        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X90000003', 2024, 3, '', '2024-03-05', 'P01', 'Akontacija', 'R02')")
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ, ODPOTUJE) VALUES ('2024X90000003', 2024, 3, '', '2024-03-05', 'P01', 'Akontacija', 'R02', '2024-03-06')")
         Dim _sAplik As String = AppVars._gsAplik, _sSkupina As String = AppVars._gsUporSkup
         AppVars._gsAplik = "PN"
         AppVars._gsUporSkup = "ADM"
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
         Try
             Assert.True(_objDok._OdpriDokument("2024X90000003"))
-            ' The dialog lists this order's advances (none); a new one, its fields cleared with Nov.
+            ' The dialog lists this order's advances (none); a new one with Nov keeps the order's traveller
+            ' and departure day.
             Dim _nVrstic As Integer = -1
             Using Dialogi.Odgovori(Function(f)
                                        If TypeOf f IsNot SifrantF4 Then Return False
@@ -470,7 +471,7 @@ Public Class DokumentiOstaloTests
                 Gumb(_objDok, "Akont.").PerformClick()
             End Using
             Assert.Equal(0, _nVrstic)
-            Assert.Equal({"2024X90000003"}, Stolpec(Baza.Vrstice("SELECT STEVILKA FROM PLACILA WHERE ZNESEK=70"), "STEVILKA"))
+            Assert.Equal({"2024X90000003|P01|03/06/2024 00:00:00"}, Baza.Vrstice("SELECT STEVILKA, POTNIK, DATUM FROM PLACILA WHERE ZNESEK=70").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(AddressOf Besedilo))))
             Assert.Equal(1, _objDok._objAkontacBindingSource.Count)
 
             ' Saved (without lines), the form is ready for the next order, without this one's advances.
