@@ -50,9 +50,12 @@ Public Class MDIParent
             Case "Izbira obračunske enote (F3)"
                 mDic._MojInputBox("Obračunska enota:", "Šifrant", "", "OBRENOTA", "SIFRA")
             Case "Normativi"
-                mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST", mDic._MojInputBox("Zap. št. sestavine:", "Normativi", "", "NORMATIV", "ZAPST"))
+                ' Prekini (or no key) opens nothing.
+                Dim _sKljuc As String = mDic._MojInputBox("Zap. št. sestavine:", "Normativi", "", "NORMATIV", "ZAPST")
+                If _sKljuc <> "" Then mDic._VzdrzevanjeVrstice("NORMATIV", "ZAPST", _sKljuc)
             Case "Cenik kupcev"
-                mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", mDic._MojInputBox("Šifra blaga:", "Cenik kupcev", "", "CENIKKUP", "SIFRABLAGA"))
+                Dim _sKljuc As String = mDic._MojInputBox("Šifra blaga:", "Cenik kupcev", "", "CENIKKUP", "SIFRABLAGA")
+                If _sKljuc <> "" Then mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", _sKljuc)
             Case "Dnevni tečaji"
                 mDic._Tecaj("TECAJ", New KeyEventArgs(Keys.F3))
             Case "Carinski tečaji"

@@ -156,6 +156,41 @@ Public Class SifrantiTests
         Assert.Equal("Brišem vrstico 20?", _sVprasanje)
     End Sub
 
+    ''' <summary>
+    ''' The menu's bills of materials: Prekini at the key prompt opens nothing; a key not in the table,
+    ''' typed there, is in the new row's key field, and "Shrani" adds the row with it.
+    ''' </summary>
+    <Fact>
+    Public Sub Meni_NormativiPrekiniNeOdpreNicNovKljucJeVNoviVrstici()
+        Dim _aForme As New List(Of String)
+        Try
+            Using _objGlavno As New GlavnoOkno(True)
+                Dim _objVnos As ToolStripItem = AppVars._MDIParent.MenuStrip1.Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripItem)()).First(Function(i) i.Text = "Normativi")
+                Using Odgovori(Function(f)
+                                   Dim _objInput As MojInputBox = TryCast(f, MojInputBox)
+                                   If _objInput Is Nothing And TypeOf f IsNot Vzdrzevanje Then Return False
+                                   _aForme.Add(f.Text & "/" & mDic._VAR("ZAPST", f))
+                                   If _objInput Is Nothing Then
+                                       f.BeginInvoke(Sub() Klikni(f, "Shrani"))
+                                   ElseIf _aForme.Count = 1 Then
+                                       _objInput.DialogResult = DialogResult.Cancel
+                                   Else
+                                       _objInput._objTextBox.Text = "7"
+                                       _objInput.DialogResult = DialogResult.OK
+                                   End If
+                                   Return True
+                               End Function)
+                    _objVnos.PerformClick()
+                    _objVnos.PerformClick()
+                End Using
+            End Using
+            Assert.Equal({"Normativi/", "Normativi/", "Normativ - sestavina/7"}, _aForme.ToArray())
+            Assert.Equal(1, Baza.Vrstice("select ZAPST from NORMATIV where ZAPST=7").Rows.Count)
+        Finally
+            Izvedi("delete from NORMATIV where ZAPST IN (0, 7)")
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Pravila"
