@@ -322,6 +322,8 @@ Public Class ExportiTests
     ''' </summary>
     <Theory>
     <InlineData("Excel", "IzpisTEST.xls", "Šal")>
+    <InlineData("Excel (HTML)", "IzpisTEST.xls", "/CynoTia.png width=")>
+    <InlineData("Excel (HTML z barvami)", "IzpisTEST.xls", "/CynoTia.png width=")>
     <InlineData("RTF", "", "[SLIKA] ")>
     <InlineData("PDF", "IzpisTEST.pdf", "/Subtype /Image")>
     Public Sub Logotip_IzvozZLogotipom(ByVal _sIzvoz As String, ByVal _sDatoteka As String, ByVal _sVsebuje As String)
