@@ -362,24 +362,41 @@ Public Class DokumentiTests
         Assert.Equal(1, _objDok._objPostavkeBindingSource.Position)
     End Sub
 
+    ''' <summary>
+    ''' Briši deletes a saved travel order, once confirmed, with its lines, crossings and work orders,
+    ''' and the form is on a new document; on that new document, never saved, it does nothing.
+    ''' </summary>
     <Fact>
     Public Sub Brisi_DokumentZVrsticamiIzBazeInFormaNaNovem()
-        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000003', 2024, 3, '', '2024-05-08', 'Test brisanja')")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Dim _aTabele() As String = {"PROMET", "PROMET_STROSKI", "PREHODI", "DELOVNI"}
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, NALOGA) VALUES ('2024X70000003', 2024, 3, '', '2024-05-08', 'Test brisanja')")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, OPIS, KOLICINA, CENA, VREDNOST) VALUES ('2024X70000003', 1, 'Parkirnina', 1, 3, 3)")
+        Izvedi("INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (70, '2024X70000003', '2024-05-08 08:00', 'AT')")
+        Izvedi("INSERT INTO DELOVNI (ZAP, STEVILKA) VALUES (70, '2024X70000003')")
         Try
-            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
-            OdpriIzSeznama(_objDok, "2024D70000003")
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            OdpriIzSeznama(_objDok, "2024X70000003")
             Using Odgovarjaj()
                 Gumb(_objDok, "Briši").PerformClick()
             End Using
-            Assert.Equal("ALI RES ŽELIŠ IZBRISATI DOKUMENT 2024D70000003?", _aSporocila.Last())
-            Assert.Equal(0, Baza.Vrstice("SELECT * FROM DOBAVNICA WHERE STEVILKA='2024D70000003'").Rows.Count)
-            Assert.Equal(0, Baza.Vrstice("SELECT * FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'").Rows.Count)
-            Assert.Equal("NOV|", mDic._VAR("STARNOV", _objDok) & "|" & mDic._VAR("STRANKA", _objDok))
+            Assert.Equal("ALI RES ŽELIŠ IZBRISATI DOKUMENT 2024X70000003?", _aSporocila.Last())
+            For Each _sTabela As String In _aTabele
+                Assert.Equal(0, Baza.Vrstice("SELECT * FROM " & _sTabela & " WHERE STEVILKA='2024X70000003'").Rows.Count)
+            Next
+            Assert.Equal("NOV|", mDic._VAR("STARNOV", _objDok) & "|" & mDic._VAR("NALOGA", _objDok))
             Assert.Equal(0, _objDok._objPostavkeDT.Rows.Count)
+
+            _aSporocila.Clear()
+            mDic._VAR("NALOGA", _objDok, "Nov nalog")
+            Using Odgovarjaj()
+                Gumb(_objDok, "Briši").PerformClick()
+            End Using
+            Assert.Empty(_aSporocila)
+            Assert.Equal("Nov nalog", mDic._VAR("NALOGA", _objDok))
         Finally
-            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'")
-            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000003'")
+            For Each _sTabela As String In _aTabele
+                Izvedi("DELETE FROM " & _sTabela & " WHERE STEVILKA='2024X70000003'")
+            Next
         End Try
     End Sub
 
