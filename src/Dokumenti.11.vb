@@ -175,9 +175,9 @@ Partial Public Class Dokumenti
     ''' ends it only through its own CancelEdit, which begins the next one at once unless the grid is
     ''' being bound. A line the grid still holds is dropped so: the grid is put on it and bound anew (a
     ''' binding context of its own). A line already dropped by a change of the table (a save, a delete
-    ''' of the empty lines, the reset after a print) leaves only the mark, also where the grid looks
-    ''' right, and after the next reading of the lines the grid would draw their last as its row for a
-    ''' new line: the mark is cleared and the grid bound anew.
+    ''' of the empty lines, the reset after a print, Opusti in the line loop) leaves only the mark, also
+    ''' where the grid looks right, and after the next reading of the lines the grid would draw their
+    ''' last as its row for a new line: the mark is cleared and the grid bound anew.
     ''' </summary>
     Friend Sub _OpustiZacetoPostavko()
         Dim _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -194,6 +194,21 @@ Partial Public Class Dokumenti
             Next
         End If
         _objPostavkeDGV.BindingContext = New BindingContext
+    End Sub
+
+    ''' <summary>
+    ''' Before the line loop drops a line the grid has begun (Opusti). Mono's BindingSource notes where
+    ''' the grid began the line and on a cancel drops whatever line is there, by then one confirmed in
+    ''' the loop (it goes in before the begun one), so the note is cleared: the table's view drops its
+    ''' begun line itself. The grid is marked as adding a line, so that its current row, moved onto its
+    ''' row for a new line as the begun line goes, begins no other one; _OpustiZacetoPostavko clears the
+    ''' mark after.
+    ''' </summary>
+    Private Sub _OznaciZacetoPostavko()
+        Dim _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If _objZacetaVrstica Is Nothing Then Exit Sub
+        GetType(BindingSource).GetField("add_pending", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_objPostavkeBindingSource, False)
+        _objZacetaVrstica.SetValue(_objPostavkeDGV, True)
     End Sub
 
     ''' <summary>

@@ -316,6 +316,32 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Promet_OdprtemuNaloguSeVrsticeDodajo_NaslednjaOpusti()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X80000002', 2024, 2, '', '2024-06-11', 'P01', 'Dodane vrstice', 'R01')")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000002', 1, '2024-06-11', '      2', 'Parkirnina', 1, 5, 'EUR', 5)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            OdpriIzSeznama(_objDok, "2024X80000002")
+            ' Twice a line is added on the row for a new line and the next line form left with Opusti; then
+            ' the row for a new line is clicked again.
+            For Each _sOpis As String In {"Hotel", "Cestnina"}
+                Using Odgovarjaj({"STROSEK", "      4", "OPIS", _sOpis, "KOLICINA", 1, "CENA", 80})
+                    Vrstica(_objDok, -1)
+                    _objDok._objBTNUredi.PerformClick()
+                End Using
+            Next
+            Vrstica(_objDok, -1)
+            Using Odgovarjaj()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            Assert.Equal({"Parkirnina", "Hotel", "Cestnina"}, Baza.Vrstice("SELECT OPIS FROM PROMET_STROSKI WHERE STEVILKA='2024X80000002' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+        Finally
+            Izvedi("DELETE FROM PROMET_STROSKI WHERE STEVILKA='2024X80000002'")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X80000002'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Dobavnica_IzbrisanaVrsticaSeShrani_BrisiVseInObnovi()
         ' A delivery note of its own, as the sample 2024D00000001 is: the layout tests print that one.
         Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA, NASLOV, OPOMBA, Picture1Path) VALUES ('2024D70000001', 2024, 1, '', '2024-05-06', 'Gradnje Kos d.o.o.', N'Celovška 10, Ljubljana', N'Dostava na gradbišče', '')")
