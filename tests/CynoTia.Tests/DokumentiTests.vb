@@ -342,6 +342,24 @@ Public Class DokumentiTests
     End Sub
 
     <Fact>
+    Public Sub Promet_NalogOdprtZaDrugimKazeSvojeAkontacije()
+        Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X80000003', 2024, 3, '', '2024-06-12', 'P02', 'Z akontacijami', 'R01')")
+        Izvedi("INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (8001, '2024X80000003', 'P02', '2024-06-12', 200, 'EUR', 'Gotovina')")
+        Izvedi("INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (8002, '2024X80000003', 'P02', '2024-06-12', 50, 'CHF', 'Gotovina CHF')")
+        Try
+            ' Plačila shows the advances of an order with one; then the other order is opened.
+            Dim _objDok As Dokumenti = Odpri("PROMET")
+            OdpriIzSeznama(_objDok, "2024X00000001")
+            _objDok._objBtnPlac.PerformClick()
+            OdpriIzSeznama(_objDok, "2024X80000003")
+            Assert.Equal({"Gotovina", "Gotovina CHF"}, _objDok._objAkontacDGV.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("OPIS").FormattedValue.ToString))
+        Finally
+            Izvedi("DELETE FROM PLACILA WHERE STEVILKA='2024X80000003'")
+            Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X80000003'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Dobavnica_IzbrisanaVrsticaSeShrani_BrisiVseInObnovi()
         ' A delivery note of its own, as the sample 2024D00000001 is: the layout tests print that one.
         Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA, NASLOV, OPOMBA, Picture1Path) VALUES ('2024D70000001', 2024, 1, '', '2024-05-06', 'Gradnje Kos d.o.o.', N'Celovška 10, Ljubljana', N'Dostava na gradbišče', '')")
