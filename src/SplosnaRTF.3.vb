@@ -946,8 +946,6 @@ Partial Public Class SplosnaRTF
                     _db._FillDataTable(_dt)
                 End Using
                 If _dt.Rows.Count > 0 Then
-                    ' An article without a list price gets the 0s an unknown article gets.
-                    If IsDBNull(_dt.Rows(0)("CENIK1")) Then _dt.Rows(0)("CENIK1") = 0
                     _VAR("koda", Me, _dt.Rows(0)("koda"))
                     _VAR("dobavitelj", Me, _dt.Rows(0)("dobavitelj"))
                     _VAR("sifrablaga", Me, _dt.Rows(0)("sifrablaga"))

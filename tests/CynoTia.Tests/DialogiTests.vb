@@ -649,8 +649,7 @@ Public Class DialogiTests
 
     ''' <summary>
     ''' The price calculator: an article gives its list price, the discount levels with and without VAT
-    ''' and the margin (an article without a list price 0s); the inputs give the price by discounts and
-    ''' raise, and its margin.
+    ''' and the margin; the inputs give the price by discounts and raise, and its margin.
     ''' </summary>
     <Fact>
     Public Sub SplosnaRTF_IzracunCene()
@@ -662,8 +661,6 @@ Public Class DialogiTests
             Vnesi(_objForma, "POPUST1", 10)
             Vnesi(_objForma, "DVIGCENE", 20)
             Assert.Equal({10.8, 12.96, 35}, {"PRODCENA", "PRODCENAZDDV", "MARZA"}.Select(Function(p) Vrednost(_objForma, p)).ToArray())
-            Vnesi(_objForma, "SIFRABLAGA", "LEPILO-D3")
-            Assert.Equal({6.0, 0, 0, 0, -100, 0}, {"ZNABCENA", "ZPRODCENA", "PRODCENA5", "PRODCENAZDDV20", "ZMARZA", "PRODCENA"}.Select(Function(p) Vrednost(_objForma, p)).ToArray())
         End Using
     End Sub
 
