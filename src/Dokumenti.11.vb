@@ -173,6 +173,11 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
+    ''' The field new_row_editing of Mono's DataGridView (Nothing under .NET); see _OpustiZacetoPostavko.
+    ''' </summary>
+    Private Shared ReadOnly _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+    ''' <summary>
     ''' Drops a line the grid has begun with nothing entered, so that the grid shows again the lines of
     ''' the table and its row for a new line. Mono's grid begins such a line as soon as its row for a new
     ''' line becomes current, marks that in its field new_row_editing (which .NET's grid has not) and
@@ -184,7 +189,6 @@ Partial Public Class Dokumenti
     ''' last as its row for a new line: the mark is cleared and the grid bound anew.
     ''' </summary>
     Friend Sub _OpustiZacetoPostavko()
-        Dim _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         If _objZacetaVrstica Is Nothing Then Exit Sub
         If Not CBool(_objZacetaVrstica.GetValue(_objPostavkeDGV)) Then Exit Sub
         If _objPostavkeBindingSource.Count < _objPostavkeDGV.Rows.Count Then
@@ -209,7 +213,6 @@ Partial Public Class Dokumenti
     ''' mark after.
     ''' </summary>
     Private Sub _OznaciZacetoPostavko()
-        Dim _objZacetaVrstica As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         If _objZacetaVrstica Is Nothing Then Exit Sub
         GetType(BindingSource).GetField("add_pending", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_objPostavkeBindingSource, False)
         _objZacetaVrstica.SetValue(_objPostavkeDGV, True)
