@@ -65,8 +65,10 @@ Partial Public Class Dokumenti
         PictureBox2.Image = My.Resources.OpenSelectedItemHS
         PictureBox2.Visible = False
         Label11.Text = ""
-        ' The advances grid (shown by Plačila) shows the advances of the open order.
+        ' The advances grid (shown by Plačila) shows the advances of the open order. It is read-only, and
+        ' Mono's grid would still offer a row for a new advance, where a click begins rows of its own.
         _objAkontacDGV.DataSource = _objAkontacBindingSource
+        _objAkontacDGV.AllowUserToAddRows = False
     End Sub
 
     ''' <summary>
@@ -205,17 +207,36 @@ Partial Public Class Dokumenti
     End Sub
 
     ''' <summary>
-    ''' Before the line loop drops a line the grid has begun (Opusti). Mono's BindingSource notes where
-    ''' the grid began the line and on a cancel drops whatever line is there, by then one confirmed in
-    ''' the loop (it goes in before the begun one), so the note is cleared: the table's view drops its
-    ''' begun line itself. The grid is marked as adding a line, so that its current row, moved onto its
-    ''' row for a new line as the begun line goes, begins no other one; _OpustiZacetoPostavko clears the
-    ''' mark after.
+    ''' After the line form of a new line, drops a line the grid has begun before the line loop changes
+    ''' the table. Mono's BindingSource notes where the grid began the line and on a cancel drops
+    ''' whatever line is there; its grid keeps the begun line where a confirmed line then goes (drawn
+    ''' blank, with another blank row under it), and a click may begin a second line, which puts an
+    ''' empty line into the table. So the note and the grid's mark are cleared, and with the grid let go
+    ''' the view's begun line and the empty lines are dropped. Bound again, the grid goes onto its row
+    ''' for a new line, marked as adding one so that it begins none there (as in .NET, where a line form
+    ''' is opened under that row and the confirmed lines go in before it).
     ''' </summary>
-    Private Sub _OznaciZacetoPostavko()
+    Private Sub _OdstraniZacetoPostavko()
         If _objZacetaVrstica Is Nothing Then Exit Sub
+        If Not CBool(_objZacetaVrstica.GetValue(_objPostavkeDGV)) Then Exit Sub
         GetType(BindingSource).GetField("add_pending", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_objPostavkeBindingSource, False)
+        _objZacetaVrstica.SetValue(_objPostavkeDGV, False)
+        _objPostavkeDGV.DataSource = Nothing
+        For Each _objVrstica As DataRowView In _objPostavkeBindingSource
+            If _objVrstica.IsNew Then
+                _objVrstica.CancelEdit()
+                Exit For
+            End If
+        Next
+        _BrisiPrazneVrstice(_objPostavkeDT)
+        _objPostavkeDGV.DataSource = _objPostavkeBindingSource
         _objZacetaVrstica.SetValue(_objPostavkeDGV, True)
+        For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
+            If _objStolpec.Visible Then
+                _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
+                Exit For
+            End If
+        Next
     End Sub
 
     ''' <summary>

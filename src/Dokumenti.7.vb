@@ -109,13 +109,13 @@ Partial Public Class Dokumenti
 
             _objFormaVrstica.Left = (_TabControl.Width - _objFormaVrstica.Width) / 2
             _objFormaVrstica.ShowDialog()
+            If _objFormaVrstica._bDodajaNovoVr Then _OdstraniZacetoPostavko()
 
             If Not _objFormaVrstica.Tag Is Nothing Then
                ' The loop goes on only while new rows are being added and confirmed; cancelling or
                ' editing an existing row ends it after one pass.
                If _objFormaVrstica.Tag.ToString = "Opusti" Or _objFormaVrstica.Tag.ToString = "OpustiBrisi" Or Not _objFormaVrstica._bDodajaNovoVr Then bDodajms = False
                If (_objFormaVrstica.Tag.ToString = "Opusti" Or _objFormaVrstica.Tag.ToString = "OpustiBrisi") And _objFormaVrstica._bDodajaNovoVr Then
-                  _OznaciZacetoPostavko()
                   ' With the new-row placeholder the grid shows Rows.Count + 1 rows; any other
                   ' count means a half-added row is still in the grid.
                   If _objPostavkeDGV.RowCount <> _objPostavkeDT.Rows.Count + 1 Then      ' za odstranjevanje praznih vrstic
@@ -128,7 +128,6 @@ Partial Public Class Dokumenti
                      _objPostavkeDT.RejectChanges()
                      _objPostavkeBindingSource.CurrencyManager.CancelCurrentEdit() 'pocisti buffer
                   End If
-                  _OpustiZacetoPostavko()
                Else
                   ' A new row reaches the table only when the form is confirmed. AcceptChanges
                   ' clears pending state, so a later RejectChanges cannot drop rows already

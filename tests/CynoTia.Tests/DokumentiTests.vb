@@ -86,6 +86,21 @@ Public Class DokumentiTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' A mouse click on row _nVrstica of a grid (-1 is its last row), as Mono's grid takes it: its
+    ''' mouse-down and mouse-up on the row's first shown cell.
+    ''' </summary>
+    Private Shared Sub Klik(ByVal _objDGV As DataGridView, ByVal _nVrstica As Integer)
+        If _nVrstica < 0 Then _nVrstica = _objDGV.Rows.Count - 1
+        Dim _nStolpec As Integer = _objDGV.Rows(_nVrstica).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible).ColumnIndex
+        Dim _objMesto As System.Drawing.Rectangle = _objDGV.GetCellDisplayRectangle(_nStolpec, _nVrstica, False)
+        Dim _objMis As New MouseEventArgs(MouseButtons.Left, 1, _objMesto.X + 5, _objMesto.Y + 5, 0)
+        For Each _sDogodek As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(_sDogodek, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_objDGV, New Object() {_objMis})
+        Next
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>The year box changed to _sLeto and left.</summary>
     Private Shared Sub LetoSeznama(ByVal _objDok As Dokumenti, ByVal _sLeto As String)
         _objDok._objLetoKnjTextBox.Text = _sLeto
@@ -319,22 +334,26 @@ Public Class DokumentiTests
     Public Sub Promet_OdprtemuNaloguSeVrsticeDodajo_NaslednjaOpusti()
         Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, POTNIK, NALOGA, KRAJ) VALUES ('2024X80000002', 2024, 2, '', '2024-06-11', 'P01', 'Dodane vrstice', 'R01')")
         Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000002', 1, '2024-06-11', '      2', 'Parkirnina', 1, 5, 'EUR', 5)")
+        Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, DATUM, STROSEK, OPIS, KOLICINA, CENA, SIF_VALUTE, VREDNOST) VALUES ('2024X80000002', 2, '2024-06-11', '      2', 'Garaza', 1, 7, 'EUR', 7)")
         Try
             Dim _objDok As Dokumenti = Odpri("PROMET")
             OdpriIzSeznama(_objDok, "2024X80000002")
-            ' Twice a line is added on the row for a new line and the next line form left with Opusti; then
-            ' the row for a new line is clicked again.
-            For Each _sOpis As String In {"Hotel", "Cestnina"}
-                Using Odgovarjaj({"STROSEK", "      4", "OPIS", _sOpis, "KOLICINA", 1, "CENA", 80})
-                    Vrstica(_objDok, -1)
-                    _objDok._objBTNUredi.PerformClick()
-                End Using
-            Next
+            ' A line is added on the row for a new line, clicked with the mouse, and the next line form
+            ' left with Opusti; then once more on that row made current as by the keyboard.
+            Klik(_objDok._objPostavkeDGV, -1)
+            Using Odgovarjaj({"STROSEK", "      4", "OPIS", "Hotel", "KOLICINA", 1, "CENA", 80})
+                _objDok._objBTNUredi.PerformClick()
+            End Using
+            Vrstica(_objDok, -1)
+            Using Odgovarjaj({"STROSEK", "      4", "OPIS", "Cestnina", "KOLICINA", 1, "CENA", 80})
+                _objDok._objBTNUredi.PerformClick()
+            End Using
+            Assert.Equal({"Parkirnina", "Garaza", "Hotel", "Cestnina"}, _objDok._objPostavkeDGV.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("OPIS").FormattedValue.ToString))
             Vrstica(_objDok, -1)
             Using Odgovarjaj()
                 Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
             End Using
-            Assert.Equal({"Parkirnina", "Hotel", "Cestnina"}, Baza.Vrstice("SELECT OPIS FROM PROMET_STROSKI WHERE STEVILKA='2024X80000002' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+            Assert.Equal({"Parkirnina", "Garaza", "Hotel", "Cestnina"}, Baza.Vrstice("SELECT OPIS FROM PROMET_STROSKI WHERE STEVILKA='2024X80000002' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
         Finally
             Izvedi("DELETE FROM PROMET_STROSKI WHERE STEVILKA='2024X80000002'")
             Izvedi("DELETE FROM PROMET WHERE STEVILKA='2024X80000002'")
@@ -347,10 +366,12 @@ Public Class DokumentiTests
         Izvedi("INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (8001, '2024X80000003', 'P02', '2024-06-12', 200, 'EUR', 'Gotovina')")
         Izvedi("INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (8002, '2024X80000003', 'P02', '2024-06-12', 50, 'CHF', 'Gotovina CHF')")
         Try
-            ' Plačila shows the advances of an order with one; then the other order is opened.
+            ' Plačila shows the advances of an order with one, its last row is clicked; then the other order
+            ' is opened.
             Dim _objDok As Dokumenti = Odpri("PROMET")
             OdpriIzSeznama(_objDok, "2024X00000001")
             _objDok._objBtnPlac.PerformClick()
+            Klik(_objDok._objAkontacDGV, -1)
             OdpriIzSeznama(_objDok, "2024X80000003")
             Assert.Equal({"Gotovina", "Gotovina CHF"}, _objDok._objAkontacDGV.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("OPIS").FormattedValue.ToString))
         Finally
