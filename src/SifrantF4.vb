@@ -135,7 +135,8 @@ Public Class SifrantF4
 
     ''' <summary>
     ''' Adds the row when its key is not in the table yet, otherwise updates it. An empty key (a numeric
-    ''' one also 0) gets the number one above the highest.
+    ''' one also 0) gets the number one above the highest; with a parent code, so does the key of another
+    ''' parent's row, which stays as it is.
     ''' </summary>
     Private Sub Shrani()
         Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
@@ -145,6 +146,14 @@ Public Class SifrantF4
         Dim sParametri As New List(Of String)
         Try
             Using objHda As New HDABase("P", 120)
+                If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" And objKljuc.ToString.Trim <> "" Then
+                    objHda._sSQL = "SELECT COUNT(*) FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC AND " & _sNadrejenoPolje & "<>@NADSIFRA"
+                    objHda._OpenConnection()
+                    objHda._InitializeCommand()
+                    DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+                    DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
+                    If objHda._cobjComm.ExecuteScalar() > 0 Then objKljuc = ""
+                End If
                 If objKljuc.ToString.Trim = "" Or (_objShemaDT.Columns(_sVrniKey).DataType IsNot GetType(String) And Val(objKljuc.ToString) = 0) Then
                     objHda._sSQL = "SELECT MAX(" & _sVrniKey & ") FROM " & _sTabeladic
                     objKljuc = Val(JeNul(objHda._Izvedi_Sql(), 0).ToString) + 1
@@ -190,7 +199,8 @@ Public Class SifrantF4
     End Sub
 
     ''' <summary>
-    ''' Deletes the row with the key of the fields, once the user confirms.
+    ''' Deletes the row with the key of the fields, once the user confirms; with a parent code only
+    ''' when the row is the parent's.
     ''' </summary>
     Private Sub Brisi()
         Dim objKljuc As Object = JeNul(_VAR(_sVrniKey, Me), "")
@@ -198,10 +208,11 @@ Public Class SifrantF4
         If _MojMsg("Brišem vrstico " & objKljuc.ToString & "?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, objKljuc.ToString, "") <> DialogResult.Yes Then Exit Sub
         Try
             Using objHda As New HDABase("P", 120)
-                objHda._sSQL = "DELETE FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC"
+                objHda._sSQL = "DELETE FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC" & IIf(_sNadrejenaSifra <> "" And _sNadrejenoPolje <> "", " AND " & _sNadrejenoPolje & "=@NADSIFRA", "")
                 objHda._OpenConnection()
                 objHda._InitializeCommand()
                 DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
+                If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
                 objHda._cobjComm.ExecuteNonQuery()
             End Using
             NaloziSeznam()

@@ -513,6 +513,38 @@ Public Class DokumentiOstaloTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opened from an order, the crossings dialog keeps to its rows: the typed key of another order's
+    ''' crossing saves a new crossing with a number of its own, and Briši leaves the other one.
+    ''' </summary>
+    <Fact>
+    Public Sub SifrantF4_KljucDrugegaNalogaNovaVrsticaBrisiNe()
+        Dim _sPrehod As String = "SELECT STEVILKA, DATUM, DRZAVA FROM PREHODI WHERE ZAP=1"
+        Dim _sPrej As String = String.Join("|", Baza.Vrstice(_sPrehod).Rows(0).ItemArray.Select(AddressOf Besedilo))
+        Dim _objF4 As New SifrantF4 With {._sTabeladic = "PREHODI", ._sVrniKey = "ZAP", ._sNadrejenaSifra = "2024X90000005"}
+        Try
+            _objF4._Azuriraj()
+            _objF4.Show()
+            mDic._VAR("ZAP", _objF4, "1")
+            mDic._VAR("DATUM", _objF4, "2024-03-07 18:00")
+            mDic._VAR("DRZAVA", _objF4, "SI")
+            Gumb(_objF4, "Shrani").PerformClick()
+            mDic._VAR("ZAP", _objF4, "1")
+            Using Dialogi.Odgovori(Function(f)
+                                       If TypeOf f IsNot MojMsgBox Then Return False
+                                       CType(f, MojMsgBox)._YesButton.PerformClick()
+                                       Return True
+                                   End Function)
+                Gumb(_objF4, "Briši").PerformClick()
+            End Using
+            Assert.Equal(_sPrej, String.Join("|", Baza.Vrstice(_sPrehod).Rows(0).ItemArray.Select(AddressOf Besedilo)))
+            Assert.Equal({"SI"}, Stolpec(Baza.Vrstice("SELECT DRZAVA FROM PREHODI WHERE STEVILKA='2024X90000005' AND ZAP>2"), "DRZAVA"))
+        Finally
+            _objF4.Dispose()
+            Izvedi("DELETE FROM PREHODI WHERE STEVILKA='2024X90000005'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DelovniNalogi_VnosZaNalog()
         Dim _objDok As Dokumenti = OdpriFormo("X", "PROMET", "PROMET_STROSKI")
