@@ -6,8 +6,9 @@ Partial Module mDic
     ''' editor (DokumentiModul._Editor_vrstic), the fields and buttons are built here, from the rows
     ''' F4_Polje and F4_Button of the dictionary table of the same name; F4_Forma gives size and
     ''' caption. The row whose _sPoljeKljuca is _objKljuc fills the fields; with no such row (or no
-    ''' key) the fields keep their dictionary defaults, the key field takes the key, and a new row is
-    ''' added. On "Shrani" the fields that are columns of the table are written, and True is returned.
+    ''' key) the fields keep their dictionary defaults, the key field takes the key as if typed (the
+    ''' form's Validating fills what follows from it), and a new row is added. On "Shrani" the fields
+    ''' that are columns of the table are written, and True is returned.
     ''' </summary>
     Public Function _VzdrzevanjeVrstice(ByVal _sTabela As String, ByVal _sPoljeKljuca As String, Optional ByVal _objKljuc As Object = Nothing) As Boolean
         Dim _objForma As Form
@@ -59,6 +60,7 @@ Partial Module mDic
                 Next
             ElseIf JeNul(_objKljuc, "").ToString <> "" Then
                 _VAR(_sPoljeKljuca, _objForma, _objKljuc)
+                CObj(_objForma)._MojHiText_Validating(_VrniHitext(_sPoljeKljuca, _objForma), New System.ComponentModel.CancelEventArgs)
             End If
 
             CObj(_objForma)._Azuriraj()

@@ -267,6 +267,26 @@ Public Class DialogiTests
     End Sub
 
     ''' <summary>
+    ''' An article with no customer price given as the key (as the menu's prompt gives it) fills the new
+    ''' row as a typed one does: the price is the list price, the margin over the purchase price follows.
+    ''' </summary>
+    <Fact>
+    Public Sub ProdajaVzdrzevanje_CenikKupNovaVrsticaZaKljucDobiCenoIzCenika()
+        Try
+            Using Odgovori(Function(f)
+                               If Not TypeOf f Is ProdajaVzdrzevanje Then Return False
+                               f.BeginInvoke(Sub() Klikni(f, "Shrani"))
+                               Return True
+                           End Function)
+                Assert.True(mDic._VzdrzevanjeVrstice("CENIKKUP", "SIFRABLAGA", "PLOSCA-18"))
+            End Using
+            Assert.Equal("10/12.2/25", String.Join("/", Baza.Vrstice("select CENA, CENAZDDV, MARZA from CENIKKUP where SIFRABLAGA='PLOSCA-18'").Rows(0).ItemArray.Select(Function(v) Convert.ToString(v, CultureInfo.InvariantCulture))))
+        Finally
+            Izvedi("delete from CENIKKUP where SIFRABLAGA='PLOSCA-18'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The menu entry of the bills of materials first asks which row: the box's lookup lists the rows,
     ''' "2" finds the second, and the row opens with its values; "Shrani" changes it instead of adding one.
     ''' </summary>
