@@ -196,12 +196,7 @@ Partial Public Class Dokumenti
         If _objPostavkeBindingSource.Count < _objPostavkeDGV.Rows.Count Then
             _objZacetaVrstica.SetValue(_objPostavkeDGV, False)
         Else
-            For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
-                If _objStolpec.Visible Then
-                    _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
-                    Exit For
-                End If
-            Next
+            _NaZadnjoVrstico()
         End If
         _objPostavkeDGV.BindingContext = New BindingContext
     End Sub
@@ -213,8 +208,8 @@ Partial Public Class Dokumenti
     ''' blank, with another blank row under it), and a click may begin a second line, which puts an
     ''' empty line into the table. So the note and the grid's mark are cleared, and with the grid let go
     ''' the view's begun line and the empty lines are dropped. Bound again, the grid goes onto its row
-    ''' for a new line, marked as adding one so that it begins none there (as in .NET, where a line form
-    ''' is opened under that row and the confirmed lines go in before it).
+    ''' for a new line, marked as adding one so that it begins none there: the line loop reads the
+    ''' current row, which a grid with no lines would otherwise lack.
     ''' </summary>
     Private Sub _OdstraniZacetoPostavko()
         If _objZacetaVrstica Is Nothing Then Exit Sub
@@ -231,6 +226,13 @@ Partial Public Class Dokumenti
         _BrisiPrazneVrstice(_objPostavkeDT)
         _objPostavkeDGV.DataSource = _objPostavkeBindingSource
         _objZacetaVrstica.SetValue(_objPostavkeDGV, True)
+        _NaZadnjoVrstico()
+    End Sub
+
+    ''' <summary>
+    ''' The lines grid goes onto its last row (the row for a new line), in its first shown column.
+    ''' </summary>
+    Private Sub _NaZadnjoVrstico()
         For Each _objStolpec As DataGridViewColumn In _objPostavkeDGV.Columns
             If _objStolpec.Visible Then
                 _objPostavkeDGV.CurrentCell = _objPostavkeDGV.Rows(_objPostavkeDGV.Rows.Count - 1).Cells(_objStolpec.Index)
