@@ -65,18 +65,25 @@ Public Class SifrantF4
     ''' </summary>
     Private Sub NaloziSeznam()
         Dim sSel As String = _VrniSqlSelectFormatDataGrid("F3_Stolpec", _sTabeladic, Nothing)
-        Dim bNadrejena As Boolean = _sNadrejenaSifra <> "" And _sNadrejenoPolje <> ""
         If sSel = "" Then sSel = "*"
         _objF4DT.Clear()
         Using objHda As New HDABase("P", 120)
-            objHda._sSQL = "SELECT " & sSel & " FROM " & _sTabeladic & IIf(bNadrejena, " WHERE " & _sNadrejenoPolje & "=@NADSIFRA", "") & " ORDER BY " & _sVrniKey
+            objHda._sSQL = "SELECT " & sSel & " FROM " & _sTabeladic & IIf(ImaNadrejeno(), " WHERE " & _sNadrejenoPolje & "=@NADSIFRA", "") & " ORDER BY " & _sVrniKey
             objHda._OpenConnection()
             objHda._InitializeCommand()
-            If bNadrejena Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
+            If ImaNadrejeno() Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
             objHda._InitializeDataAdapter()
             objHda._objDataAdap.Fill(_objF4DT)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The form is opened for a parent code: its rows are those with the parent code in the parent's
+    ''' column.
+    ''' </summary>
+    Private Function ImaNadrejeno() As Boolean
+        Return _sNadrejenaSifra <> "" And _sNadrejenoPolje <> ""
+    End Function
 
     ''' <summary>
     ''' Adds a parameter of the type of the code list's column; an empty number or date is NULL, an
@@ -146,7 +153,7 @@ Public Class SifrantF4
         Dim sParametri As New List(Of String)
         Try
             Using objHda As New HDABase("P", 120)
-                If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" And objKljuc.ToString.Trim <> "" Then
+                If ImaNadrejeno() And objKljuc.ToString.Trim <> "" Then
                     objHda._sSQL = "SELECT COUNT(*) FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC AND " & _sNadrejenoPolje & "<>@NADSIFRA"
                     objHda._OpenConnection()
                     objHda._InitializeCommand()
@@ -169,7 +176,7 @@ Public Class SifrantF4
             For Each objPolje As HiText In VrniPolja()
                 oVrednosti(objPolje._sDataField) = objPolje._Vsebina
             Next
-            If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" Then oVrednosti(_sNadrejenoPolje) = _sNadrejenaSifra
+            If ImaNadrejeno() Then oVrednosti(_sNadrejenoPolje) = _sNadrejenaSifra
 
             Using objHda As New HDABase("P", 120)
                 For Each sStolpec As String In oVrednosti.Keys
@@ -208,11 +215,11 @@ Public Class SifrantF4
         If _MojMsg("Brišem vrstico " & objKljuc.ToString & "?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, objKljuc.ToString, "") <> DialogResult.Yes Then Exit Sub
         Try
             Using objHda As New HDABase("P", 120)
-                objHda._sSQL = "DELETE FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC" & IIf(_sNadrejenaSifra <> "" And _sNadrejenoPolje <> "", " AND " & _sNadrejenoPolje & "=@NADSIFRA", "")
+                objHda._sSQL = "DELETE FROM " & _sTabeladic & " WHERE " & _sVrniKey & "=@KLJUC" & IIf(ImaNadrejeno(), " AND " & _sNadrejenoPolje & "=@NADSIFRA", "")
                 objHda._OpenConnection()
                 objHda._InitializeCommand()
                 DodajParameter(objHda, "@KLJUC", _sVrniKey, objKljuc)
-                If _sNadrejenaSifra <> "" And _sNadrejenoPolje <> "" Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
+                If ImaNadrejeno() Then DodajParameter(objHda, "@NADSIFRA", _sNadrejenoPolje, _sNadrejenaSifra)
                 objHda._cobjComm.ExecuteNonQuery()
             End Using
             NaloziSeznam()
