@@ -164,13 +164,9 @@ Partial Public Class Dokumenti
         _objPostavkeDGV.DataSource = _objPostavkeBindingSource
 
         If _sSqlAkontac <> "" Then
-            ' So does the advances grid: bound, Mono's grid shows none of the advances read again while a
-            ' line it began on the advances before stays in their view.
-            _objAkontacDGV.DataSource = Nothing
             _objAkontacDT.Clear()
             _NapolniTabelo("P", _sSqlAkontac & " WHERE STEVILKA=@sStevilka ORDER BY ZAP", _objAkontacDT, "@sStevilka", "VARCHAR", 13, _sStevilka)
             _objAkontacBindingSource.DataSource = _objAkontacDT
-            _objAkontacDGV.DataSource = _objAkontacBindingSource
         End If
     End Sub
 

@@ -251,15 +251,12 @@ Izpis:
                     objSifForm.ShowDialog()
 
                     ' Advances are reloaded after the dialog closes, whatever the user did in it.
-                    ' Bound, Mono's grid would show none of them; it lets go of them meanwhile, as on opening an order.
-                    _objAkontacDGV.DataSource = Nothing
                     _objAkontacDT.Clear()
                     Using _obja As New HDABase("P")
                         _obja._sSQL = _sSqlAkontac & " where stevilka='" & Replace(_sStevilkaDok, "'", "''") & "' order by zap"
                         _obja._FillDataTable(_objAkontacDT)
                     End Using
                     _objAkontacBindingSource.DataSource = _objAkontacDT
-                    _objAkontacDGV.DataSource = _objAkontacBindingSource
                 End If
 
 
