@@ -178,36 +178,17 @@ Partial Public Class Dokumenti
     ''' <summary>
     ''' Drops a line the grid has begun with nothing entered, so that the grid shows again the lines of
     ''' the table and its row for a new line. Mono's grid begins such a line as soon as its row for a new
-    ''' line becomes current, marks that in its field new_row_editing (which .NET's grid has not) and
-    ''' ends it only through its own CancelEdit, which begins the next one at once unless the grid is
-    ''' being bound. A line the grid still holds is dropped so: the grid is put on it and bound anew (a
-    ''' binding context of its own). A line already dropped by a change of the table (a save, a delete
-    ''' of the empty lines, the reset after a print, Opusti in the line loop) leaves only the mark, also
-    ''' where the grid looks right, and after the next reading of the lines the grid would draw their
-    ''' last as its row for a new line: the mark is cleared and the grid bound anew.
+    ''' line becomes current and marks that in its field new_row_editing (which .NET's grid has not);
+    ''' its BindingSource notes where the grid began the line and on a cancel drops whatever line is
+    ''' there. Ending the line through the grid moves its current cell off rows that are gone, and a
+    ''' confirmed line would take the begun line's place (drawn blank, with another blank row under it);
+    ''' a click may begin a second line, which puts an empty line into the table. So the note and the
+    ''' grid's mark are cleared, and with the grid let go the view's begun line and the empty lines are
+    ''' dropped. _bNaNovoVrstico (after a new line's form): bound again, the grid goes onto its row for a
+    ''' new line, marked as adding one so that it begins none there, as the line loop reads the current
+    ''' row, which a grid with no lines would otherwise lack.
     ''' </summary>
-    Friend Sub _OpustiZacetoPostavko()
-        If _objZacetaVrstica Is Nothing Then Exit Sub
-        If Not CBool(_objZacetaVrstica.GetValue(_objPostavkeDGV)) Then Exit Sub
-        If _objPostavkeBindingSource.Count < _objPostavkeDGV.Rows.Count Then
-            _objZacetaVrstica.SetValue(_objPostavkeDGV, False)
-        Else
-            _NaZadnjoVrstico()
-        End If
-        _objPostavkeDGV.BindingContext = New BindingContext
-    End Sub
-
-    ''' <summary>
-    ''' After the line form of a new line, drops a line the grid has begun before the line loop changes
-    ''' the table. Mono's BindingSource notes where the grid began the line and on a cancel drops
-    ''' whatever line is there; its grid keeps the begun line where a confirmed line then goes (drawn
-    ''' blank, with another blank row under it), and a click may begin a second line, which puts an
-    ''' empty line into the table. So the note and the grid's mark are cleared, and with the grid let go
-    ''' the view's begun line and the empty lines are dropped. Bound again, the grid goes onto its row
-    ''' for a new line, marked as adding one so that it begins none there: the line loop reads the
-    ''' current row, which a grid with no lines would otherwise lack.
-    ''' </summary>
-    Private Sub _OdstraniZacetoPostavko()
+    Friend Sub _OpustiZacetoPostavko(Optional ByVal _bNaNovoVrstico As Boolean = False)
         If _objZacetaVrstica Is Nothing Then Exit Sub
         If Not CBool(_objZacetaVrstica.GetValue(_objPostavkeDGV)) Then Exit Sub
         GetType(BindingSource).GetField("add_pending", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_objPostavkeBindingSource, False)
@@ -221,6 +202,7 @@ Partial Public Class Dokumenti
         Next
         _BrisiPrazneVrstice(_objPostavkeDT)
         _objPostavkeDGV.DataSource = _objPostavkeBindingSource
+        If Not _bNaNovoVrstico Then Exit Sub
         _objZacetaVrstica.SetValue(_objPostavkeDGV, True)
         _NaZadnjoVrstico()
     End Sub

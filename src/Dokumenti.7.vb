@@ -109,7 +109,7 @@ Partial Public Class Dokumenti
 
             _objFormaVrstica.Left = (_TabControl.Width - _objFormaVrstica.Width) / 2
             _objFormaVrstica.ShowDialog()
-            If _objFormaVrstica._bDodajaNovoVr Then _OdstraniZacetoPostavko()
+            If _objFormaVrstica._bDodajaNovoVr Then _OpustiZacetoPostavko(True)
 
             If Not _objFormaVrstica.Tag Is Nothing Then
                ' The loop goes on only while new rows are being added and confirmed; cancelling or

@@ -88,11 +88,12 @@ Public Class DokumentiTests
 
     ''' <summary>
     ''' A mouse click on row _nVrstica of a grid (-1 is its last row), as Mono's grid takes it: its
-    ''' mouse-down and mouse-up on the row's first shown cell.
+    ''' mouse-down and mouse-up on the row's cell of column _sStolpec, or on its first shown cell.
     ''' </summary>
-    Private Shared Sub Klik(ByVal _objDGV As DataGridView, ByVal _nVrstica As Integer)
+    Private Shared Sub Klik(ByVal _objDGV As DataGridView, ByVal _nVrstica As Integer, Optional ByVal _sStolpec As String = "")
         If _nVrstica < 0 Then _nVrstica = _objDGV.Rows.Count - 1
         Dim _nStolpec As Integer = _objDGV.Rows(_nVrstica).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible).ColumnIndex
+        If _sStolpec <> "" Then _nStolpec = _objDGV.Columns(_sStolpec).Index
         Dim _objMesto As System.Drawing.Rectangle = _objDGV.GetCellDisplayRectangle(_nStolpec, _nVrstica, False)
         Dim _objMis As New MouseEventArgs(MouseButtons.Left, 1, _objMesto.X + 5, _objMesto.Y + 5, 0)
         For Each _sDogodek As String In {"OnMouseDown", "OnMouseUp"}
@@ -308,8 +309,17 @@ Public Class DokumentiTests
         Try
             Dim _objDok As Dokumenti = Odpri("PROMET")
             OdpriIzSeznama(_objDok, "2024X80000001")
-            ' A click on the row for a new line and back on the first line, then the save; the order is
-            ' opened again.
+            ' One mouse click on the row for a new line, in its description, then the save: the lines are
+            ' saved.
+            Klik(_objDok._objPostavkeDGV, -1, "OPIS")
+            Using Odgovarjaj()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            Assert.Equal({"1|Parkirnina", "2|Hotel"}, Baza.Vrstice("SELECT ZAP_ST, OPIS FROM PROMET_STROSKI WHERE STEVILKA='2024X80000001' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+
+            ' Opened again, a click on the row for a new line and back on the first line, then the save;
+            ' the order is opened again.
+            OdpriIzSeznama(_objDok, "2024X80000001")
             Vrstica(_objDok, -1)
             Vrstica(_objDok, 0)
             Using Odgovarjaj()
