@@ -239,14 +239,16 @@ Partial Public Class Dokumenti
 
     ''' <summary>
     ''' "Briši": after the user confirms, deletes the open saved document, its header row and its lines
-    ''' (a travel order also its crossings and work orders, which renumbering carries with it), and the
-    ''' form is on a new document. A new document that was never saved is left as it is.
+    ''' (a travel order also its crossings and work orders, which renumbering carries with it, and its
+    ''' advances where the company keeps them), and the form is on a new document. A new document that
+    ''' was never saved is left as it is.
     ''' </summary>
     Friend Sub _BrisiDokument()
         Try
             If _sStevilkaDok = "" Then Exit Sub
             Dim _aTabele As New List(Of String)(New String() {_sTabelaPostavke, _sTabelaGlava})
             If _sTabelaGlava = "PROMET" Then _aTabele.InsertRange(0, New String() {"PREHODI", "DELOVNI"})
+            If _sSqlAkontac <> "" Then _aTabele.Insert(0, "PLACILA")
             If _MojMsg("ALI RES ŽELIŠ IZBRISATI DOKUMENT " & _sStevilkaDok & "?", "Briši", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, _sStevilkaDok, "") <> Windows.Forms.DialogResult.Yes Then Exit Sub
             Using _objBaza As New HDABase("P", 120)
                 _objBaza._OpenConnection()

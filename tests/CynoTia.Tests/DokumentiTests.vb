@@ -438,16 +438,17 @@ Public Class DokumentiTests
     End Sub
 
     ''' <summary>
-    ''' Briši deletes a saved travel order, once confirmed, with its lines, crossings and work orders,
-    ''' and the form is on a new document; on that new document, never saved, it does nothing.
+    ''' Briši deletes a saved travel order, once confirmed, with its lines, crossings, work orders and
+    ''' advances, and the form is on a new document; on that new document, never saved, it does nothing.
     ''' </summary>
     <Fact>
     Public Sub Brisi_DokumentZVrsticamiIzBazeInFormaNaNovem()
-        Dim _aTabele() As String = {"PROMET", "PROMET_STROSKI", "PREHODI", "DELOVNI"}
+        Dim _aTabele() As String = {"PROMET", "PROMET_STROSKI", "PREHODI", "DELOVNI", "PLACILA"}
         Izvedi("INSERT INTO PROMET (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, NALOGA) VALUES ('2024X70000003', 2024, 3, '', '2024-05-08', 'Test brisanja')")
         Izvedi("INSERT INTO PROMET_STROSKI (STEVILKA, ZAP_ST, OPIS, KOLICINA, CENA, VREDNOST) VALUES ('2024X70000003', 1, 'Parkirnina', 1, 3, 3)")
         Izvedi("INSERT INTO PREHODI (ZAP, STEVILKA, DATUM, DRZAVA) VALUES (70, '2024X70000003', '2024-05-08 08:00', 'AT')")
         Izvedi("INSERT INTO DELOVNI (ZAP, STEVILKA) VALUES (70, '2024X70000003')")
+        Izvedi("INSERT INTO PLACILA (ZAP, STEVILKA, POTNIK, DATUM, ZNESEK, VALUTA, OPIS) VALUES (7001, '2024X70000003', 'P01', '2024-05-08', 100, 'EUR', 'Gotovina')")
         Try
             Dim _objDok As Dokumenti = Odpri("PROMET")
             OdpriIzSeznama(_objDok, "2024X70000003")
