@@ -4,6 +4,20 @@
 ''' </summary>
 Public Class MDIParent
 
+    ''' <summary>
+    ''' Mono's text boxes measure a CR or LF within a line's text (a wrapped line, a message box's text)
+    ''' as the text CR, in a format that leaves out trailing white space. Left with nothing to measure,
+    ''' libgdiplus frees a pointer it never allocated, which corrupts the heap, and the program later
+    ''' dies or hangs in another allocation. So that format measures its trailing spaces too, once, before
+    ''' any job opens a form (.NET has no such format).
+    ''' </summary>
+    Shared Sub New()
+        Dim _objRisar As Type = GetType(TextBox).Assembly.GetType("System.Windows.Forms.TextBoxTextRenderer")
+        If _objRisar Is Nothing Then Exit Sub
+        Dim _objOblika As StringFormat = CType(_objRisar.GetField("sf_nonprinting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), StringFormat)
+        _objOblika.FormatFlags = _objOblika.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
+    End Sub
+
     Private Sub MDIParent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Document entry refuses an empty user, so the user comes from the user-name setting.
         AppVars._gsUporabnik = New Encription()._Decrypt(My.Settings._gsUporabnikNaz)

@@ -1,11 +1,13 @@
 ''' <summary>
 ''' Test helper: points the program at the SQL Server stand-in that tests/run starts on the sample
-''' databases of db/, as the start's command line does, and reads rows back for the checks.
+''' databases of db/, as the start's command line does, and reads rows back for the checks. As at the
+''' start, the main window's type is made ready first: it sets up Mono's text boxes for every form.
 ''' </summary>
 Module Baza
     Public ReadOnly _sStreznik As String = "Server=127.0.0.1," & If(Environment.GetEnvironmentVariable("CYNOTIA_SQL_PORT"), "1433")
 
     Public Sub Povezi()
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(MDIParent).TypeHandle)
         If AppVars._gsProvider = "SQL" AndAlso AppVars._objConnBazaSQL IsNot Nothing Then Return
         AppVars._gsProvider = "SQL"
         AppVars._gsBaza = _sStreznik & ";Database=CYNOTIA;User ID=sa;Password=sa"
