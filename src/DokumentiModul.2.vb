@@ -195,13 +195,13 @@ Partial Module DokumentiModul
                 ' Without a block (no lines yet, POGODBA) the text goes in from the top.
                 Dim zacdodati As Integer = Math.Max(prvizap1, 0) - 1
 
-                ' Each pass takes one stored row. If a CR comes before the width, the row ends at
-                ' it. Otherwise the row is the first dolzina characters.
+                ' Each pass takes one stored row. If a CR comes at most right after the width, the
+                ' row ends at it. Otherwise the row is the first dolzina characters.
                 While Trim(cBesedilo) <> ""
                     Dim vrst As Integer = InStr(1, cBesedilo, vbCr)
                     Dim vrstica As String
 
-                    If vrst < dolzina And vrst > 0 Then
+                    If vrst <= dolzina + 1 And vrst > 0 Then
 
                         vrstica = Mid(cBesedilo, 1, vrst - 1)
                     Else
@@ -262,12 +262,12 @@ Partial Module DokumentiModul
                     lastzapst += 1
                     vst = lastzapst
 
-                    If vrst < dolzina And vrst > 0 Then
+                    If vrst <= dolzina + 1 And vrst > 0 Then
                         ' The extra 1 also drops the LF after the CR. For example, ab CR LF cd
                         ' gives vrst 3, the row ab and the remainder cd. When the break lies
-                        ' beyond the width, the CR stays for a later pass.
+                        ' further beyond the width, the CR stays for a later pass.
                         cBesedilo = Right(cBesedilo, Len(cBesedilo) - vrst - 1)
-                    ElseIf vrst >= dolzina And vrst > 0 Then
+                    ElseIf vrst > dolzina + 1 And vrst > 0 Then
                         cBesedilo = Right(cBesedilo, Len(cBesedilo) - dolzina)
                     ElseIf vrst = 0 And Len(cBesedilo) <= dolzina Then
                         cBesedilo = ""

@@ -718,17 +718,19 @@ Public Class DokumentiOstaloTests
             ' On a goods line the editor starts empty and the text goes in after it; the next line stays.
             Assert.Equal("", UrediBesedilo(_objDok, 2, "za vijake glej navodila"))
             Assert.Equal({"Pozor: krhko blago,", "ne prevračaj!", "Vijak M8x40", "za vijake glej navodila", "Matica M8"}, Stolpec(_objDok._objPostavkeDT, "OPIS"))
-            ' A line longer than 80 characters is cut into rows of 80.
-            UrediBesedilo(_objDok, 3, New String("x"c, 100))
-            Assert.Equal({80, 20}, Stolpec(_objDok._objPostavkeDT, "OPIS").Skip(3).Take(2).Select(Function(s) s.Length))
-            ' Cancel changes nothing.
-            Assert.Equal(New String("x"c, 80) & vbCrLf & New String("x"c, 20), UrediBesedilo(_objDok, 3, Nothing))
-            Assert.Equal(6, _objDok._objPostavkeDT.Rows.Count)
+            ' Lines of 80 and 79 characters are rows as typed; a longer line is cut into rows of 80.
+            UrediBesedilo(_objDok, 3, New String("a"c, 80) & vbLf & New String("b"c, 79) & vbLf & New String("x"c, 100))
+            Assert.Equal({80, 79, 80, 20}, Stolpec(_objDok._objPostavkeDT, "OPIS").Skip(3).Take(4).Select(Function(s) s.Length))
+            ' Cancel changes nothing, and the text saved again as shown adds no row.
+            Dim _sVrstice As String = UrediBesedilo(_objDok, 3, Nothing)
+            Assert.Equal(New String("a"c, 80) & vbCrLf & New String("b"c, 79) & vbCrLf & New String("x"c, 80) & vbCrLf & New String("x"c, 20), _sVrstice)
+            UrediBesedilo(_objDok, 3, _sVrstice)
+            Assert.Equal(8, _objDok._objPostavkeDT.Rows.Count)
 
             Assert.True(DokumentiModul._Shrani_dokPaketno(_objDok))
             Dim _objDT As DataTable = Baza.Vrstice("SELECT ZAP_ST, OPIS FROM SKUPAJDOB WHERE STEVILKA='2024D90000001' ORDER BY ZAP_ST")
-            Assert.Equal({"Pozor: krhko blago,", "ne prevračaj!", "Vijak M8x40", New String("x"c, 80), New String("x"c, 20), "Matica M8"}, Stolpec(_objDT, "OPIS"))
-            Assert.Equal({"1", "2", "3", "4", "5", "6"}, Stolpec(_objDT, "ZAP_ST"))
+            Assert.Equal({"Pozor: krhko blago,", "ne prevračaj!", "Vijak M8x40", New String("a"c, 80), New String("b"c, 79), New String("x"c, 80), New String("x"c, 20), "Matica M8"}, Stolpec(_objDT, "OPIS"))
+            Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8"}, Stolpec(_objDT, "ZAP_ST"))
         Finally
             _objDok.Close()
             AppVars._MDIParent.Dispose()
