@@ -38,6 +38,11 @@ Partial Module DokumentiModul
 
             _Nalozi_HiText("F7Edit_HiText", _objFrmDok._sTabelaGlava, fbesedilo, False, Nothing, fbesedilo._objPanelZgornji, Nothing)
             _Nalozi_Command("F7Edit_Button", _objFrmDok._sTabelaGlava, fbesedilo, Nothing, fbesedilo._objPanelSpodnji)
+            ' A document whose dictionary gives the editor no text field (a travel order) is refused too.
+            If _Vrni_IndexHItext(0, fbesedilo) Is Nothing Then
+                mDic._MojMsg("Na tem dokumentu ni možno uporabljati Editor Texta!", "Opozorilo!", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", "")
+                Exit Sub
+            End If
             fbesedilo.Text = "Editiranje teksta"
 
             ' An uncommitted new row would shift positions. RejectChanges drops it and the grid is

@@ -128,7 +128,8 @@ Public Class DokumentiTests
     ''' <summary>
     ''' Answers the dialogs of a job: the line form gets the next line of _aVrstice (field, value,
     ''' field, value ...), each field left as the user leaves it, and Potrdi, or Opusti when no line is
-    ''' left; a message is noted and answered Yes or OK; the print choice Prekini.
+    ''' left; the text editor the next entry's text and Shrani; a message is noted and answered Yes or
+    ''' OK; the print choice Prekini.
     ''' </summary>
     Private Function Odgovarjaj(ByVal ParamArray _aVrstice As Object()()) As Timer
         Dim _aCakajo As New Queue(Of Object())(_aVrstice)
@@ -144,6 +145,9 @@ Public Class DokumentiTests
                                             Next
                                             Gumb(f, "Potrdi").PerformClick()
                                         End If
+                                    ElseIf TypeOf f Is Vzdrzevanje Then
+                                        mDic._VAR("BESEDILO", f, _aCakajo.Dequeue()(0))
+                                        Gumb(f, "Shrani").PerformClick()
                                     ElseIf TypeOf f Is MojMsgBox Then
                                         Dim _objMsg As MojMsgBox = f
                                         _aSporocila.Add(_objMsg.RichTextBox1.Text)
@@ -541,6 +545,19 @@ Public Class DokumentiTests
             Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000002'")
             Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000002'")
         End Try
+    End Sub
+
+    ''' <summary>F7 on a travel order, whose dictionary gives the text editor no field: the editor's refusal, and the main window stays.</summary>
+    <Fact>
+    Public Sub Promet_F7BrezPoljaUrejevalnikaJeZavrnjen()
+        Dim _objDok As Dokumenti = Odpri("PROMET")
+        OdpriIzSeznama(_objDok, "2024X00000001")
+        Using Odgovarjaj()
+            Zasebna(_objDok, "_objPostavkeDGV_KeyDown", _objDok._objPostavkeDGV, New KeyEventArgs(Keys.F7))
+        End Using
+        Assert.Equal({"Na tem dokumentu ni možno uporabljati Editor Texta!"}, _aSporocila)
+        Assert.True(AppVars._MDIParent.Visible)
+        Assert.Equal(2, _objDok._objPostavkeDT.Rows.Count)
     End Sub
 
     <Fact>
