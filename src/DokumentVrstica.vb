@@ -56,7 +56,7 @@ Public Class DokumentVrstica
     End Sub
 
     ''' <summary>
-    ''' Drops the lines of the document that are added but hold nothing: the row Mono's grid puts into
+    ''' Drops the lines of the document that hold nothing, such as the row Mono's grid puts into
     ''' the table when its new-row placeholder becomes current. The grid then stays on a row of its
     ''' own (not the placeholder, which would begin another such row), as the document's line loop
     ''' needs a current row.

@@ -58,9 +58,10 @@ Partial Module DokumentiModul
 
             End If
             ' Under Mono the grid begins a new line also without a current row, and AcceptChanges below
-            ' would keep it as an empty line, so it is dropped and adding stays off here as well.
+            ' would keep it as an empty line, so it is dropped as on the rest of the form and adding
+            ' stays off here as well.
+            _objFrmDok._OpustiZacetoPostavko()
             _objFrmDok._objPostavkeDGV.AllowUserToAddRows = False
-            _objFrmDok._objPostavkeBindingSource.CancelEdit()
 
             If _objFrmDok._objPostavkeDT.Rows.Count > 0 Then
                 pozicigrid = _objFrmDok._objPostavkeBindingSource.Position

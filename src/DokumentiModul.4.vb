@@ -203,11 +203,12 @@ Partial Module DokumentiModul
     End Sub
 
     ''' <summary>
-    ''' Deletes the added lines of _objPostavkeDT that hold nothing.
+    ''' Deletes the lines of _objPostavkeDT that hold nothing, also those a line's form or line Briši
+    ''' has accepted.
     ''' </summary>
     Public Sub _BrisiPrazneVrstice(ByVal _objPostavkeDT As DataTable)
         Dim _bPrazna As Boolean
-        For Each _objVrstica As DataRow In _objPostavkeDT.Select("", "", DataViewRowState.Added)
+        For Each _objVrstica As DataRow In _objPostavkeDT.Select("", "", DataViewRowState.CurrentRows)
             _bPrazna = True
             For Each _objVrednost As Object In _objVrstica.ItemArray
                 If Not IsDBNull(_objVrednost) Then _bPrazna = False
