@@ -548,11 +548,11 @@ Public Class DokumentiTests
     End Sub
 
     ''' <summary>
-    ''' A click on the row for a new line, then on a line, then a change through the line form or F7
-    ''' text: Shrani saves the lines confirmed, no empty ones.
+    ''' A click on the row for a new line, then on a line, then a change through the line form: Shrani
+    ''' saves the lines confirmed, no empty ones.
     ''' </summary>
     <Fact>
-    Public Sub Dobavnica_KlikNaVrsticoZaNovoNatoUrejanjeShraniLePotrjeneVrstice()
+    Public Sub Dobavnica_KlikNaVrsticoZaNovoInNaVrsticoShraniLePotrjeneVrstice()
         Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000003', 2024, 3, '', '2024-05-08', 'Test klikov')")
         Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
         Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
@@ -566,8 +566,24 @@ Public Class DokumentiTests
                 Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
             End Using
             Assert.Equal({"1|VIJAK-M8|20", "2|MATICA-M8|10"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA, KOLICINA FROM SKUPAJDOB WHERE STEVILKA='2024D70000003' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000003'")
+        End Try
+    End Sub
 
-            OdpriIzSeznama(_objDok, "2024D70000003")
+    ''' <summary>
+    ''' A click on the row for a new line, then on a line, then F7 text: the editor keeps no line the
+    ''' grid has begun, and the save has only the confirmed lines.
+    ''' </summary>
+    <Fact>
+    Public Sub Dobavnica_UrejevalnikPoKlikuNaVrsticoZaNovoNeShraniPraznihVrstic()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000004', 2024, 4, '', '2024-05-08', 'Test F7')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000004', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000004', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000004")
             Klik(_objDok._objPostavkeDGV, -1)
             Klik(_objDok._objPostavkeDGV, 0)
             Using Odgovarjaj({"Dostava do 10. ure"})
@@ -576,10 +592,10 @@ Public Class DokumentiTests
             ' Saved as Shrani+Tiskaj saves: the editor ends with Hide, after which Mono leaves the main
             ' window disabled (the start re-enables it, as it shows the main window modal).
             Assert.True(DokumentiModul._Shrani_dokPaketno(_objDok))
-            Assert.Equal({"1|VIJAK-M8|Vijak M8x40", "2||Dostava do 10. ure", "3|MATICA-M8|Matica M8"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA, OPIS FROM SKUPAJDOB WHERE STEVILKA='2024D70000003' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+            Assert.Equal({"1|VIJAK-M8|Vijak M8x40", "2||Dostava do 10. ure", "3|MATICA-M8|Matica M8"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA, OPIS FROM SKUPAJDOB WHERE STEVILKA='2024D70000004' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
         Finally
-            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000003'")
-            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000003'")
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000004'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000004'")
         End Try
     End Sub
 
