@@ -548,19 +548,28 @@ Public Class DokumentiTests
     End Sub
 
     ''' <summary>
+    ''' A delivery note _sStevilka of its own with two goods lines, opened from the list; then a click on
+    ''' the row for a new line and one on the first line.
+    ''' </summary>
+    Private Function KlikNaVrsticoZaNovoInNaPrvo(ByVal _sStevilka As String) As Dokumenti
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('" & _sStevilka & "', 2024, " & CInt(Right(_sStevilka, 6)) & ", '', '2024-05-08', 'Test klikov')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('" & _sStevilka & "', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('" & _sStevilka & "', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
+        Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+        OdpriIzSeznama(_objDok, _sStevilka)
+        Klik(_objDok._objPostavkeDGV, -1)
+        Klik(_objDok._objPostavkeDGV, 0)
+        Return _objDok
+    End Function
+
+    ''' <summary>
     ''' A click on the row for a new line, then on a line, then a change through the line form: Shrani
     ''' saves the lines confirmed, no empty ones.
     ''' </summary>
     <Fact>
     Public Sub Dobavnica_KlikNaVrsticoZaNovoInNaVrsticoShraniLePotrjeneVrstice()
-        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000003', 2024, 3, '', '2024-05-08', 'Test klikov')")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000003', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
         Try
-            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
-            OdpriIzSeznama(_objDok, "2024D70000003")
-            Klik(_objDok._objPostavkeDGV, -1)
-            Klik(_objDok._objPostavkeDGV, 0)
+            Dim _objDok As Dokumenti = KlikNaVrsticoZaNovoInNaPrvo("2024D70000003")
             Using Odgovarjaj({"KOLICINA", 20})
                 _objDok._objBTNUredi.PerformClick()
                 Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
@@ -578,14 +587,8 @@ Public Class DokumentiTests
     ''' </summary>
     <Fact>
     Public Sub Dobavnica_UrejevalnikPoKlikuNaVrsticoZaNovoNeShraniPraznihVrstic()
-        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000004', 2024, 4, '', '2024-05-08', 'Test F7')")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000004', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000004', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
         Try
-            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
-            OdpriIzSeznama(_objDok, "2024D70000004")
-            Klik(_objDok._objPostavkeDGV, -1)
-            Klik(_objDok._objPostavkeDGV, 0)
+            Dim _objDok As Dokumenti = KlikNaVrsticoZaNovoInNaPrvo("2024D70000004")
             Using Odgovarjaj({"Dostava do 10. ure"})
                 Zasebna(_objDok, "_objPostavkeDGV_KeyDown", _objDok._objPostavkeDGV, New KeyEventArgs(Keys.F7))
             End Using
