@@ -198,6 +198,9 @@ Partial Public Class Dokumenti
             If _objPostavkeDGV.CurrentRow.Index <> _objPostavkeDGV.NewRowIndex And Not _objPostavkeDGV.CurrentRow.IsNewRow Then
                nPosition = _objPostavkeBindingSource.Position       'hrani vrstico
                objDR = _objPostavkeDT.Rows(_objPostavkeBindingSource.Position)
+               ' Mono's grid would move off a deleted last line onto its row for a new line and begin a line
+               ' there; with no current cell the binding source puts it on the line above.
+               If nPosition = _objPostavkeDT.Rows.Count - 1 Then _objPostavkeDGV.CurrentCell = Nothing
                objDR.Delete()
 
                ' AcceptChanges removes the deleted row from the table at once, so table and grid

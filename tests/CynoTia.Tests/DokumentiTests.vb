@@ -602,6 +602,33 @@ Public Class DokumentiTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Line Briši of a delivery note's last line, clicked, then Shrani: the note is saved with the line
+    ''' above, and the note opened next shows its own lines.
+    ''' </summary>
+    <Fact>
+    Public Sub Dobavnica_BrisanaZadnjaVrsticaSeShrani_NaslednjiDokumentKazeSvojeVrstice()
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000005', 2024, 5, '', '2024-05-09', 'Test brisanja zadnje')")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000005', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
+        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000005', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
+        Try
+            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
+            OdpriIzSeznama(_objDok, "2024D70000005")
+            Klik(_objDok._objPostavkeDGV, 1)
+            Using Odgovarjaj()
+                _objDok._objBTNBrisi.PerformClick()
+                Gumb(_objDok, "Shrani+Tiskaj").PerformClick()
+            End Using
+            Assert.Equal({"1|VIJAK-M8"}, Baza.Vrstice("SELECT ZAP_ST, SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D70000005'").Rows.Cast(Of DataRow).Select(AddressOf Besedilo).ToArray())
+            OdpriIzSeznama(_objDok, "2024D00000001")
+            Assert.Equal(Baza.Vrstice("SELECT SIFRABLAGA FROM SKUPAJDOB WHERE STEVILKA='2024D00000001' ORDER BY ZAP_ST").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString),
+                         _objDok._objPostavkeDGV.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("SIFRABLAGA").FormattedValue.ToString))
+        Finally
+            Izvedi("DELETE FROM SKUPAJDOB WHERE STEVILKA='2024D70000005'")
+            Izvedi("DELETE FROM DOBAVNICA WHERE STEVILKA='2024D70000005'")
+        End Try
+    End Sub
+
     ''' <summary>F7 on a travel order, whose dictionary gives the text editor no field: the editor's refusal, and the main window stays.</summary>
     <Fact>
     Public Sub Promet_F7BrezPoljaUrejevalnikaJeZavrnjen()
