@@ -547,16 +547,22 @@ Public Class DokumentiTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' A delivery note _sStevilka of its own with two goods lines, opened from the list; then a click on
-    ''' the row for a new line and one on the first line.
-    ''' </summary>
-    Private Function KlikNaVrsticoZaNovoInNaPrvo(ByVal _sStevilka As String) As Dokumenti
-        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('" & _sStevilka & "', 2024, " & CInt(Right(_sStevilka, 6)) & ", '', '2024-05-08', 'Test klikov')")
+    ''' <summary>A delivery note _sStevilka of its own with two goods lines, opened from the list.</summary>
+    Private Function DobavnicaZDvemaVrsticama(ByVal _sStevilka As String) As Dokumenti
+        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('" & _sStevilka & "', 2024, " & CInt(Right(_sStevilka, 6)) & ", '', '2024-05-08', 'Test vrstic')")
         Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('" & _sStevilka & "', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
         Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('" & _sStevilka & "', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
         Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
         OdpriIzSeznama(_objDok, _sStevilka)
+        Return _objDok
+    End Function
+
+    ''' <summary>
+    ''' The delivery note of DobavnicaZDvemaVrsticama; then a click on the row for a new line and one on
+    ''' the first line.
+    ''' </summary>
+    Private Function KlikNaVrsticoZaNovoInNaPrvo(ByVal _sStevilka As String) As Dokumenti
+        Dim _objDok As Dokumenti = DobavnicaZDvemaVrsticama(_sStevilka)
         Klik(_objDok._objPostavkeDGV, -1)
         Klik(_objDok._objPostavkeDGV, 0)
         Return _objDok
@@ -608,12 +614,8 @@ Public Class DokumentiTests
     ''' </summary>
     <Fact>
     Public Sub Dobavnica_BrisanaZadnjaVrsticaSeShrani_NaslednjiDokumentKazeSvojeVrstice()
-        Izvedi("INSERT INTO DOBAVNICA (STEVILKA, LETO, ZAPOBRE, UPORABNIK, DATUM, STRANKA) VALUES ('2024D70000005', 2024, 5, '', '2024-05-09', 'Test brisanja zadnje')")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000005', 1, 'VIJAK-M8', 'Vijak M8x40', 'KOS', 10, 0.12, 1.2)")
-        Izvedi("INSERT INTO SKUPAJDOB (STEVILKA, ZAP_ST, SIFRABLAGA, OPIS, ME, KOLICINA, CENA, VREDNOST) VALUES ('2024D70000005', 2, 'MATICA-M8', 'Matica M8', 'KOS', 10, 0.05, 0.5)")
         Try
-            Dim _objDok As Dokumenti = Odpri("DOBAVNICA")
-            OdpriIzSeznama(_objDok, "2024D70000005")
+            Dim _objDok As Dokumenti = DobavnicaZDvemaVrsticama("2024D70000005")
             Klik(_objDok._objPostavkeDGV, 1)
             Using Odgovarjaj()
                 _objDok._objBTNBrisi.PerformClick()
