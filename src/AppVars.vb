@@ -39,7 +39,7 @@ Module AppVars
                     dsV = _gobjGlobnNastDT.Select("SPREMENLJIVKA='" & _sIme.ToUpper & "' AND VRSTA='" & _sVrsta & "'")
                 End If
                 If dsV.Length > 0 Then
-                    If dsV(0).Item("SPREMENLJIVKA") = _sIme.ToUpper Then
+                    If dsV(0).Item("SPREMENLJIVKA").ToString.ToUpper = _sIme.ToUpper Then
 
                         ' With _default True, vVrednost is only the initial value for a newly
                         ' created row and never overwrites an existing one.

@@ -21,6 +21,15 @@ Public Class PodatkiTests
         AppVars._gobjGlobnNastDT = New DataTable
         Assert.Equal("2", AppVars._VARGLOB("STKOPI", "N"))
         Assert.Equal("0", AppVars._VARGLOB("zakljucekposlovnegadne", "N"))
+
+        ' A setting stored under a name not in capitals gives its value, and gets no second row.
+        Baza.Izvedi("insert into globnast (spremenljivka, tip, vrednost, labela) values ('Testna_Mala', 'S', 'shranjena', 'C')")
+        Try
+            Assert.Equal("shranjena", AppVars._VARGLOB("TESTNA_MALA", "S"))
+            Assert.Equal(1, Baza.Vrstice("select * from globnast where upper(spremenljivka)='TESTNA_MALA'").Rows.Count)
+        Finally
+            Baza.Izvedi("delete from globnast where upper(spremenljivka)='TESTNA_MALA'")
+        End Try
     End Sub
 
     <Fact>
