@@ -75,6 +75,7 @@ Partial Public Class Dokumenti
 				End Using
 				If dt2.Rows.Count = 0 Then
 					MojHiText.ListBox2.Items.Clear()
+					MojHiText.ListBox2.Visible = False
 					Exit Sub
 				End If
 				MojHiText.ListBox2.Items.Clear()
@@ -85,6 +86,7 @@ Partial Public Class Dokumenti
 				MojHiText.ListBox2.Visible = True
 				MojHiText.Height = MojHiText._uTextBox.Height + MojHiText.ListBox2.Height
 			Else
+				MojHiText.ListBox2.Visible = False
 			End If
 		End If
 	End Sub
