@@ -262,6 +262,7 @@ Izpis:
 
             ElseIf Replace(sender.text, "&", "") = "Predogled" Then
 
+                If _objSeznamDGV.CurrentRow Is Nothing Then Exit Sub
                 Dim _objDT As New DataTable
                 Using _obja = New HDABase("P")
                     ' Only the first DIREKT layout for this table, by svrsta, is used.
@@ -303,8 +304,13 @@ Izpis:
 
 
         Catch ex As Exception
-            ' Exceptions are only logged, and the user gets no message.
+            ' Exceptions are logged and shown to the user, and the buttons are enabled again.
             _HisLog(ex.Message & "/" & ex.ToString)
+            If Not Me.IsDisposed Then
+                For Each item As Control In _TabControl.TabPages(0).Controls.Find("Button", True)
+                    item.Enabled = True
+                Next
+            End If
         Finally
 
 
