@@ -136,8 +136,8 @@ Partial Public Class Dokumenti
                                 End If
                         End Select
 
-                        ' Stored so the next keystroke strips it again. The tab reload also reuses
-                        ' it, so it keeps the last search filter.
+                        ' Stored so the next keystroke strips it again. The tab reload builds the
+                        ' list's query anew, without the search filter.
                         _sSqlSeznam = ._sSQL
 
                         ' formatiramo povezani grid array in datatable
@@ -179,6 +179,10 @@ Partial Public Class Dokumenti
     Private Sub _TabControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _TabControl.Click
         Try
             If sender.SelectedIndex = 1 Then
+                ' Clearing the box raises TextChanged, which exits on empty text, so no search
+                ' reload runs. Under Mono it still searches once with the old text, so the box is
+                ' cleared before the list is built.
+                ToolStripTextBox1.Text = ""
                 If Not _objSeznamDT Is Nothing Then
                     _objSeznamDT.Clear()
                     _objSeznamDT.Dispose()
@@ -186,6 +190,7 @@ Partial Public Class Dokumenti
                     _objSeznamDT = New DataTable
                 End If
                 'seznam TAB PRIKAZE VSE
+                _NastaviSqlSeznam()
                 Using oHDabase As New HDABase("P", 120)
                     ' The InStr check keeps _sTop from being inserted twice on repeated tab
                     ' clicks. Every upper-case "SELECT" gets the prefix, including any in
@@ -194,9 +199,6 @@ Partial Public Class Dokumenti
                     oHDabase._sSQL = _sSqlSeznam
                     oHDabase._FillDataTable(_objSeznamDT)
                 End Using
-                ' Clearing the box raises TextChanged, which exits on empty text, so no search
-                ' reload runs.
-                ToolStripTextBox1.Text = ""
                 _NapolniSeznamDataGrid()
                 NaloziListView()
             Else

@@ -218,6 +218,8 @@ Public Class DokumentiTests
             Assert.Equal("2024X00000002", Trenutni(_objDok))
             Assert.Contains(" and leto =2024 and (STEVILKA like '2024X00000002' or STEVILKA <= '2024X00000002') ORDER BY STEVILKA DESC, ZAPOBRE DESC", _objDok._sSqlSeznam)
             Assert.DoesNotContain("2024X10000001", Stevilke(_objDok))
+            ' Back on the list tab, the whole list shows again without the search.
+            Assert.Contains("2024X10000001", Seznam(_objDok))
 
             ' A header click sorts by that column in the database; a date then searches from that day.
             KlikGlave(_objDok, "DATUM")
