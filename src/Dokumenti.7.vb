@@ -1,5 +1,6 @@
 Imports HDataBase
 Imports VB = Microsoft.VisualBasic
+Imports System.Text.RegularExpressions
 
 Partial Public Class Dokumenti
    Inherits System.Windows.Forms.Form
@@ -574,13 +575,14 @@ Partial Public Class Dokumenti
       _objSeznamDT = Nothing
       _objSeznamDT = New DataTable
 
-      _sImePoljaIscivDok = _objSeznamDGV.SortedColumn.Name.ToString
+      _sImePoljaIscivDok = If(_objSeznamDGV.SortedColumn Is Nothing, "", _objSeznamDGV.SortedColumn.Name.ToString)
 
       Using objHDABase As New HDABase("P", 120)
 
-         ' Every DESC in the query text becomes ASC.
-         If Not InStr(_sSqlSeznam, "DESC") = 0 Then
-            _sSqlSeznam = Replace(_sSqlSeznam, "DESC", "ASC")
+         ' Every DESC keyword in the query's last ORDER BY clause becomes ASC.
+         Dim iOrderBy As Integer = InStrRev(_sSqlSeznam, "ORDER BY")
+         If iOrderBy > 0 Then
+            _sSqlSeznam = _sSqlSeznam.Substring(0, iOrderBy - 1) & Regex.Replace(Mid(_sSqlSeznam, iOrderBy), "\bDESC\b", "ASC")
          End If
          If Not _sImePoljaIscivDok = "" Then
 
