@@ -1,4 +1,5 @@
 Imports HDA2.SplosneFinP
+Imports System.Text.RegularExpressions
 Partial Public Class Dokumenti
     Inherits System.Windows.Forms.Form
 
@@ -10,13 +11,14 @@ Partial Public Class Dokumenti
 
         ' The column the grid is currently sorted by becomes the ORDER BY column of the reloaded
         ' query.
-        _sImePoljaIscivDok = _objSeznamDGV.SortedColumn.Name.ToString
+        _sImePoljaIscivDok = If(_objSeznamDGV.SortedColumn Is Nothing, "", _objSeznamDGV.SortedColumn.Name.ToString)
 
         Using data As New HDABase("P", 120)
-            ' Every "ASC" in the query text becomes "DESC", so the reload comes back in descending
-            ' order even when no sort column is named.
-            If InStr(_sSqlSeznam, "ASC") Then
-                _sSqlSeznam = Replace(_sSqlSeznam, "ASC", "DESC")
+            ' Every ASC keyword in the query's last ORDER BY clause becomes DESC, so the reload comes
+            ' back in descending order even when no sort column is named.
+            Dim iOrderBy As Integer = InStrRev(_sSqlSeznam, "ORDER BY")
+            If iOrderBy > 0 Then
+                _sSqlSeznam = _sSqlSeznam.Substring(0, iOrderBy - 1) & Regex.Replace(Mid(_sSqlSeznam, iOrderBy), "\bASC\b", "DESC")
             End If
             If _sImePoljaIscivDok <> "" Then
                 ' Cut the query at its existing ORDER BY so that only the clause added below
