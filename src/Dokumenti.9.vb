@@ -178,7 +178,7 @@ Partial Public Class Dokumenti
         Dim cPot As String
         Dim cDatoteka As String
         Dim cPotDoSlik As String
-        If _objSeznamDGV.CurrentRow.DataBoundItem("Picture1Path").ToString <> "" Then
+        If _objSeznamDGV.CurrentRow IsNot Nothing AndAlso Convert.ToString(_objSeznamDGV.CurrentRow.DataBoundItem("Picture1Path")) <> "" Then
 
             cPot = _objSeznamDGV.CurrentRow.DataBoundItem("Picture1Path").ToString
             ' The file name is the text after the last backslash, for example "D:\s\a.jpg" gives
