@@ -20,8 +20,7 @@ Module ExportOpenOffice
             ' UBound is the last index and the loop includes it; an empty array gives -1 and
             ' nothing is inserted.
             n = UBound(_aLogoTipi)
-            ' The loop index also picks the graphic by index for sizing, so the i-th graphic in
-            ' the document is the one sized for logo i.
+            ' Each logo is sized through the graphic object returned when it is inserted.
             For i = 0 To n
                 ' Any file left at this path from an earlier run is removed first, so the file the
                 ' document links to is the freshly saved logo.
@@ -37,11 +36,11 @@ Module ExportOpenOffice
                 h = Nothing
 
                 'The procedure Insert Picture will be saught below for information'and it switches to insertion of the graphics from the root folder
-                InsertPicture(CurDir.ToString & "\" & _aLogoTipi(i)._sPotDoLogotipa)
+                Dim o As Object = InsertPicture(CurDir.ToString & "\" & _aLogoTipi(i)._sPotDoLogotipa)
                 'The import string included here is an Object, which for some reason does not get recognized as 
                 'a graphical Object and does not respond - HENCE the need to make it (o) so that it does become a graphical
                 'object and so can be modified
-                SetSize(GetGraphicObject(i), _aLogoTipi(i)._nHeight * 37, _aLogoTipi(i)._nWidth * 37)
+                SetSize(o, _aLogoTipi(i)._nHeight * 37, _aLogoTipi(i)._nWidth * 37)
             Next i
         End If
     End Sub
