@@ -59,7 +59,7 @@ Partial Module Exporti
 
 
             For Each objDR In _objDT.Rows
-                _sSpace = Space(_nSpace)
+                _sSpace = ""
                 _nSpace = 0
                 _sKolOsn = ""
                 _sKolona = ""
@@ -87,10 +87,10 @@ Partial Module Exporti
                             If arrFont(2) Then
                                 _fstyle = _fstyle Or System.Drawing.FontStyle.Bold
                             End If
-                            If arrFont(3) Then
+                            If UBound(arrFont) > 2 AndAlso arrFont(3) Then
                                 _fstyle = _fstyle Or System.Drawing.FontStyle.Italic
                             End If
-                            If arrFont(4) Then
+                            If UBound(arrFont) > 3 AndAlso arrFont(4) Then
                                 _fstyle = _fstyle Or System.Drawing.FontStyle.Underline
                             End If
                             _fs = New System.Drawing.Font(arrFont(0), CType(arrFont(1), Single), _fstyle)
@@ -147,15 +147,18 @@ Partial Module Exporti
                                     End If
                                 End If
                             End If
+                            _fs.Dispose()
                             _fs = Nothing
                         End If
                     Else
                         _bNeRis = True
                         _fstyle = Nothing
                         _fstyle = CType(CInt(System.Drawing.FontStyle.Regular), FontStyle)
-                        _fs = New System.Drawing.Font("Arial", 3, _fstyle)
+                        _fs = New System.Drawing.Font("Arial", 5, _fstyle)
                         objSize = _gre.MeasureString("_", _fs)
                         mDolZn = objSize.Width
+                        _fs.Dispose()
+                        _fs = Nothing
                         _sKolona = ""
                         ' The number of underscores is the span from this column to currentx2
                         ' divided by the width of one underscore. Example: (100 - 20) / 1 = 80.
@@ -235,6 +238,8 @@ Partial Module Exporti
             objFF2.Close()
             objFF2.Dispose()
             objFF2 = Nothing
+            _gre.Dispose()
+            objMaster.Dispose()
         End Try
     End Sub
 
