@@ -40,9 +40,9 @@ Module HiBrowseModul
         Dim _objPen As Pen
         ' The NOLIT setting doubles the pen width from 0.1 to 0.2.
         If _VARGLOB("NOLIT", "L", Nothing, False, Nothing) = True Then
-            _objPen = New Pen(Color.Black, 0.2!)
+            _objPen = New Pen(color, 0.2!)
         Else
-            _objPen = New Pen(Color.Black, 0.1!)
+            _objPen = New Pen(color, 0.1!)
         End If
         _objFormGraphics.TextRenderingHint = TextRenderingHint.AntiAlias
 
