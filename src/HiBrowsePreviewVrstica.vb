@@ -214,8 +214,7 @@ Public Class HiBrowsePreviewVrstica
         Dim _Ozadje As New ColorDialog
         ' The dialog starts at white, not at the box's current colour.
         _Ozadje.Color = Color.White
-        _Ozadje.ShowDialog()
-        _aTekst(sender.tag).backcolor = _Ozadje.Color
+        If _Ozadje.ShowDialog() = DialogResult.OK Then _aTekst(sender.tag).backcolor = _Ozadje.Color
         _aTekst(sender.tag).refresh()
         _Ozadje.Dispose()
         _Ozadje = Nothing
@@ -224,8 +223,7 @@ Public Class HiBrowsePreviewVrstica
     Private Sub FCOLOR_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim _FColor As New ColorDialog
         _FColor.Color = Color.Black
-        _FColor.ShowDialog()
-        _aTekst(sender.tag).forecolor = _FColor.Color
+        If _FColor.ShowDialog() = DialogResult.OK Then _aTekst(sender.tag).forecolor = _FColor.Color
         _aTekst(sender.tag).refresh()
         _FColor.Dispose()
         _FColor = Nothing
@@ -242,7 +240,7 @@ Public Class HiBrowsePreviewVrstica
 
         For _cx As Integer = 0 To _objMojDTRowDRV("maxcol") - 1
             ' This builds the string in the same field order that Load parses.
-            _FontC = (_aTekst(_cx).Font.Name & ";" & _aTekst(_cx).Font.size & ";" & IIf(_aTekst(_cx).Font.bold = True, "True", "False") & ";" & IIf(_aTekst(_cx).Font.italic = True, "True", "False") & ";" & IIf(_aTekst(_cx).Font.underline = True, "True", "False") & ";" & ColorTranslator.ToWin32(_aTekst(_cx).backcolor) & ";" & ColorTranslator.ToWin32(_aTekst(_cx).forecolor) & ";" & _aTekst(_cx).tag.ToString & ";")
+            _FontC = (_aTekst(_cx).Font.Name & ";" & _aTekst(_cx).Font.size & ";" & IIf(_aTekst(_cx).Font.bold = True, "True", "False") & ";" & IIf(_aTekst(_cx).Font.italic = True, "True", "False") & ";" & IIf(_aTekst(_cx).Font.underline = True, "True", "False") & ";" & ColorTranslator.ToWin32(_aTekst(_cx).backcolor) & ";" & ColorTranslator.ToWin32(_aTekst(_cx).forecolor) & ";" & _aTekst(_cx).tag.ToString.TrimEnd(";"c) & ";")
             _objMojDTRowDRV("FontC" & _cx + 1) = _FontC
             _objMojDTRowDRV("Col" & _cx + 1) = _aTekst(_cx).text
         Next
@@ -253,11 +251,12 @@ Public Class HiBrowsePreviewVrstica
     Private Sub _objbtnBVsi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _objbtnBVsi.Click
         Dim _Ozadje As New ColorDialog
         _Ozadje.Color = Color.White
-        _Ozadje.ShowDialog()
-        For _cx As Integer = 0 To _aTekst.Count - 1
-            _aTekst(_cx).backcolor = _Ozadje.Color
-            _aTekst(_cx).refresh()
-        Next
+        If _Ozadje.ShowDialog() = DialogResult.OK Then
+            For _cx As Integer = 0 To _aTekst.Count - 1
+                _aTekst(_cx).backcolor = _Ozadje.Color
+                _aTekst(_cx).refresh()
+            Next
+        End If
         _Ozadje.Dispose()
         _Ozadje = Nothing
     End Sub
@@ -267,11 +266,12 @@ Public Class HiBrowsePreviewVrstica
         Dim _FColor As New ColorDialog
         _FColor.Color = Color.White
 
-        _FColor.ShowDialog()
-        For _cx As Integer = 0 To _aTekst.Count - 1
-            _aTekst(_cx).forecolor = _FColor.Color
-            _aTekst(_cx).refresh()
-        Next
+        If _FColor.ShowDialog() = DialogResult.OK Then
+            For _cx As Integer = 0 To _aTekst.Count - 1
+                _aTekst(_cx).forecolor = _FColor.Color
+                _aTekst(_cx).refresh()
+            Next
+        End If
         _FColor.Dispose()
         _FColor = Nothing
     End Sub
