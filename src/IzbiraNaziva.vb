@@ -4,6 +4,7 @@ Public Class IzbiraNaziva
     Private _sTipAkcijeIzbNaz As String = "P"
     Private _sTmpProvider As String
     Private _sUserPwdSQL As String
+    Private _lSifre As New List(Of Integer)
     '
     '
     Private Sub IzbiraNaziva_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -90,6 +91,7 @@ Public Class IzbiraNaziva
         Dim _Myenc1 As New Encription
         Dim _b1Run As Boolean = False
         Me.ListBox1.Items.Clear()
+        Me._lSifre.Clear()
 
         AppVars._gsBaza = CurDir() + "\UporSkup.mdb"
 
@@ -103,6 +105,7 @@ Public Class IzbiraNaziva
             If _DTP1.Rows.Count > 0 Then
                 For _iStRowsPodDT As Integer = 0 To _DTP1.Rows.Count - 1
                     Me.ListBox1.Items.Add(_Myenc1._Decrypt(_DTP1.Rows(_iStRowsPodDT)("ime")))
+                    Me._lSifre.Add(CInt(_DTP1.Rows(_iStRowsPodDT)("sifra")))
                 Next
             End If
         End Using
@@ -138,6 +141,9 @@ Public Class IzbiraNaziva
         If Not File.Exists(_sPot) Then
             Dim _myCat As New ADOX.Catalog
             _myCat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + _sPot + "; Locale Identifier=1060;")
+            _myCat.ActiveConnection.Close()
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(_myCat)
+            _myCat = Nothing
 
 
         Else
@@ -214,10 +220,10 @@ Public Class IzbiraNaziva
 
     Private Sub ListBox1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
         Dim _objDT As New DataTable
-        ' The list index maps straight to sifra (index 0 is sifra 1), so this only matches when
-        ' Sifra values run 1, 2, 3 with no gaps. With nothing selected the index is -1, sifra 0 is
-        ' queried, no row comes back and nothing happens.
-        Dim _iSt As Integer = Me.ListBox1.SelectedIndex + 1
+        ' The list index is mapped to its sifra through _lSifre, filled in list order. With nothing
+        ' selected sifra 0 is queried, no row comes back and nothing happens.
+        Dim _iSt As Integer = 0
+        If Me.ListBox1.SelectedIndex >= 0 Then _iSt = Me._lSifre(Me.ListBox1.SelectedIndex)
         Dim _objEnc As New Encription
         ' Jet and the shared list are set again here, because a previous workspace session may
         ' have left the configured provider and a company database in place.
@@ -357,14 +363,14 @@ Public Class IzbiraNaziva
     End Sub
 
     ''' <summary>
-    ''' This uses MouseClick, which a keyboard press of the button does not raise, so the empty
-    ''' Click handler leaves Space on the button doing nothing.
+    ''' The Click handler opens the company, for a mouse click and a keyboard press of the button
+    ''' alike.
     ''' </summary>
     Private Sub _IzberiButton_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles _IzberiButton.MouseClick
-        Me.ListBox1_DoubleClick(sender, e)
     End Sub
 
     Private Sub _IzberiButton_Click(sender As System.Object, e As System.EventArgs) Handles _IzberiButton.Click
+        Me.ListBox1_DoubleClick(sender, e)
 
     End Sub
 End Class
