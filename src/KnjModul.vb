@@ -112,6 +112,9 @@ Module KnjModul
                             _objTabConP.TabPages(0).Controls.Add(Label)
                             ' Keeps the new label above controls already on the first tab page.
                             Label.BringToFront()
+                        Else
+                            forma.Controls.Add(Label)
+                            Label.BringToFront()
                         End If
                     Loop
                 End If
