@@ -20,10 +20,10 @@ Public Class MyFormat
             _iPreskok = 0
             If Not theformat.StartsWith("B") Then
                 If TypeOf arg Is IFormattable Then
-                    _sRezultat = CType(arg, IFormattable).ToString(_sRezultat, provider)
+                    _sRezultat = CType(arg, IFormattable).ToString(theformat, provider)
                     Return _sRezultat
                 End If
-                If InStr(UCase(theformat), "@") >= 0 Then
+                If InStr(UCase(theformat), "@") > 0 Then
                     _sVzorec = theformat
                     _sVrednost = arg.ToString()
                     _iKonec = _sVzorec.Length - 1
