@@ -35,7 +35,7 @@ Partial Module PreglediProcedure
             _objGPicture1.DrawString(_objVrsticaDR("prodpred"), New Font("arial", 8), Brushes.Black, CSng(x + 67 - _TextWidth(_objGPicture1, _objVrsticaDR("prodpred"), New Font("arial", 8))), CSng(y + 8))
             ' Sell-through for the earlier period, as a percentage rounded to one decimal. For
             ' example, prodpred 45 and prejpred 60 give 45 / 60 * 100 = 75.0.
-            _objGPicture1.DrawString(Math.Round(((_objVrsticaDR("prodpred") / _objVrsticaDR("prejpred")) * 100), 1), New Font("arial", 8), Brushes.Black, CSng(x + 76 - _TextWidth(_objGPicture1, Math.Round(((_objVrsticaDR("prodpred") / _objVrsticaDR("prejpred")) * 100), 1), New Font("arial", 8))), CSng(y + 8))
+            _objGPicture1.DrawString(Math.Round(((_objVrsticaDR("prodpred") / JeNul(_objVrsticaDR("prejpred"), 1)) * 100), 1), New Font("arial", 8), Brushes.Black, CSng(x + 76 - _TextWidth(_objGPicture1, Math.Round(((_objVrsticaDR("prodpred") / JeNul(_objVrsticaDR("prejpred"), 1)) * 100), 1), New Font("arial", 8))), CSng(y + 8))
             _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x + 40), CInt(y + 8)), New Point(CInt(x + 86), CInt(y + 8)))
             _objGPicture1.DrawString("Po.", New Font("arial", 8 * _nFontFaktor), Brushes.Black, New Rectangle(CInt(x + 40), CInt(y + 11), CInt(10), CInt(3)))
 
@@ -82,9 +82,10 @@ Partial Module PreglediProcedure
                 ' The picture is drawn 30 units wide with its aspect ratio kept. For example, a
                 ' 400 x 300 image gives 22.5, which CInt rounds to 22.
                 _objGPicture1.DrawImage(_objImage, CInt(x), CInt(y), CInt(30), CInt((_objImage.Height * 30) / _objImage.Width))
+                _objImage.Dispose()
             End If
             _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x), CInt(y)), New Point(CInt(x + _Sirina), CInt(y)))
-            _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x), CInt(y + 40)), New Point(CInt(x + _Sirina), CInt(y + _Visina)))
+            _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x), CInt(y + _Visina)), New Point(CInt(x + _Sirina), CInt(y + _Visina)))
             _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x), CInt(y)), New Point(CInt(x), CInt(y + _Visina)))
             _objGPicture1.DrawLine(New Pen(Color.Black, 0.1), New Point(CInt(x + _Sirina), CInt(y)), New Point(CInt(x + _Sirina), CInt(y + _Visina)))
         ElseIf UCase(_TipS) = "ZGODART" Then
