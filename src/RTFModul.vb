@@ -77,8 +77,8 @@ Module RTFModul
                 _FontNext = New Font(_rtfSource.SelectionFont, _FontStyle)
                 _FontCurr = New Font(_rtfSource.SelectionFont, _FontStyle)
             Else
-                ' A font change is detected by comparing hash codes.
-                If Not _rtfSource.SelectionFont.GetHashCode = _FontCurr.GetHashCode Then
+                ' A font change is detected by comparing the fonts for equality.
+                If Not _rtfSource.SelectionFont.Equals(_FontCurr) Then
                     Dim _FontStyle As FontStyle = FontStyle.Regular
                     If _FontCurr.Bold Then _FontStyle = _FontStyle Or FontStyle.Bold
                     If _FontCurr.Italic Then _FontStyle = _FontStyle Or FontStyle.Italic
@@ -86,6 +86,7 @@ Module RTFModul
 
                     ' Must run before _FontCurr is replaced, so _FontNext holds the font of the
                     ' run that is ending.
+                    _FontNext.Dispose()
                     _FontNext = New Font(_FontCurr, _FontStyle)
                     _FontCurr = _rtfSource.SelectionFont
                     _bFontChanged = True
@@ -211,6 +212,8 @@ Module RTFModul
             _ElementiRTF(UBound(_ElementiRTF))._objBackColor = _nCurrBC
             _sNizElementRTF = ""
         End If
+
+        _FontNext.Dispose()
 
         Return _ElementiRTF
 
