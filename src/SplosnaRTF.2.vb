@@ -29,7 +29,7 @@ Partial Public Class SplosnaRTF
                 If _ObjHiTextPR.Tag = "Potrdi" Then
                     ' Division only runs when both prices are numeric and the old price is
                     ' non-zero.
-                    If IsNumeric(mDic._VAR("STARAHCENAZDDVV", _ObjHiTextPR, Nothing)) And IsNumeric(mDic._VAR("novaHCENAZDDVV", _ObjHiTextPR, Nothing)) And mDic._VAR("STARAHCENAZDDVV", _ObjHiTextPR, Nothing) <> 0 Then
+                    If IsNumeric(mDic._VAR("STARAHCENAZDDVV", _ObjHiTextPR, Nothing)) AndAlso IsNumeric(mDic._VAR("novaHCENAZDDVV", _ObjHiTextPR, Nothing)) AndAlso mDic._VAR("STARAHCENAZDDVV", _ObjHiTextPR, Nothing) <> 0 Then
                         ' Discount in percent from old and new price, e.g. old 100 and new 80 give
                         ' (1 - 80/100) * 100 = 20.
                         x_StevilkaPopusta = (1 - (mDic._VAR("novaHCENAZDDVV", _ObjHiTextPR, Nothing) / mDic._VAR("STARAHCENAZDDVV", _ObjHiTextPR, Nothing))) * 100
