@@ -519,6 +519,7 @@ Partial Public Class SplosnaRTF
 
                 With DirectCast(arrControls(0), RichTextBox)
 
+                    If .SelectionFont Is Nothing Then Exit Sub
                     If .SelectionFont.Bold Then
                         oStil = oStil Or FontStyle.Bold
                     End If
@@ -555,6 +556,7 @@ Partial Public Class SplosnaRTF
 
                 With DirectCast(arrControls(0), RichTextBox)
 
+                    If .SelectionFont Is Nothing Then Exit Sub
                     If .SelectionFont.Bold = False Then
                         oStil = oStil Or FontStyle.Bold
                     End If

@@ -21,6 +21,7 @@ Partial Public Class SplosnaRTF
             ' changes.
             If CType(_Controls(0), RichTextBox).SelectedText.Length > 0 Then
                 _rtbPolje = _Controls(0)
+                If _rtbPolje.SelectionFont Is Nothing Then Exit Sub
                 If _rtbPolje.SelectionFont.Bold Then
                     _fntStil = _fntStil Or Drawing.FontStyle.Bold
                 End If
@@ -55,6 +56,7 @@ Partial Public Class SplosnaRTF
         If _Controls.Length > 0 Then
             If CType(_Controls(0), RichTextBox).SelectedText.Length > 0 Then
                 _rtbPolje = _Controls(0)
+                If _rtbPolje.SelectionFont Is Nothing Then Exit Sub
                 If _rtbPolje.SelectionFont.Bold Then
                     _fntStil = _fntStil Or Drawing.FontStyle.Bold
                 End If
@@ -81,6 +83,7 @@ Partial Public Class SplosnaRTF
         If _Controls.Length > 0 Then
             If CType(_Controls(0), RichTextBox).SelectedText.Length > 0 Then
                 _rtbPolje = _Controls(0)
+                If _rtbPolje.SelectionFont Is Nothing Then Exit Sub
                 If _rtbPolje.SelectionFont.Bold Then
                     _fntStil = _fntStil Or Drawing.FontStyle.Bold
                 End If
