@@ -4,7 +4,10 @@ Public Class WebBrowser11
 
     End Sub
     Public Sub ButtonGo_Click(sender As Object, e As System.EventArgs) Handles ButtonGo.Click
-        WebBrowser1.Url = New Uri(TextBox1.Text)
+        Dim naslov As Uri = Nothing
+        If Uri.TryCreate(TextBox1.Text, UriKind.Absolute, naslov) OrElse Uri.TryCreate("http://" & TextBox1.Text, UriKind.Absolute, naslov) Then
+            WebBrowser1.Url = naslov
+        End If
     End Sub
     Private Sub ButtonNazaj_Click(sender As Object, e As EventArgs) Handles ButtonNazaj.Click
         WebBrowser1.GoBack()
