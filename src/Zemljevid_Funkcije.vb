@@ -44,8 +44,8 @@ Module Zemljevid_Funkcije
                     _loPreglejPogoj.Height = IIf(_oHdBase._objDataReader("Height") > _MDIParent.Height, _MDIParent.Height - 50, _oHdBase._objDataReader("Height"))
                     If _loPreglejPogoj.Top = 0 Then
                         _loPreglejPogoj.Top = (_MDIParent.Height - _loPreglejPogoj.Height) / 2
-                    ElseIf (_loPreglejPogoj.Top + _loPreglejPogoj.Height + _MDIParent.Height) Then
-                        _loPreglejPogoj.Top = IIf(_loPreglejPogoj.Top - _loPreglejPogoj.Height < 0, (_loPreglejPogoj.Height - _loPreglejPogoj.Height) / 2, _loPreglejPogoj.Top - _loPreglejPogoj.Height)
+                    ElseIf (_loPreglejPogoj.Top + _loPreglejPogoj.Height > _MDIParent.Height) Then
+                        _loPreglejPogoj.Top = IIf(_loPreglejPogoj.Top - _loPreglejPogoj.Height < 0, (_MDIParent.Height - _loPreglejPogoj.Height) / 2, _loPreglejPogoj.Top - _loPreglejPogoj.Height)
                     Else
                         _loPreglejPogoj.Top = _loPreglejPogoj.Top + _loPreglejPogoj.StatusStrip1.Height
                     End If
@@ -129,6 +129,7 @@ Module Zemljevid_Funkcije
         _oZemlejvid.WindowState = FormWindowState.Maximized
         _oZemlejvid.StartPosition = FormStartPosition.CenterParent
         _oZemlejvid.ShowDialog()
+        _oZemlejvid.Dispose()
 
     End Sub
 
