@@ -506,6 +506,9 @@ Partial Module mDic
             _dt.Clear()
             _dt.Dispose()
             _dt = Nothing
+            If bUporTab And _objTabConP Is Nothing And Not _HTabControl Is Nothing Then
+                _HTabControl.ResumeLayout()
+            End If
             _HTabControl = Nothing
             _DevPolje = Nothing
             _HTabPage = Nothing
