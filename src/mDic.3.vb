@@ -308,13 +308,13 @@ Partial Module mDic
 
                     ' Options without a top are stacked by count: 20*n+15, so the third option
                     ' sits at 55. An explicit top uses the same grid: top 3 also gives 55.
-                    If _arrRow(m)("top").ToString = "" Or _arrRow(m)("top") = 0 Then
+                    If _arrRow(m)("top").ToString = "" OrElse _arrRow(m)("top") = 0 Then
                         _iTopSkupina = 20 * _iStevecOption + 15
                         _iLeftSkupina = 22
                         _iTopSkupinaGlobal += 25
                     Else
                         _iTopSkupina = (_arrRow(m)("top") - 1) * 20 + 15
-                        If _arrRow(m)("left").ToString <> "" And _arrRow(m)("left") <> 0 Then _
+                        If _arrRow(m)("left").ToString <> "" AndAlso _arrRow(m)("left") <> 0 Then _
                         _iLeftSkupina = _arrRow(m)("left") _
                         Else _iLeftSkupina = 22
 
