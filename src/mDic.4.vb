@@ -49,7 +49,7 @@ Partial Module mDic
                                 _sPogoj = Replace(_sPogoj, "where", "")
                             End If
                             If InStr(1, Trim(_sPogoj), "WHERE", CompareMethod.Text) = 1 Then
-                                _sPogoj = Replace(_sPogoj, "where", "")
+                                _sPogoj = Replace(_sPogoj, "WHERE", "")
                             End If
                             _sZacetnoTrim = Replace(_sZacetnoTrim, "<<Wpogoj>>", _sPogoj)
                         End If
@@ -78,11 +78,11 @@ Partial Module mDic
                                 If Not InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZORDER>>") = 0 And Not InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZHAVING>>") = 0 Then
                                     _sSql = _sZacetnoTrim
                                 Else
-                                    If InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZORDER>>") = 0 And Not InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZHAVING>>") = 0 Then
+                                    If Not InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZORDER>>") = 0 And InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZHAVING>>") = 0 Then
                                         _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy)
                                     Else
                                         If InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZORDER>>") = 0 And Not InStr(UCase(Trim(_sZacetnoTrim)), "<<BREZHAVING>>") = 0 Then
-                                            _sSql = _sZacetnoTrim & Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))
+                                            _sSql = _sZacetnoTrim & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                         Else
                                             _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                         End If
@@ -94,10 +94,10 @@ Partial Module mDic
 
                             If InStr(1, _sZacetnoTrim, "<<brezpogoja>>") = 0 And InStr(1, _sPogoj, "<<brezpogoja>>") = 0 Then
                                 If Not Trim(_sPogoj) = "" And _objFrm Is Nothing And InStr(1, UCase(_sZacetnoTrim), "WHERE") = 0 And InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 And InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0 And InStr(1, UCase(_sPogoj), "WHERE") = 0 Then
-                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))) = "<<BREZORDER>>" Then
+                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())) = "<<BREZORDER>>" Then
                                         _sSql = _sZacetnoTrim & " where " & Trim(_sPogoj) & " " & Trim(_sGroupBy) & " " & _sOrderBy
                                     Else
-                                        _sZacetnoTrim = _sZacetnoTrim & " where " & Trim(_sPogoj) & " " & Trim(_sGroupBy & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP")))
+                                        _sZacetnoTrim = _sZacetnoTrim & " where " & Trim(_sPogoj) & " " & Trim(_sGroupBy & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString()))
                                     End If
                                 Else
                                     If Not Trim(_sPogoj) = "" And _objFrm Is Nothing And InStr(1, UCase(_sZacetnoTrim), "WHERE") = 0 And (Not InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 Or Not InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0) Then
@@ -107,7 +107,7 @@ Partial Module mDic
                                             If Not Trim(_sOrderBy) = "" Then
                                                 _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & _sOrderBy
                                             Else
-                                                _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))
+                                                _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                             End If
                                         Else
                                             If Not Trim(_sPogoj) = "" And _objFrm Is Nothing And Not InStr(1, UCase(_sZacetnoTrim), "WHERE") = 0 And (Not InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 Or Not InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0) Then
@@ -126,10 +126,10 @@ Partial Module mDic
                                                                 _sZacetnoTrim = _sZacetnoTrim & "  " & Trim(_sPogoj)
                                                             Else
                                                                 If Not Trim(_sZacetnoTrim) = "" And InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 And InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0 And Not _sZacetnoTrim = "" Then
-                                                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))) = "<<BREZORDER>>" Then
+                                                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())) = "<<BREZORDER>>" Then
                                                                         _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & _sOrderBy
                                                                     Else
-                                                                        _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))
+                                                                        _sZacetnoTrim = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                                                     End If
                                                                 End If
                                                             End If
@@ -142,14 +142,14 @@ Partial Module mDic
                                 End If
 
                                 If Not _objFrm Is Nothing And InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 And InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0 Then    'pri tiskih ni pogojev
-                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))) = "<<BREZORDER>>" Or _objDataModul._objDataReader("C_ORDER_GROUP").ToString() = "" Then
+                                    If Not Trim(_sOrderBy) = "" And Not UCase(Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())) = "<<BREZORDER>>" Or _objDataModul._objDataReader("C_ORDER_GROUP").ToString() = "" Then
                                         If InStr(UCase(_sOrderBy), "ORDER") = 0 And Not Trim(_sOrderBy) = "" And _objDataModul._objDataReader("C_ORDER_GROUP").ToString() = "" Then
                                             _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " ORDER BY " & _sOrderBy
                                         Else
                                             _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & _sOrderBy
                                         End If
                                     Else
-                                        _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP"))
+                                        _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                     End If
                                 Else
                                     _sSql = _sZacetnoTrim
@@ -164,7 +164,7 @@ Partial Module mDic
                                             _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & "  " & _sOrderBy
                                         End If
                                     Else
-                                        _sSql = _sZacetnoTrim & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString()) & " " & Trim(_sGroupBy)
+                                        _sSql = _sZacetnoTrim & " " & Trim(_sGroupBy) & " " & Trim(_objDataModul._objDataReader("C_ORDER_GROUP").ToString())
                                     End If
                                 Else
                                     If Not _objFrm Is Nothing And InStr(1, UCase(_sZacetnoTrim), "GROUP") = 0 And InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 And (Not InStr(1, UCase(_sZacetnoTrim), "<<BREZHAVING>>") = 0 Or Not InStr(1, UCase(_sPogoj), "<<BREZHAVING>>") = 0) Then
@@ -180,7 +180,7 @@ Partial Module mDic
                                             End If
 
                                             If InStr(1, UCase(_sZacetnoTrim), "ORDER") = 0 Then
-                                                _sZacetnoTrim = _sZacetnoTrim & _sGroupBy
+                                                _sZacetnoTrim = _sZacetnoTrim & " " & _sOrderBy
                                             End If
                                             _sSql = _sZacetnoTrim
                                         Else
@@ -199,7 +199,7 @@ Partial Module mDic
                     _sSql = Replace(_sSql, "<<BREZHAVING>>", "")
 
                     If Not InStr(UCase(_sSql), "<<SIFRANT>>") = 0 Then
-                        _sSql = Replace(Trim(_sSql), "<<SIFRANT>>", _sIme_Sifranta)
+                        _sSql = Replace(Trim(_sSql), "<<SIFRANT>>", _sIme_Sifranta, 1, -1, CompareMethod.Text)
                     End If
 
                     If Not InStr(UCase(_sSql), "<<UPORABNIK>>") = 0 Then
@@ -208,14 +208,14 @@ Partial Module mDic
                     End If
 
                     If Not InStr(UCase(_sSql), "<<VREDNOST>>") = 0 Then
-                        _sSql = Replace(Trim(_sSql), "<<VREDNOST>>", _sSifraIzpisa)
+                        _sSql = Replace(Trim(_sSql), "<<VREDNOST>>", _sSifraIzpisa, 1, -1, CompareMethod.Text)
                     End If
 
                     If Not InStr(UCase(_sSql), "<<LETOGK>>") = 0 Then
-                        _sSql = Replace(Trim(_sSql), "<<LETOGK>>", _gsLetoGK)
+                        _sSql = Replace(Trim(_sSql), "<<LETOGK>>", _gsLetoGK, 1, -1, CompareMethod.Text)
                     End If
                     If Not InStr(UCase(_sSql), "<<LETODK>>") = 0 Then
-                        _sSql = Replace(Trim(_sSql), "<<LETODK>>", _gsLetoDK)
+                        _sSql = Replace(Trim(_sSql), "<<LETODK>>", _gsLetoDK, 1, -1, CompareMethod.Text)
                     End If
                     If Not InStr(UCase(_sSql), "<<SDOMVALUTA>>") = 0 Then
                         _sSql = Replace(Trim(_sSql), "<<SDOMVALUTA>>", _gDomValuta)
