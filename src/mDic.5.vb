@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Partial Module mDic
 
     Public Sub _Skupni_pogoj(ByVal _objfrmpog As System.Windows.Forms.Form, ByRef _sSqlStavek As String, ByRef _sSqlpogoj As String, ByRef _sOrder As String, ByRef shaving As String)
@@ -33,8 +34,8 @@ Partial Module mDic
                 txt = DirectCast(jc, HiText)
                 par = txt._Index
 
+                vrtabel = txt._sDataField
                 If InStr(1, _sSqlStavek, "<<") <> 0 Then
-                    vrtabel = txt._sDataField
 
 
                     polje = ""
@@ -66,7 +67,7 @@ Partial Module mDic
 
                                 End If
                             Else
-                                _sSqlStavek = Replace(_sSqlStavek, polje, txt._Vsebina)
+                                _sSqlStavek = Replace(_sSqlStavek, polje, Replace(txt._Vsebina, "'", "''"))
                             End If
                         End If
                     Else
@@ -77,13 +78,13 @@ Partial Module mDic
                                 _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", _PretvoriV_SQLDatum(txt._Vsebina))
                             End If
                         Else
-                            _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", txt._Vsebina)
+                            _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", Replace(txt._Vsebina, "'", "''"))
                         End If
                     End If
                 End If
 
                 If InStr(vrtabel, "<\HiText;" & txt._Index) <> 0 Then
-                    vrtabel = Replace(vrtabel, "<\HiText;" & txt._Index, txt._Vsebina)
+                    vrtabel = Replace(vrtabel, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
 
                 End If
                 polje = ""
@@ -102,7 +103,7 @@ Partial Module mDic
                 h = False
                 If ponuzitabel <> "" Then
                     For i = 0 To parr.Length - 1
-                        If par = parr(i) Then h = True : Exit For
+                        If CStr(par) = Trim(CStr(parr(i))) Then h = True : Exit For
 
 
                     Next
@@ -110,7 +111,7 @@ Partial Module mDic
 
                 If polje <> "" And h = False Then
                     If InStr(1, vrtabel, polje) <> 0 And txt._Vsebina <> "" And (txt._JeDatum And InStr(txt._Vsebina, ".") <> 0) = False Then
-                        _sSqlpogoj = _sSqlpogoj & IIf(_sSqlpogoj <> "", " AND ", "  ") & Replace(vrtabel, polje, txt._Vsebina)
+                        _sSqlpogoj = _sSqlpogoj & IIf(_sSqlpogoj <> "", " AND ", "  ") & Replace(vrtabel, polje, Replace(txt._Vsebina, "'", "''"))
                     Else
                         If InStr(1, vrtabel, polje) <> 0 And txt._Vsebina <> "" Then
                             If _gsProvider = "SQL" Then
@@ -130,15 +131,15 @@ Partial Module mDic
                                 _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", _PretvoriV_SQLDatum(txt._Vsebina))
                             End If
                         Else
-                            _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", txt._Vsebina)
+                            _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", Replace(txt._Vsebina, "'", "''"))
 
                         End If
 
                         If InStr(_sSqlpogoj, "<\HiText;" & txt._Index) <> 0 Then
-                            _sSqlpogoj = Replace(_sSqlpogoj, "<\HiText;" & txt._Index, txt._Vsebina)
+                            _sSqlpogoj = Replace(_sSqlpogoj, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
                         End If
                         If InStr(_sSqlStavek, "<\HiText;" & txt._Index) <> 0 Then
-                            _sSqlStavek = Replace(_sSqlStavek, "<\HiText;" & txt._Index, txt._Vsebina)
+                            _sSqlStavek = Replace(_sSqlStavek, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
                         End If
 
                     End If
@@ -225,10 +226,10 @@ Partial Module mDic
                 If InStr(_sSqlStavek, "<\RBO1") <> 0 Then
                     If InStr(_sSqlStavek, "<\RBO1;" & polje) <> 0 Or InStr(_sSqlStavek, "<\RBO1;" & par) <> 0 Then
                         If rb.Checked Then
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO1;" & par, "1=1")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO1;" & par, "1=1")
                             If Trim(polje.ToString) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO1;" & polje, "1=1")
                         Else
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO1;" & par, "1=2")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO1;" & par, "1=2")
                             If Trim(polje) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO1;" & polje, "1=2")
                         End If
                     End If
@@ -313,11 +314,11 @@ Partial Module mDic
                 If InStr(_sSqlStavek, "<\RBO2") <> 0 Then
                     If InStr(_sSqlStavek, "<\RBO2;" & polje) <> 0 Or InStr(_sSqlStavek, "<\RBO2;" & par) <> 0 Then
                         If rb.Checked Then
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO2;" & par, "1=1")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO2;" & par, "1=1")
 
                             If Trim(polje) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO2;" & polje, "1=1")
                         Else
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO2;" & par, "1=2")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO2;" & par, "1=2")
 
                             If Trim(polje) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO2;" & polje, "1=2")
 
@@ -404,11 +405,11 @@ Partial Module mDic
                 If InStr(_sSqlStavek, "<\RBO3") <> 0 Then
                     If InStr(_sSqlStavek, "<\RBO3;" & polje) <> 0 Or InStr(_sSqlStavek, "<\RBO3;" & par) <> 0 Then
                         If rb.Checked Then
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO3;" & par, "1=1")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO3;" & par, "1=1")
 
                             If Trim(polje) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO3;" & polje, "1=1")
                         Else
-                            _sSqlStavek = Replace(_sSqlStavek, "<\RBO3;" & par, "1=2")
+                            _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\RBO3;" & par, "1=2")
 
                             If Trim(polje) <> "" Then _sSqlStavek = Replace(_sSqlStavek, "<\RBO3;" & polje, "1=2")
 
@@ -458,7 +459,7 @@ Partial Module mDic
                 _sSqlpogoj = Replace(_sSqlpogoj, "<<or>>)", ")")
                 If InStr(_sSqlStavek, "<\CBC1") <> 0 Then
                     If InStr(_sSqlStavek, "<\CBC1;" & i) <> 0 Then
-                        If chk.Checked Then _sSqlStavek = Replace(_sSqlStavek, "<\CBC1;" & i, "1=1") Else _sSqlStavek = Replace(_sSqlStavek, "<\CBC1;" & i, "1=2")
+                        If chk.Checked Then _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC1;" & i, "1=1") Else _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC1;" & i, "1=2")
                     End If
                 End If
 
@@ -511,7 +512,7 @@ Partial Module mDic
                 _sSqlpogoj = Replace(_sSqlpogoj, "<<or>>)", ")")
                 If InStr(_sSqlStavek, "<\CBC2") <> 0 Then
                     If InStr(_sSqlStavek, "<\CBC2;" & i) <> 0 Then
-                        If chk.Checked Then _sSqlStavek = Replace(_sSqlStavek, "<\CBC2;" & i, "1=1") Else _sSqlStavek = Replace(_sSqlStavek, "<\CBC2;" & i, "1=2")
+                        If chk.Checked Then _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC2;" & i, "1=1") Else _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC2;" & i, "1=2")
                     End If
                 End If
                 If InStr(_sSqlStavek, "<\CBC2") <> 0 Then
@@ -564,7 +565,7 @@ Partial Module mDic
                 _sSqlpogoj = Replace(_sSqlpogoj, "<<or>>)", ")")
                 If InStr(_sSqlStavek, "<\CBC3") <> 0 Then
                     If InStr(_sSqlStavek, "<\CBC3;" & i) <> 0 Then
-                        If chk.Checked Then _sSqlStavek = Replace(_sSqlStavek, "<\CBC3;" & i, "1=1") Else _sSqlStavek = Replace(_sSqlStavek, "<\CBC3;" & i, "1=2")
+                        If chk.Checked Then _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC3;" & i, "1=1") Else _sSqlStavek = _ZamenjajOznako(_sSqlStavek, "<\CBC3;" & i, "1=2")
                     End If
                 End If
                 If InStr(_sSqlStavek, "<\CBC3") <> 0 Then
@@ -595,5 +596,12 @@ Partial Module mDic
 
     End Sub
 
+    ''' <summary>
+    ''' Replaces the marker of a radio button or check box by index only where no further digit
+    ''' follows it, so the marker of index 1 leaves that of index 10 alone.
+    ''' </summary>
+    Private Function _ZamenjajOznako(ByVal _sStavek As String, ByVal _sOznaka As String, ByVal _sVrednost As String) As String
+        Return Regex.Replace(_sStavek, Regex.Escape(_sOznaka) & "(?!\d)", _sVrednost)
+    End Function
 
 End Module
