@@ -8,7 +8,7 @@
 ' settings), a month-first date with "/" (12/31/2024), else it stays text; a cell formatted as
 ' text ("@") keeps text as it is. The value read back is the number or date; a date gets the short
 ' date format. Pasted pictures are kept in memory only, as SpreadsheetML has no pictures. Written
-' from the calls in Exporti.6.vb and Exporti.7.vb and _IzvozExcelDT (Exporti.8.vb) only.
+' from the calls in Exporti.Excel.vb and Exporti.ExcelStari.vb and _IzvozExcelDT (Exporti.Pomozne.vb) only.
 
 Imports System.IO
 Imports System.Text

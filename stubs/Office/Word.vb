@@ -4,7 +4,7 @@
 ' by one line per placed picture. A document made from a template starts with the template's
 ' text, read and written back in the template's own encoding (an RTF in its \ansicpg code page),
 ' so an RTF template comes back unchanged apart from the picture lines after its last brace.
-' Written from the calls in Exporti.3.vb, Exporti.4.vb and Exporti.5.vb only.
+' Written from the calls in Exporti.WordRtfTabela.vb, Exporti.WordRtf.vb and Exporti.Word.vb only.
 
 Imports System.IO
 Imports System.Text

@@ -1,6 +1,6 @@
 ' Stand-in for cPDF, an outside PDF-writer class that can't be had here.
 ' A small PDF writer of its own, written from its callers (Exporti.PDF.vb and _TekstPDF_old in
-' Exporti.8.vb): pages of the chosen format and orientation, lines, text in the standard Type1
+' Exporti.Pomozne.vb): pages of the chosen format and orientation, lines, text in the standard Type1
 ' fonts (Helvetica, Times, Courier with their bold/italic faces; WinAnsi encoding, where the
 ' letters of code page 1250 that WinAnsi lacks, such as č, ć, đ, are added by a Differences
 ' array, so text is written in code page 1250), and pictures as JPEG (DCTDecode) image objects.
