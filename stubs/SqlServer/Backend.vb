@@ -225,7 +225,7 @@ Public Class Backend
     End Function
 
     ''' <summary>
-    ''' The stock of an article, as dbo._fnVrniZalogoSifre gives it to SplosnaRTF.3.vb (NALOG form): the
+    ''' The stock of an article, as dbo._fnVrniZalogoSifre gives it to SplosnaRTF.Preverjanje.vb (NALOG form): the
     ''' sum of BLAGOLOC.ZALOGACELA over the rows whose SIFRABLAGAL is the article code. BLAGOLOC is where
     ''' the program itself reads an article's stock (SELECT SUM(ZALOGACELA) FROM BLAGOloc WHERE
     ''' SIFRABLAGAL=...). The warehouse type, date, NERAZRAC flag and warehouse range arguments are
