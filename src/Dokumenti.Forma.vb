@@ -67,7 +67,6 @@ Partial Public Class Dokumenti
 		Dim MojHiText As HiText = sender
 		If MojHiText._sDataField.ToUpper = "KRAJ" Then
 			If MojHiText._Vsebina.Length >= 2 Then
-				Dim nik As String
 				Dim dt2 As New DataTable
 				Using conn As New hdb.HDABase("P", 120)
 					conn._sSQL = "SELECT  a.naziv,a.sifra from relacije a WHERE A.naziv LIKE '%" & Replace(MojHiText._Vsebina, "'", "''") & "%'"
@@ -80,7 +79,6 @@ Partial Public Class Dokumenti
 				End If
 				MojHiText.ListBox2.Items.Clear()
 				For i As Integer = 0 To dt2.Rows.Count - 1
-					nik = dt2.Rows(i).Item("SIFRA").ToString
 					MojHiText.ListBox2.Items.Add(dt2.Rows(i).Item("SIFRA").ToString & "; " & dt2.Rows(i).Item("naziv").ToString)
 				Next
 				MojHiText.ListBox2.Visible = True
