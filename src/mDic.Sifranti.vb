@@ -1,22 +1,18 @@
 Partial Module mDic
 
-    ' JeCifradSifra Čeprv pomni v polju se nahaja šifra, kaj, potem ga vrne
-    ' Sicer če tam noto šifre, vrne vrednost
-    Public Function _JeCifraSifra(ByVal cKaj As String, Optional ByVal ndol As Integer = 7) As String
-        Dim yy As String = Trim(cKaj)
-        Dim yi As Boolean
-        If yy = "" Then Return ""
-        If yy.StartsWith("0") Or Not IsNumeric(yy) Then       ' če ob prvi prvi nisig da ne more biti šifra. Po novem ta šifra ne sme biti 0
-            yi = True
+    ''' <summary>
+    ''' Text that can be a code (digits only, not starting with 0) comes back as the last _nDolzina
+    ''' characters of itself padded with spaces on the left, as codes are stored; other text comes
+    ''' back trimmed, as typed.
+    ''' </summary>
+    Public Function _JeCifraSifra(ByVal _sBesedilo As String, Optional ByVal _nDolzina As Integer = 7) As String
+        Dim _sVrednost As String = Trim(_sBesedilo)
+        If _sVrednost = "" Then Return ""
+        If _sVrednost.StartsWith("0") Or Not IsNumeric(_sVrednost) Then
+            Return _sVrednost
         Else
-            yi = False
-        End If
-
-        If yi Then              ' ni šifra
-            Return yy
-        Else                    ' vrni šifro
-            yy = Space(ndol) & yy
-            Return Mid(yy, yy.Length - ndol + 1, ndol)
+            _sVrednost = Space(_nDolzina) & _sVrednost
+            Return Mid(_sVrednost, _sVrednost.Length - _nDolzina + 1, _nDolzina)
         End If
     End Function
 
