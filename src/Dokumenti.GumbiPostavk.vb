@@ -1,6 +1,5 @@
 Imports HDataBase
 Imports VB = Microsoft.VisualBasic
-Imports System.Text.RegularExpressions
 
 Partial Public Class Dokumenti
    Inherits System.Windows.Forms.Form
@@ -580,10 +579,7 @@ Partial Public Class Dokumenti
       Using objHDABase As New HDABase("P", 120)
 
          ' Every DESC keyword in the query's last ORDER BY clause becomes ASC.
-         Dim iOrderBy As Integer = InStrRev(_sSqlSeznam, "ORDER BY")
-         If iOrderBy > 0 Then
-            _sSqlSeznam = _sSqlSeznam.Substring(0, iOrderBy - 1) & Regex.Replace(Mid(_sSqlSeznam, iOrderBy), "\bDESC\b", "ASC")
-         End If
+         _ObrniVrstniRed("DESC", "ASC")
          If Not _sImePoljaIscivDok = "" Then
 
             If Not InStr(_sSqlSeznam, "ORDER BY") = 0 Then

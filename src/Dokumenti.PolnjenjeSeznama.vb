@@ -16,10 +16,7 @@ Partial Public Class Dokumenti
         Using data As New HDABase("P", 120)
             ' Every ASC keyword in the query's last ORDER BY clause becomes DESC, so the reload comes
             ' back in descending order even when no sort column is named.
-            Dim iOrderBy As Integer = InStrRev(_sSqlSeznam, "ORDER BY")
-            If iOrderBy > 0 Then
-                _sSqlSeznam = _sSqlSeznam.Substring(0, iOrderBy - 1) & Regex.Replace(Mid(_sSqlSeznam, iOrderBy), "\bASC\b", "DESC")
-            End If
+            _ObrniVrstniRed("ASC", "DESC")
             If _sImePoljaIscivDok <> "" Then
                 ' Cut the query at its existing ORDER BY so that only the clause added below
                 ' orders the result.
@@ -33,6 +30,17 @@ Partial Public Class Dokumenti
             data._FillDataTable(_objSeznamDT)
         End Using
         _NapolniSeznamDataGrid()
+    End Sub
+
+    ''' <summary>
+    ''' Turns every _sIz keyword in the last ORDER BY clause of _sSqlSeznam into _sV; names and
+    ''' values elsewhere in the query that hold those letters stay as they are.
+    ''' </summary>
+    Private Sub _ObrniVrstniRed(ByVal _sIz As String, ByVal _sV As String)
+        Dim iOrderBy As Integer = InStrRev(_sSqlSeznam, "ORDER BY")
+        If iOrderBy > 0 Then
+            _sSqlSeznam = _sSqlSeznam.Substring(0, iOrderBy - 1) & Regex.Replace(Mid(_sSqlSeznam, iOrderBy), "\b" & _sIz & "\b", _sV)
+        End If
     End Sub
 
     Private Sub _NapolniSeznamDataGrid()
