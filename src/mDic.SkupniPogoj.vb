@@ -67,7 +67,7 @@ Partial Module mDic
 
                                 End If
                             Else
-                                _sSqlStavek = Replace(_sSqlStavek, polje, Replace(txt._Vsebina, "'", "''"))
+                                _sSqlStavek = Replace(_sSqlStavek, polje, _SqlNiz(txt._Vsebina))
                             End If
                         End If
                     Else
@@ -78,13 +78,13 @@ Partial Module mDic
                                 _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", _PretvoriV_SQLDatum(txt._Vsebina))
                             End If
                         Else
-                            _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", Replace(txt._Vsebina, "'", "''"))
+                            _sSqlStavek = Replace(_sSqlStavek, "<<" & vrtabel & ">>", _SqlNiz(txt._Vsebina))
                         End If
                     End If
                 End If
 
                 If InStr(vrtabel, "<\HiText;" & txt._Index) <> 0 Then
-                    vrtabel = Replace(vrtabel, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
+                    vrtabel = Replace(vrtabel, "<\HiText;" & txt._Index, _SqlNiz(txt._Vsebina))
 
                 End If
                 polje = ""
@@ -111,7 +111,7 @@ Partial Module mDic
 
                 If polje <> "" And h = False Then
                     If InStr(1, vrtabel, polje) <> 0 And txt._Vsebina <> "" And (txt._JeDatum And InStr(txt._Vsebina, ".") <> 0) = False Then
-                        _sSqlpogoj = _sSqlpogoj & IIf(_sSqlpogoj <> "", " AND ", "  ") & Replace(vrtabel, polje, Replace(txt._Vsebina, "'", "''"))
+                        _sSqlpogoj = _sSqlpogoj & IIf(_sSqlpogoj <> "", " AND ", "  ") & Replace(vrtabel, polje, _SqlNiz(txt._Vsebina))
                     Else
                         If InStr(1, vrtabel, polje) <> 0 And txt._Vsebina <> "" Then
                             If _gsProvider = "SQL" Then
@@ -131,15 +131,15 @@ Partial Module mDic
                                 _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", _PretvoriV_SQLDatum(txt._Vsebina))
                             End If
                         Else
-                            _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", Replace(txt._Vsebina, "'", "''"))
+                            _sSqlpogoj = Replace(_sSqlpogoj, "<<" & vrtabel & ">>", _SqlNiz(txt._Vsebina))
 
                         End If
 
                         If InStr(_sSqlpogoj, "<\HiText;" & txt._Index) <> 0 Then
-                            _sSqlpogoj = Replace(_sSqlpogoj, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
+                            _sSqlpogoj = Replace(_sSqlpogoj, "<\HiText;" & txt._Index, _SqlNiz(txt._Vsebina))
                         End If
                         If InStr(_sSqlStavek, "<\HiText;" & txt._Index) <> 0 Then
-                            _sSqlStavek = Replace(_sSqlStavek, "<\HiText;" & txt._Index, Replace(txt._Vsebina, "'", "''"))
+                            _sSqlStavek = Replace(_sSqlStavek, "<\HiText;" & txt._Index, _SqlNiz(txt._Vsebina))
                         End If
 
                     End If
