@@ -150,9 +150,11 @@ Module ZipIxdero
         ftmp.delete()
 
         blRenamed = _objZipFile.renameTo(ftmp)
-        ' If the rename fails, zipIn and zipEntry stay Nothing. The copy loop is skipped and the
-        ' output holds only the new files.
+        ' If the rename fails because there is no archive yet, zipIn and zipEntry stay Nothing. The
+        ' copy loop is skipped and the output holds only the new files. An archive that is there
+        ' but could not be moved is left as it is.
         If blRenamed = False Then
+            If _objZipFile.exists() Then Throw New System.IO.IOException(_objZipFile.getName())
         Else
             zipIn = New ZipInputStream(New FileInputStream(ftmp))
 

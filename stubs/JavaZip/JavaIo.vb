@@ -101,6 +101,11 @@ Namespace java.io
             Return False
         End Function
 
+        ''' <summary>Whether a file or folder of this path is there.</summary>
+        Public Function exists() As Boolean
+            Return System.IO.File.Exists(Path) OrElse System.IO.Directory.Exists(Path)
+        End Function
+
         ''' <summary>Moves the file to dest's path; False when that fails.</summary>
         Public Function renameTo(ByVal dest As File) As Boolean
             Try
