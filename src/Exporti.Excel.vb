@@ -95,6 +95,11 @@ Partial Module Exporti
             ' From here the thread runs under en-US. The date and number handling below assumes
             ' that Excel reads values with a dot decimal and month-first dates.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-us")
+            ' Excel processes that run before the export are not its own and are left alone.
+            Dim _lExcelPrej As New List(Of Integer)
+            For Each o As Process In Process.GetProcessesByName("EXCEL")
+                _lExcelPrej.Add(o.Id)
+            Next
             _objApp = CreateObject("Excel.Application")
             _objApp.Visible = False
             _objApp.ScreenUpdating = False
@@ -378,11 +383,11 @@ Partial Module Exporti
             Else
 
                 Dim _objProcesses As Process()
-                ' Every Excel process without a window title is killed. That includes the hidden
-                ' instance started here and any other windowless Excel process.
+                ' Every Excel process without a window title that started with this export is
+                ' killed: the hidden instance started here.
                 _objProcesses = Process.GetProcessesByName("EXCEL")
                 For Each o As Process In _objProcesses
-                    If o.MainWindowTitle = "" Then
+                    If o.MainWindowTitle = "" And Not _lExcelPrej.Contains(o.Id) Then
                         o.Kill()
                     End If
                 Next

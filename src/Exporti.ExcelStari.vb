@@ -341,7 +341,11 @@ PROCEED_STARI_XLSX:
 
             System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-us")
 
-
+            ' Excel processes that run before the export are not its own and are left alone.
+            Dim _lExcelPrej As New List(Of Integer)
+            For Each _objProcess In System.Diagnostics.Process.GetProcessesByName("EXCEL")
+                _lExcelPrej.Add(_objProcess.Id)
+            Next
             _objXLSApp = CreateObject("Excel.Application")
 
             _objXLSApp.Visible = False
@@ -597,7 +601,7 @@ PROCEED_STARI_XLSX:
             System.Threading.Thread.CurrentThread.CurrentCulture = _ciSave
 
             For Each _objProcess In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                _objProcess.Kill()
+                If Not _lExcelPrej.Contains(_objProcess.Id) Then _objProcess.Kill()
             Next
 
             _tsStopNum = Now.TimeOfDay

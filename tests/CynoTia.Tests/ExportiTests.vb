@@ -195,7 +195,13 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub ExcelStari_DelovniZvezekTabelaInCasIzvoza()
+        ' An Excel that ran before the export is another's work: the export leaves it running.
+        Dim _sExcel As String = Datoteka("EXCEL")
+        File.Copy("/bin/sleep", _sExcel)
+        Dim _objExcel As Process = Process.Start(_sExcel, "60")
         Dim _aSporocila As List(Of String) = Izvozi("Excel (stari izvoz)")
+        Assert.False(_objExcel.HasExited)
+        _objExcel.Kill()
         Assert.Equal("Želiš oblikovati izvoz v excel?", _aSporocila(0))
         Assert.Matches("^[\d:.]+- [\d:.]+ = [\d:.]+$", _aSporocila(1))
         Dim _sXml As String = File.ReadAllText(Datoteka("IzpisTEST.xls"))
