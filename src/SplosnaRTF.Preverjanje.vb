@@ -393,7 +393,7 @@ Partial Public Class SplosnaRTF
                 _dtObrokiPlacila.Dispose()
                 _dtObrokiPlacila = Nothing
             End If
-        Else If hi._sDataField.ToUpper = "ZAPOREDJE" And hi._StaraVred <> hi._Vsebina Then
+        Else If hi._sDataField.ToUpper = "ZAPOREDJE" And hi._StaraVred <> hi._Vsebina And Not UCase(_sTabelaDic) Like "OBROKIPLAC*" Then
 
         Else If (hi._sDataField.ToUpper = "DEVIZA" Or hi._sDataField.ToUpper = "DATUM") And _sTabelaDic = "TECAJ" Then
             Using _dbPregled As New HDABase("P", 120)

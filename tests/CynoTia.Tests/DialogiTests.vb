@@ -594,6 +594,9 @@ Public Class DialogiTests
             Assert.Equal("1|NLB|IZP-001", mDic._VAR("ZAPOREDJE", _objForma) & "|" & mDic._VAR("BANKA", _objForma) & "|" & mDic._VAR("DOKUMENT", _objForma))
             Assert.Equal(1000.0, Vrednost(_objForma, "ZNESEK"))
             Assert.Equal(#12/5/2026#, CDate(mDic._VAR("DATUM", _objForma)))
+            ' Another sequence typed in brings that instalment.
+            Vnesi(_objForma, "ZAPOREDJE", 2)
+            Assert.Equal("440|IZP-002|10.12.2026", Vrednost(_objForma, "ZNESEK") & "|" & mDic._VAR("DOKUMENT", _objForma) & "|" & CDate(mDic._VAR("DATUM", _objForma)).ToString("dd.MM.yyyy"))
         End Using
         Using _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("OBROKIPLAC_PRE")
             mDic._VAR("STEVILKA", _objForma, "2026P10000001")
