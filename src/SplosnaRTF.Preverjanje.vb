@@ -511,10 +511,10 @@ Partial Public Class SplosnaRTF
                 End If
             End Using
             ' The number is built as year, type letter, unit code and a six-digit sequence.
-            ' Example: entry 42 with unit 01 gives <year>N01000042. CLng needs numeric input. The
-            ' result is kept on IxderoPosPrinter._sStevilka, and the queries below read it from
-            ' there.
-            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "N" & _sOBREnota & _Right("000000" & Trim(Str(CLng(hi._Vsebina))), 6)
+            ' Example: entry 42 with unit 01 gives <year>N01000042. An empty or non-numeric entry
+            ' counts as 0 and finds no document. The result is kept on IxderoPosPrinter._sStevilka,
+            ' and the queries below read it from there.
+            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "N" & _sOBREnota & _Right("000000" & Trim(Str(CLng(Val(hi._Vsebina)))), 6)
             Dim _dtNP As New DataTable
             Using _dbPregled As New HDABase("P", 120)
                 _dbPregled._sSQL = "select a.*, b.naziv1  from nracun a, stranke b where a.stranka=b.sifra and a.stevilka='" & Replace(IxderoPosPrinter._sStevilka, "'", "''") & "'"
@@ -601,7 +601,7 @@ Partial Public Class SplosnaRTF
                     If _sOBREnota = "" Then _sOBREnota = "00"
                 End If
             End Using
-            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "P" & _sOBREnota & _Right("000000" & Trim(Str(CLng(hi._Vsebina))), 6)
+            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "P" & _sOBREnota & _Right("000000" & Trim(Str(CLng(Val(hi._Vsebina)))), 6)
             Dim _dtNP As New DataTable
             Using _dbPregled As New HDABase("P", 120)
                 _dbPregled._sSQL = "select a.*, b.naziv1  from PREDracun a, stranke b where a.stranka=b.sifra and a.stevilka='" & Replace(IxderoPosPrinter._sStevilka, "'", "''") & "'"
@@ -764,7 +764,7 @@ Partial Public Class SplosnaRTF
         Else If UCase(_sTabelaDic) = "PREJEMEK" And hi._sDataField.ToUpper = "ZAPOBRE" And hi._StaraVred <> hi._Vsebina Then
             ' PREJEMEK numbers use 000 in place of a type letter and unit. An unknown number keeps
             ' the built value and blanks the rest, ready for a new entry.
-            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "000" & _Right("000000" & Trim(Str(CLng(hi._Vsebina))), 6)
+            IxderoPosPrinter._sStevilka = _MyYear(Now.Date) & "000" & _Right("000000" & Trim(Str(CLng(Val(hi._Vsebina)))), 6)
             Dim _dtNP As New DataTable
             Using _dbPregled As New HDABase("P", 120)
                 _dbPregled._sSQL = "select *  from PREJEMEK where  stevilka='" & Replace(IxderoPosPrinter._sStevilka, "'", "''") & "'"

@@ -571,6 +571,9 @@ Public Class DialogiTests
             Vnesi(_objForma, "ZAPDOK", "78")
             Assert.Equal("|", mDic._VAR("STEVILKA", _objForma) & "|" & mDic._VAR("STRANKA", _objForma))
             Assert.Equal({0.0, 0, 1}, {"SUMZNESEK", "PLZNESEK", "ZAPOREDJE"}.Select(Function(p) Vrednost(_objForma, p)).ToArray())
+            ' An emptied number counts as 0.
+            Vnesi(_objForma, "ZAPDOK", "")
+            Assert.Equal(Now.Year & "N10000000", IxderoPosPrinter._sStevilka)
         End Using
     End Sub
 
@@ -603,6 +606,9 @@ Public Class DialogiTests
             Vnesi(_objForma, "ZAPOREDJE", 1)
             Assert.Equal("SKB|IZP-003", mDic._VAR("BANKA", _objForma) & "|" & mDic._VAR("DOKUMENT", _objForma))
             Assert.Equal(300.0, Vrednost(_objForma, "ZNESEK"))
+            ' A number that is no number counts as 0.
+            Vnesi(_objForma, "ZAPDOK", "x")
+            Assert.Equal(Now.Year & "P10000000", IxderoPosPrinter._sStevilka)
         End Using
     End Sub
 
@@ -824,6 +830,8 @@ Public Class DialogiTests
             Vnesi(_objForma, "ZAPOBRE", "6")
             Assert.Equal(Now.Year & "000000006||", mDic._VAR("STEVILKA", _objForma) & "|" & mDic._VAR("STRANKA", _objForma) & "|" & mDic._VAR("OPOMBA", _objForma))
             Assert.Equal(Today, CDate(mDic._VAR("DATUM", _objForma)))
+            Vnesi(_objForma, "ZAPOBRE", "")
+            Assert.Equal(Now.Year & "000000000", IxderoPosPrinter._sStevilka)
         End Using
     End Sub
 
