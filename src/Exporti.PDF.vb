@@ -152,6 +152,8 @@ Partial Module Exporti
                         _img.Save(scurY, ImageFormat.Jpeg)
                         Do While _iZamik < 5 : _iZamik += 1 : Loop
                     End If
+                    ' A fixed logo with no LOGOTIPI row is left out.
+                    If _img Is Nothing Then GoTo spr1
                     _img.Dispose()
                     _img = Nothing
                     _HDR.PDFImage(scurY, CDbl(objRW("CXC1")), currentYmin, CDbl(objRW("CurrentX2")), CDbl(objRW("MaxHeight")))

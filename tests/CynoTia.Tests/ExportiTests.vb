@@ -277,6 +277,19 @@ Public Class ExportiTests
         Assert.Matches("1 1 0 rg [\d.]+ [\d.]+ 85\.039 [\d.]+ re f", _sPdf)
         Assert.Contains("0 0 1 rg", _sPdf)
         Assert.Equal(4 + 3, Regex.Matches(_sPdf, " l S").Count)
+
+        ' With MIT on, the fixed header logo of an earlier export is read anew from LOGOTIPI; with no
+        ' row there it is left out and the rest is written.
+        File.WriteAllText(Path.Combine(CurDir(), "GLAVA.jpg"), "")
+        Dim _objDT As DataTable = Izpis()
+        Dodaj(_objDT, 2, 15, {"/SLIKA/;GLAVA.bmp", Pisava, "L", 0})
+        AppVars._VARGLOB("MIT", "L", "1")
+        Try
+            Assert.Empty(Izvozi("PDF", _objDT))
+        Finally
+            AppVars._VARGLOB("MIT", "L", "0")
+        End Try
+        Assert.Contains("Šal", PdfBesedilo(Datoteka("IzpisTEST.pdf")))
     End Sub
 
     <Fact>
