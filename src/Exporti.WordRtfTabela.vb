@@ -79,7 +79,7 @@ Partial Module Exporti
 
             sw.WriteLine("{\rtf1\ansi\ansicpg1250\uc1\deff0\deflang1060\deflangfe1060\paperw11906\paperh16838\margt" & mDic._myRound(n1, 0) & "\margb" & mDic._myRound(m1, 0) & "{\fonttbl{\f0\froman\fcharset238\fprq2 Times New Roman CE;}{\f1\fswiss\fcharset238\fprq2 Arial CE;}{\f2\fmodern\fcharset238\fprq1 Courier New CE;}}{\colortbl;\red0\green0\blue0;\red0\green0\blue255;\red0\green255\blue255;\red0\green255\blue0;" & _
 "\red255\green0\blue255;\red255\green0\blue0;\red255\green255\blue0;\red255\green255\blue255;\red0\green0\blue128;\red0\green128\blue128;\red0\green128\blue0;\red128\green0\blue128;\red128\green0\blue0;\red128\green128\blue0;\red128\green128\blue128;\red192\green192\blue192;}{\info{\title }{\author }{\keywords }{\doccomm Produced by: PsQRFilters V2.11 for QuickReport (www.pragnaan.com)}{\creatim\yr2004\mo3" & _
- "\dy29\hr10\min4}}\viewkind1\paperw11906\paperh16838\margl567\margr567\margt283\margb283\headery0\footery0")
+ "\dy29\hr10\min4}}\viewkind1\paperw11906\paperh16838\margl567\margr567\margt" & mDic._myRound(n1, 0) & "\margb" & mDic._myRound(m1, 0) & "\headery0\footery0")
 
 
             sw.WriteLine("{")

@@ -235,9 +235,12 @@ Public Class ExportiTests
 
     <Fact>
     Public Sub RtfTabela_VrsticeSoVrsticeTabele()
+        Izvedi("INSERT INTO NASTAVITVE (UPORABNIK, SPREMENLJIVKA, VREDNOST) VALUES ('TEST', 'ROB_ZGORAJ', '20')")
         Izvozi("RTF (tabela)")
         Dim _sRtfBesedilo As String = File.ReadAllText(_sRtf, _objCp1250)
         Assert.StartsWith("{\rtf1\ansi\ansicpg1250", _sRtfBesedilo)
+        ' The user's top margin (ROB_ZGORAJ, mm) in twips, wherever the header sets it.
+        Assert.Equal({"1134"}, Regex.Matches(_sRtfBesedilo, "\\margt(\d+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value).Distinct())
         Dim _aVrstice = Regex.Matches(_sRtfBesedilo, "\\trowd(.*?)\\row ", RegexOptions.Singleline).Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToList
         Assert.Equal(5, _aVrstice.Count)
         Dim Besedila = Function(_sVrstica As String) String.Join("|", Regex.Matches(_sVrstica, "\\q[lrc] ([^\r\n]*)").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
