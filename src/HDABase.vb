@@ -112,9 +112,10 @@ Partial Public Class HDABase : Implements IDisposable
         Catch ex As Exception
             HLovilecNapak._HisLog(ex.ToString, False)
         Finally
-            Me._cobjComm.Dispose()
+            ' A connection that fails to open leaves the command and the adapter unmade.
+            If Me._cobjComm IsNot Nothing Then Me._cobjComm.Dispose()
             Me._cobjComm = Nothing
-            Me._objDataAdap.Dispose()
+            If Me._objDataAdap IsNot Nothing Then Me._objDataAdap.Dispose()
             Me._objDataAdap = Nothing
 
         End Try

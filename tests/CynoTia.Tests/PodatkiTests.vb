@@ -95,4 +95,21 @@ Public Class PodatkiTests
         End Using
         Assert.Equal(1, Baza.Vrstice("select a from preizkus", "D").Rows.Count)
     End Sub
+
+    ''' <summary>A data set from a database that can't be reached stays empty; the error is only logged.</summary>
+    <Fact>
+    Public Sub FillDataSet_NedosegljivaBazaOstanePrazen()
+        Dim _objPovezava As SqlClient.SqlConnection = AppVars._objConnIzpisiSQL
+        AppVars._objConnIzpisiSQL = New SqlClient.SqlConnection("Server=127.0.0.1,1;Database=CYNOTIAIZP;Connect Timeout=1")
+        Try
+            Dim _objDS As New DataSet
+            Using _objBaza As New HDABase("I", 120)
+                _objBaza._sSQL = "select 1"
+                _objBaza._FillDataSet(_objDS, "IZPIS")
+            End Using
+            Assert.Empty(_objDS.Tables)
+        Finally
+            AppVars._objConnIzpisiSQL = _objPovezava
+        End Try
+    End Sub
 End Class
