@@ -182,7 +182,7 @@ Partial Public Class HDABase : Implements IDisposable
             _cobjCommOleDB = Nothing
         End If
 
-        If _sTipBaze = "P" Then
+        If _sTipBaze = "" Or _sTipBaze = "P" Then
             _cobjComm = New SqlClient.SqlCommand(_sSQL, AppVars._objConnBazaSQL)
         ElseIf _sTipBaze = "D" Then
             _cobjComm = New SqlClient.SqlCommand(_sSQL, AppVars._objConnDicSQL)

@@ -89,7 +89,11 @@ Public Class PodatkiTests
             Assert.True(_objBaza._ExecuteSqlTransaction({"insert into slovar values('Paket A','DE','x')", "", "insert into slovar values('Paket B','DE','y')"}))
             Assert.False(_objBaza._ExecuteSqlTransaction({"insert into slovar values('Paket C','DE','z')", "insert into ni_tabele values(1)"}))
         End Using
-        Assert.Equal("Paket A,Paket B", String.Join(",", Baza.Vrstice("select slobeseda from slovar where tip='DE' order by slobeseda").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
+        ' No type is the company's database, as for "P".
+        Using _objBaza As New HDABase("", 120)
+            Assert.True(_objBaza._ExecuteSqlTransaction({"insert into slovar values('Paket D','DE','w')"}))
+        End Using
+        Assert.Equal("Paket A,Paket B,Paket D", String.Join(",", Baza.Vrstice("select slobeseda from slovar where tip='DE' order by slobeseda").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
         Using _objDic As New HDABase("D", 120)
             Assert.True(_objDic._ExecuteSqlTransaction(Nothing, "create table preizkus (a int); insert into preizkus values (1)"))
         End Using
