@@ -12,8 +12,12 @@ Public Class EPostaInbox
         ' _Prikazi_Body shows, ID the EntryID by which Delete finds the mail.
         Dim _objMapa As Outlook.MAPIFolder = ePosta._MapaDokumentov()
         If _objMapa Is Nothing Then Return
-        For Each _objPosta As Outlook.MailItem In _objMapa.Items
-            _objInBoxDGV.Rows.Add(Nothing, _objPosta.SenderName, _objPosta.Subject, _objPosta.ReceivedTime, _objPosta.To, _objPosta.Body, Nothing, _objPosta.EntryID)
+        For Each _objPredmet As Object In _objMapa.Items
+            ' Meeting requests, reports and the other items that are no mail are not listed.
+            If TypeOf _objPredmet Is Outlook.MailItem Then
+                Dim _objPosta As Outlook.MailItem = _objPredmet
+                _objInBoxDGV.Rows.Add(Nothing, _objPosta.SenderName, _objPosta.Subject, _objPosta.ReceivedTime, _objPosta.To, _objPosta.Body, Nothing, _objPosta.EntryID)
+            End If
         Next
     End Sub
 
@@ -246,7 +250,8 @@ Public Class EPostaInbox
                 Dim _applictaion As Outlook.Application = CreateObject("Outlook.Application")
                 Dim _folder As Outlook.MAPIFolder
                 Dim _items As Outlook.Items
-                Dim _item As Outlook.MailItem
+                ' Any kind of item: the folder may hold meeting requests and reports beside mail.
+                Dim _item As Object
                 Dim _row As DataGridViewRow
 
                 _folder = ePosta.GetFolderByName(_sFolder_Ime, Nothing, 0)
