@@ -232,8 +232,8 @@ Partial Module mDic
     Public Sub _Nalozi_Option(ByVal _sTip As String, ByVal _sTabela As String, _
                                 ByVal _objForma As Form, Optional ByVal _sTipFr As String = "", _
                                 Optional ByRef _objPanel As Panel = Nothing)
-        ' Starts at 0 and becomes the group height, growing only for options without an explicit
-        ' top.
+        ' Starts at 0 and becomes the group height: 25 for each option without an explicit top, and
+        ' at least 25 times the top of an option that has one.
         Dim _iTopSkupinaGlobal As Integer
 
         Dim _objListaAButton As New ArrayList
@@ -314,6 +314,8 @@ Partial Module mDic
                         _iTopSkupinaGlobal += 25
                     Else
                         _iTopSkupina = (_arrRow(m)("top") - 1) * 20 + 15
+                        ' The group is as high as the stacked options up to this one would make it.
+                        If _iTopSkupinaGlobal < _arrRow(m)("top") * 25 Then _iTopSkupinaGlobal = _arrRow(m)("top") * 25
                         If _arrRow(m)("left").ToString <> "" AndAlso _arrRow(m)("left") <> 0 Then _
                         _iLeftSkupina = _arrRow(m)("left") _
                         Else _iLeftSkupina = 22

@@ -429,6 +429,16 @@ Public Class DialogiTests
             Vnesi(_objForma, "KZNESEK_P", 20)
             Assert.Equal({20.0, 50, 200, 150}, {"KNAKAZILO_P", "SUMNAKAZIL", "BSTANJE", "BOSTANEK"}.Select(Function(p) Vrednost(_objForma, p)).ToArray())
         End Using
+        ' A group of options placed on their own rows (TOP) shows its last option.
+        Izvedi("insert into BPOROCI (TIP, ZAPST, OPIS, [LEFT], [TOP]) values ('P_RadioButtonGroupBox1', 0, N'Plačilo', 400, 10), ('P_RadioButton1', 1, 'Gotovina', 0, 1), ('P_RadioButton1', 2, 'Kartica', 0, 2)", "D")
+        Try
+            Using _objForma As SplosnaRTF = Forma(Of SplosnaRTF)("BPOROCI")
+                Dim _objSkupina As GroupBox = _objForma.Controls.Find("GroupBox", True).OfType(Of GroupBox)().Single()
+                Assert.InRange(_objSkupina.Controls(1).Bottom, 1, _objSkupina.Height)
+            End Using
+        Finally
+            Izvedi("delete from BPOROCI where TIP like 'P[_]RadioButton%'", "D")
+        End Try
     End Sub
 
     ''' <summary>
