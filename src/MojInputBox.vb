@@ -80,8 +80,8 @@ Public Class MojInputBox
 
                 _Tecaj("TECAJ", oEventArgs, Me, Nothing, _globalParameter)
 
-                ' If _Tecaj leaves the value unchanged, the field shows 0.
-                _objTextBox.Text = _globalParameter
+                ' A pick left with Esc leaves the value 0, and the text typed stays.
+                If _globalParameter <> 0 Then _objTextBox.Text = _globalParameter
 
                 _objTextBox.Focus()
             Case Else

@@ -139,6 +139,24 @@ Public Class DialogiTests
         Assert.Equal(_nPricakovan, _nTecaj)
     End Sub
 
+    ''' <summary>The rate lookup of MojInputBox left with Esc keeps the text typed in the box.</summary>
+    <Fact>
+    Public Sub Tecaj_PrekinjenaIzbiraPustiVnos()
+        Using _objVnos As New MojInputBox
+            _objVnos._sSifrant = "TECAJ"
+            _objVnos._objTextBox.Text = "7"
+            Using Odgovori(Function(f)
+                               Dim _objGrid As SplosnaGrid = TryCast(f, SplosnaGrid)
+                               If _objGrid Is Nothing Then Return False
+                               Tipka(_objGrid, Keys.Escape)
+                               Return True
+                           End Function)
+                Sprozi(_objVnos._objButtonSifrant, "OnClick", EventArgs.Empty)
+            End Using
+            Assert.Equal("7", _objVnos._objTextBox.Text)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A rate picked for a Splosna form that asks for one by IMETECAJA fills its currency, date and rate;
     ''' the form is told apart by its type name.
