@@ -167,7 +167,8 @@ Partial Module mDic
                 _Nalozi_HiText("F4_Polje", _sImedic, _objSplosna, False, Nothing, _objSplosna._objPanelZgornji, Nothing)
                 _Pocisti_Hitext(_objSplosna)
                 Using _objHD As New HDABase("P", 120)
-                    If _objDok.GetType().Name = "Kalkulator" Then
+                    ' With no form, as for the calculator, today's rate with no currency is looked for.
+                    If _objDok Is Nothing OrElse _objDok.GetType().Name = "Kalkulator" Then
                         _objHD._sSQL = "SELECT * FROM TECAJ WHERE DATUM=" & _PretvoriV_SQLDatum(Now.Date) & " and deviza=''"
                     ElseIf _objDok.GetType().Name = "DokumentVrstica" Then
                         _objHD._sSQL = "SELECT * FROM TECAJ WHERE DATUM=" & _PretvoriV_SQLDatum(_objDok._objFormaDok._dDatumTecaja.ToString()) & " and deviza='" & _objDok._objFormaDok._SDEVIZA.ToString() & "'"
@@ -243,7 +244,7 @@ Partial Module mDic
                             _objDR("enota") = CInt(_VAR("ENOTA", _objSplosna, Nothing))
                             _objDR.EndEdit()
                         Else
-                            If _objDok.GetType().Name = "SplosnaGrid" Then
+                            If TypeName(_objDok) = "SplosnaGrid" Then
                                 _objDok._objTmpDT.CLEAR()
                                 _objDok._objTmpDT = Nothing
                                 _objDok._objTmpDT = New DataTable
@@ -252,7 +253,7 @@ Partial Module mDic
                                     _objHD._sSQL = "SELECT " & _sSelect & " FROM " & _sImedic & " " & IIf(UCase(_sImedic) = "TECAJ", " ORDER BY DATUM desc, DEVIZA", " order by leto desc, mesec desc, imeval")
                                     _objHD._FillDataTable(_objDok._objTmpDT)
                                 End Using
-                            ElseIf _objDok.GetType().Name = "Splosna" Then
+                            ElseIf TypeName(_objDok) = "Splosna" Then
                                 _VAR("IMETECAJA", _objDok, _VAR("DEVIZA", _objSplosna, Nothing))
                                 _VAR("DATUM", _objDok, _VAR("DATUM", _objSplosna, Nothing))
                                 _VAR("SREDNJI", _objDok, _VAR("SREDNJI", _objSplosna, Nothing))

@@ -139,6 +139,21 @@ Public Class DialogiTests
         Assert.Equal(_nPricakovan, _nTecaj)
     End Sub
 
+    ''' <summary>F4 with no form that asks for a rate opens a rate for editing all the same.</summary>
+    <Fact>
+    Public Sub Tecaj_F4BrezObrazcaOdpreTecaj()
+        Dim _bOdprt As Boolean = False
+        Using Odgovori(Function(f)
+                           If Not TypeOf f Is Splosna Then Return False
+                           _bOdprt = True
+                           f.BeginInvoke(Sub() f.Close())
+                           Return True
+                       End Function)
+            mDic._Tecaj("TECAJ", New KeyEventArgs(Keys.F4))
+        End Using
+        Assert.True(_bOdprt)
+    End Sub
+
     ''' <summary>The rate lookup of MojInputBox left with Esc keeps the text typed in the box.</summary>
     <Fact>
     Public Sub Tecaj_PrekinjenaIzbiraPustiVnos()
