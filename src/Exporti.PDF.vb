@@ -144,15 +144,15 @@ Partial Module Exporti
                             _dtSliko = Nothing
                         Else
                             _img = HiBrowseModul._VrniSlikoFromLogotipi(_sBoundary(1), False)
-                            _img.Save(scurY, ImageFormat.Jpeg)
+                            If _img IsNot Nothing Then _img.Save(scurY, ImageFormat.Jpeg)
                         End If
                     Else
                         _img = HiBrowseModul._VrniSlikoFromLogotipi(_sBoundary(1), False)
                         Do While _iZamik < 5 : _iZamik += 1 : Loop
-                        _img.Save(scurY, ImageFormat.Jpeg)
+                        If _img IsNot Nothing Then _img.Save(scurY, ImageFormat.Jpeg)
                         Do While _iZamik < 5 : _iZamik += 1 : Loop
                     End If
-                    ' A fixed logo with no LOGOTIPI row is left out.
+                    ' A logo with no LOGOTIPI row is left out, as a product with no image is below.
                     If _img Is Nothing Then GoTo spr1
                     _img.Dispose()
                     _img = Nothing

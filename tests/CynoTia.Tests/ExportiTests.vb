@@ -281,14 +281,15 @@ Public Class ExportiTests
         Assert.Contains("0 0 1 rg", _sPdf)
         Assert.Equal(4 + 3, Regex.Matches(_sPdf, " l S").Count)
 
-        ' With MIT on, the fixed header logo of an earlier export is read anew from LOGOTIPI; with no
-        ' row there it is left out and the rest is written.
+        ' With MIT on, the fixed header logo of an earlier export is read anew from LOGOTIPI. A logo
+        ' with no row there, fixed or not (that one named), is left out and the rest is written.
         File.WriteAllText(Path.Combine(CurDir(), "GLAVA.jpg"), "")
         Dim _objDT As DataTable = Izpis()
         Dodaj(_objDT, 2, 15, {"/SLIKA/;GLAVA.bmp", Pisava, "L", 0})
+        Dodaj(_objDT, 2, 15, {"/SLIKA/;Ni.png", Pisava, "L", 0})
         AppVars._VARGLOB("MIT", "L", "1")
         Try
-            Assert.Empty(Izvozi("PDF", _objDT))
+            Assert.Equal({"SLIKA Z IMENOM: Ni.png NE OBSTAJA!"}, Izvozi("PDF", _objDT))
         Finally
             AppVars._VARGLOB("MIT", "L", "0")
         End Try
