@@ -36,6 +36,9 @@ Module ZipIxdero
                         End If
                     Else
 
+                        ' A file in a subfolder gets its folder here, as an archive need not hold an
+                        ' entry for the folder itself.
+                        My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(strLocation.Replace("\", "/") & objZipEntry.getName))
                         objFileOutputStream = New java.io.FileOutputStream(strLocation.Replace("\", "/") & objZipEntry.getName)
 
                         Do While True

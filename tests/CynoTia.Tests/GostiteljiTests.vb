@@ -438,8 +438,8 @@ Public Class GostiteljiTests
 
     ''' <summary>
     ''' Compress writes a new archive over an old one; adding files to an archive replaces entries of
-    ''' the same name and keeps the others; an entry that would land outside the target folder stops
-    ''' unzipping.
+    ''' the same name and keeps the others; an entry in a subfolder that has no entry of its own is
+    ''' unzipped into that folder; an entry that would land outside the target folder stops unzipping.
     ''' </summary>
     <Fact>
     Public Sub ZipIxdero_PrepiseDodajaInNeRazpakiraIzvenMape()
@@ -456,8 +456,17 @@ Public Class GostiteljiTests
         ZipIxdero.Uncompress(_sArhiv, _sCilj & Path.DirectorySeparatorChar)
         Assert.Equal({"a.txt=drugi a", "c.txt=c"}, Directory.GetFiles(_sCilj).Select(Function(s) Path.GetFileName(s) & "=" & File.ReadAllText(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
 
+        Dim _sPod As String = Path.Combine(NovaMapa(), "pod.zip")
+        Dim _objIzhod As New java.util.zip.ZipOutputStream(New java.io.FileOutputStream(_sPod))
+        _objIzhod.putNextEntry(New java.util.zip.ZipEntry("mapa/pod.txt"))
+        _objIzhod.write(New SByte() {65}, 0, 1)
+        _objIzhod.closeEntry()
+        _objIzhod.close()
+        Assert.True(ZipIxdero.Uncompress(_sPod, _sCilj & Path.DirectorySeparatorChar))
+        Assert.Equal("A", File.ReadAllText(Path.Combine(_sCilj, "mapa", "pod.txt")))
+
         Dim _sZlo As String = Path.Combine(NovaMapa(), "zlo.zip")
-        Dim _objIzhod As New java.util.zip.ZipOutputStream(New java.io.FileOutputStream(_sZlo))
+        _objIzhod = New java.util.zip.ZipOutputStream(New java.io.FileOutputStream(_sZlo))
         _objIzhod.putNextEntry(New java.util.zip.ZipEntry("../ven.txt"))
         _objIzhod.write(New SByte() {65}, 0, 1)
         _objIzhod.closeEntry()
