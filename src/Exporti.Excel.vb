@@ -362,6 +362,9 @@ Partial Module Exporti
             _objWrkSheet = Nothing
             System.Threading.Thread.CurrentThread.CurrentCulture = _objCultureInfo
 
+            ' The hidden instance quits, closing the saved workbook, before the file is opened in
+            ' OpenOffice or Excel.
+            _objApp.Quit()
             _objApp = Nothing
             Dim _bOpenOffice2 As Boolean = False
 
@@ -416,6 +419,8 @@ Partial Module Exporti
         Finally
             ' Runs on every path, including the early Exit Sub in the file-open loops, so the
             ' waiting form is always closed.
+            ' An export that failed once Excel was started quits it here.
+            If Not _objApp Is Nothing Then _objApp.Quit()
             _objApp = Nothing
             _objWrkBook = Nothing
             _Range = Nothing

@@ -631,6 +631,8 @@ PROCEED_STARI_XLSX:
             HLovilecNapak._HisLog(_objExInfo.Message & " / " & _objExInfo.ToString, False)
 
         Finally
+            ' An export that failed once Excel was started quits it; a finished one has ended it above.
+            If Not _objXLSApp Is Nothing Then _objXLSApp.Quit()
             _objXLSApp = Nothing
             _objXLSWorkBook = Nothing
             _objXLSRange = Nothing

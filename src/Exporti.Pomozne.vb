@@ -151,6 +151,8 @@ Partial Module Exporti
             _objWrkBook.SaveAs(_sOutputFileName, AccessMode:=Excel.XlSaveAsAccessMode.xlNoChange)
             _sOutputFileName = _objWrkBook.FullName
             _objWrkBook.Close()
+            _objApp.Quit()
+            _objApp = Nothing
 
             ' As in _IzvozExcel: OPENOFFICE 1 opens the file in OpenOffice, otherwise the system
             ' opens it with the program of its extension.
@@ -163,6 +165,7 @@ Partial Module Exporti
             End If
         Catch ex As Exception
             HLovilecNapak._HisLog(ex.Message & " / " & ex.ToString, False)
+            If Not _objApp Is Nothing Then _objApp.Quit()
         End Try
     End Sub
 

@@ -68,6 +68,11 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public Function InchesToPoints(ByVal Inches As Double) As Double
             Return Inches * 72
         End Function
+
+        ''' <summary>Ends the instance: its workbooks are closed without being saved again.</summary>
+        Public Sub Quit()
+            _objZvezki._objZadnji = Nothing
+        End Sub
     End Class
 
     Public Class Workbooks
